@@ -19,7 +19,7 @@ Public Class FormBackup101
     Private Sub FormBackup101_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Me.Width = Math.Floor(FormMain.Width * 0.75)
         Me.Height = Math.Floor(FormMain.Height * 0.5)
-        If FileManager.Item(FileIndex).Name = "" Then MyBase.Text = "Document " & FileIndex + 1 'Support documents not opened from a file.
+        If FileManager(FileIndex).Name = "" Then MyBase.Text = "Document " & FileIndex + 1 'Support documents not opened from a file.
         highlight = False
         Me.MdiParent = FormMain
         MenuStrip1.Visible = False
@@ -124,12 +124,12 @@ Public Class FormBackup101
     End Sub
 
     Private Sub UpdateMenus()
-        FormMain.EnableMenus("zbk", FileManager.Item(FileIndex).Dirty, highlight)
+        FormMain.EnableMenus("zbk", FileManager(FileIndex).Dirty, highlight)
     End Sub
 
     Private Sub DownloadFromInstrumentToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DownloadFromInstrumentToolStripMenuItem.Click
         Get101XLProduct(Prods, Switch)
-        FileManager.Item(FileIndex).Dirty = True
+        FileManager(FileIndex).Dirty = True
     End Sub
 
     Private Sub UploadToInstrumentToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UploadToInstrumentToolStripMenuItem.Click
@@ -196,7 +196,7 @@ Public Class FormBackup101
         ' LoadProduct with no argument does not read the grid first, so the cleared values reach
         ' the grid unchanged.
         LoadProduct()
-        FileManager.Item(FileIndex).Dirty = True
+        FileManager(FileIndex).Dirty = True
     End Sub
 
     Private Sub CommOptionsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CommOptionsToolStripMenuItem.Click
@@ -397,7 +397,7 @@ trt2:
 
     Private Sub ClosingForm(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Dim charge As Boolean
-        If FileManager.Item(FileIndex).Dirty Then
+        If FileManager(FileIndex).Dirty Then
             charge = MsgBox("The document has been changed." & vbCrLf & vbCrLf & "Do you want to save the changes?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, Text) = MsgBoxResult.Yes
             If charge Then Me.SaveFile()
         End If
@@ -412,7 +412,7 @@ trt2:
     Public Sub SaveFile()
         ' Names shorter than 4 characters, including the empty name of a new document, are treated
         ' as unsaved and prompt for a path.
-        If Len(FileManager.Item(FileIndex).Name) < 4 Then
+        If Len(FileManager(FileIndex).Name) < 4 Then
             With SaveFileDialog
                 .AddExtension = True
                 .DefaultExt = "zbk"
@@ -424,7 +424,7 @@ trt2:
                 End If
             End With
         Else
-            SaveTheFile(FileManager.Item(FileIndex).Name)
+            SaveTheFile(FileManager(FileIndex).Name)
         End If
     End Sub
     Public Sub SaveAs()
@@ -591,7 +591,7 @@ trt2:
         Next index
         SaveDirectory = fileName
         My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Veldevex\ZX-101RZRZ", "SaveDirectory", SaveDirectory)
-        FileManager.Item(FileIndex).Dirty = False
+        FileManager(FileIndex).Dirty = False
     End Sub
 
     Public Sub Print()
@@ -611,7 +611,7 @@ trt2:
         Static printStart As Integer
         Dim sb() As String
 
-        Dim TheHeader As String = "Veldevex Instrument Settings : " & FileManager.Item(FileIndex).Name
+        Dim TheHeader As String = "Veldevex Instrument Settings : " & FileManager(FileIndex).Name
         Dim newStringFormat As StringFormat
         Dim newFontNorm As New Font("Courier New", 10, FontStyle.Regular)
         Dim newFontBold As New Font("Courier New", 12, FontStyle.Bold)
@@ -1049,7 +1049,7 @@ trt2:
 
                     ' Redraw only this row; LoadProduct reads its grid edits before redrawing.
                     LoadProduct(ProdToEdit)
-                    FileManager.Item(FileIndex).Dirty = True
+                    FileManager(FileIndex).Dirty = True
                     FormMain.EnableMenus("zbk", True, highlight)
 
                 End If
@@ -1066,7 +1066,7 @@ trt2:
 
     ' *** Edit Line Action Routine ***
     Private Sub Spread_CellEndEdit(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles Spread.CellEndEdit
-        FileManager.Item(FileIndex).Dirty = True
+        FileManager(FileIndex).Dirty = True
         ' Only Hi Temp and Lo Temp, columns 14 and 15, are converted. Val keeps a leading number
         ' and gives 0 for text without one, so "25x" becomes 25.
         If e.ColumnIndex > 13 Then Spread.Rows.Item(e.RowIndex).Cells(e.ColumnIndex).Value() = Val(Spread.Rows.Item(e.RowIndex).Cells(e.ColumnIndex).Value)

@@ -14,7 +14,7 @@ Public Class FormMLRProgress
     ''' it, and Show comes first so the dialog paints while DoMLR works.
     ''' </summary>
     Private Sub FormMLRProgress_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        sIndex = FileManager.Item(mlrPointer).sIndex
+        sIndex = FileManager(mlrPointer).sIndex
         Debug.WriteLine("Starting MLR:")
         InitDialog()
         Debug.WriteLine("   Initilized Dialog")
@@ -107,7 +107,7 @@ CloseDialog:
         barPercent.Maximum = 100
         lblTumbles.Text = ""
         lblTask.Text = "Initializing"
-        Dim dirs As String() = FileManager.Item(mlrPointer).Name.Split("\"c)
+        Dim dirs As String() = FileManager(mlrPointer).Name.Split("\"c)
         ' Keeps the last path segment; a name with no backslash is shown whole.
         lblFileName.Text = dirs(UBound(dirs))
         lblCon.Text = ""
@@ -278,7 +278,7 @@ CloseDialog:
         End If
 
         LoadData = True
-        Return
+        Return LoadData
     End Function
     Private Function LinearRegression() As Boolean
 
@@ -591,7 +591,7 @@ CloseDialog:
             End If
         Next i
 
-        Temp = FileManager.Item(mlrPointer).Name.ToUpper
+        Temp = FileManager(mlrPointer).Name.ToUpper
         ' The name is upper-cased first, so .zod in any case is stripped: RUN.ZOD, con 3, tum 2
         ' gives RUN-Con3Tum2.ks1, then -1, -2 and so on if that exists.
         fileName = Temp.Replace(".ZOD", "") + "-Con" + CStr(mCon) + "Tum" + CStr(tum)

@@ -399,6 +399,8 @@ Module ModInstrumentSettings
     Public ScansPerRead As Integer
     Public ReadCycles As Integer
     Public SumsPerScan As Integer
+    Public Const ProductCode As String = InstrumentType  'model code the OD settings are chosen by
+    Public Const FW211Advaned As Boolean = False          'firmware 2.11 Standard field, off in this build
 
     Structure AHSetup       ' Accuharvest Setup
         Dim current_product As Byte
@@ -611,20 +613,51 @@ Module ModKS
 End Module
 #Disable Warning BC42105 ' Function doesn't return a value on all code paths
 Module ModMLR
+    ''' <summary>
+    ''' Constituent numbers 1 to 12 index ConOptions and cResults; slot 0 of both is never used.
+    ''' </summary>
+    Public Const CON_SOURCE As Integer = 1
+    Public Const CON_TARGET As Integer = 2
+    Public Const CON_AG As Integer = 3
+    Public Const CON_CL As Integer = 4
+    Public Const CON_P As Integer = 5
+    Public Const CON_K As Integer = 6
+    Public Const CON_CA As Integer = 7
+    Public Const CON_MG As Integer = 8
+    Public Const CON_NA As Integer = 9
+    Public Const CON_NH4 As Integer = 10
+    Public Const CON_NO3 As Integer = 11
+    Public Const CON_S As Integer = 12
+
+    Public Const FILTER_A = 1
+    Public Const FILTER_B = 2
+    Public Const FILTER_C = 3
+    Public Const FILTER_D = 4
+    Public Const FILTER_E = 5
+    Public Const FILTER_F = 6
+    Public Const FILTER_G = 7
+    Public Const FILTER_H = 8
+
     Public DefaultCons(12) As Boolean
     Public mlrSuccess As Boolean
     Public mlrCancel As Boolean
-    Public mCon As Integer
-    Public mNumFilters As Integer
+    Public mCon As Integer        'The constituent for the most Recent MLR
+    Public mNumFilters As Integer 'Number of filters involved in the MLR
     Public numTumbles As Integer
     Public numObserves As Integer
     Public currentMLR As Integer
-    Public totalMLRs As Integer
+    Public totalMLRs As Integer    'Total number of Multiple Linear Regressions to do.
     Public PrintOptions As Integer
     Public PrintChart As Boolean
     Public OWLIndex As Integer
-    Public MLRFast As Boolean
+    Public MLRFast As Boolean  'Speeds up the MLR at the expense of some precision
+    Public ZeroConCheck As Boolean 'Turn on/off checking for non-zero concentrations in standards
     'Type Definitions
+    Public Structure DateFit
+        Public id As Integer
+        Public doFit As Boolean
+        Public dateOD As Double
+    End Structure
     Structure TumbleResults
         Dim tumbleID As Integer
         Dim tMin As Double
@@ -644,22 +677,41 @@ Module ModMLR
         Dim Filters() As Boolean
     End Structure
     Structure ConResults
+        ''' <summary>
+        ''' Slots 0 to numTumbles hold one fit each; numTumbles + 2 is TumbleOne's scratch.
+        ''' </summary>
         Dim tr() As TumbleResults
         Dim reduced As Boolean
+        Dim fileNum As Integer
+        ''' <summary>
+        ''' Slot 0 is unused; excluded sample numbers start at 1.
+        ''' </summary>
         Dim ZeroCon() As Integer
+        Dim bSD As Double
+        Dim bCorr As Double
+        Dim bFM As Double
     End Structure
     'MLR function Globals
-    Public m_indeps() As Double
-    Public m_ids() As Double
-    Public m_yvalues() As Double
-    Public m_coefs() As Double
-    Public m_residuals() As Double
+    ''' <summary>
+    ''' Row-major, one row per observation: filter j of observation i sits at i * mNumFilters + j.
+    ''' </summary>
+    Public m_indeps() As Double   'The independent variables for the Most recent MLR
+    ''' <summary>
+    ''' Holds sample numbers as Doubles so rows stay traceable after RemoveSample swaps them.
+    ''' </summary>
+    Public m_ids() As Double      'The sample ids for the observances
+    Public m_yvalues() As Double  'The dependent values for the Most Recent MLR
+    ''' <summary>
+    ''' Index 0 is the intercept; 1 to mNumFilters follow the selected filters in ascending order.
+    ''' </summary>
+    Public m_coefs() As Double    'The coeficients output from the Most Recent MLR
+    Public m_residuals() As Double 'The Residual values for the samples
     'Globals
     Public cResults() As ConResults
     Public mlrResults As TumbleResults
     Public owlResults(4, 11, 30) As TumbleResults
-    Public ConOptions(12) As Boolean
-    Public FilterOptions(40) As Boolean
+    Public ConOptions(12) As Boolean  'Options for which constituents to create Ks for
+    Public FilterOptions(40) As Boolean 'true/false array for filters to be in the MLR
     Public owlText As String
     Public aStats(3, 10, 30) As Stats
     Public rStats(3, 10, 30) As Stats

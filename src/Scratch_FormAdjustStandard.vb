@@ -1,0 +1,3 @@
+Public Class FormAdjustStandard
+Inherits Form
+End Class

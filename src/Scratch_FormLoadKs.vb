@@ -1,0 +1,3 @@
+Public Class FormLoadKs
+Inherits Form
+End Class

@@ -1,0 +1,3 @@
+Public Class FormMLRSetup
+Inherits Form
+End Class

@@ -1,0 +1,3 @@
+Public Class FormNewFile
+Inherits Form
+End Class
