@@ -1,0 +1,19 @@
+#!/usr/bin/env bash
+# Builds the program and its tests and runs the tests under Mono and Xvfb, with a scratch HOME
+# so the registry the tests touch is their own.
+set -e
+top=$(cd "$(dirname "$0")" && pwd)
+cd "$top"
+dotnet build tests/CalibrationSoftware.Tests.vbproj -nologo -v q
+runner=$(find "$HOME/.nuget/packages/xunit.runner.console" -path '*2.9.3/tools/net48/xunit.console.exe' | head -1)
+export MONO_IOMAP=all
+export HOME=$(mktemp -d)
+if [ -z "$DISPLAY" ]; then
+  display=:$((90 + RANDOM % 100))
+  Xvfb $display -screen 0 1280x1024x24 >/dev/null 2>&1 &
+  xvfb=$!
+  trap 'kill $xvfb 2>/dev/null' EXIT
+  export DISPLAY=$display
+  sleep 1
+fi
+mono "$runner" tests/bin/Debug/net48/CalibrationSoftware.Tests.dll -noshadow "$@"

@@ -1,0 +1,64 @@
+Imports System.Threading
+
+''' <summary>
+''' Runs test code on one long-lived UI thread with a message loop, as the program runs, so the
+''' forms' default instances, timers and modal dialogs behave as they do for a user. A handler
+''' given to OnDialog is called on each modal form (dialog or MsgBox) that opens, to answer it.
+''' </summary>
+Public Module UI
+    Private host As Form
+    Private answer As Action(Of Form)
+    Private ReadOnly pollTimer As New Timer(AddressOf Poll)
+
+    Public Sub Run(work As Action)
+        If host Is Nothing Then
+            Dim ready As New ManualResetEvent(False)
+            Dim t As New Thread(Sub()
+                                    host = New Form()
+                                    host.CreateControl()
+                                    Dim h = host.Handle
+                                    ready.Set()
+                                    Application.Run()
+                                End Sub)
+            t.IsBackground = True
+            t.SetApartmentState(ApartmentState.STA)
+            t.Start()
+            ready.WaitOne()
+            pollTimer.Change(200, 200)
+        End If
+        Dim failure As Exception = Nothing
+        host.Invoke(Sub()
+                        Try
+                            work()
+                        Catch ex As Exception
+                            failure = ex
+                        End Try
+                    End Sub)
+        answer = Nothing
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    End Sub
+
+    ''' <summary>Answers every modal form that opens until the current Run ends.</summary>
+    Public Sub OnDialog(handler As Action(Of Form))
+        answer = handler
+    End Sub
+
+    ''' <summary>Lets the message loop run (timers, painting) for the given time.</summary>
+    Public Sub Pump(seconds As Double)
+        Dim untilTime = Now.AddSeconds(seconds)
+        Do While Now < untilTime
+            Application.DoEvents()
+            Thread.Sleep(20)
+        Loop
+    End Sub
+
+    Private Sub Poll(state As Object)
+        Dim handler = answer
+        If handler Is Nothing OrElse host Is Nothing Then Exit Sub
+        host.BeginInvoke(Sub()
+                             For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                 If f.Modal AndAlso f.Visible AndAlso answer IsNot Nothing Then answer(f)
+                             Next
+                         End Sub)
+    End Sub
+End Module
