@@ -114,6 +114,14 @@ Public Class FormODGrid
     End Sub
 
     Public Sub SaveFile()
+        SaveFile(FileIndex, highlight, SaveFileDialog)
+    End Sub
+
+    ''' <summary>
+    ''' Saves document FileIndex for either view of it, grid or chart, asking for a path through the
+    ''' view's dialog when unnamed.
+    ''' </summary>
+    Public Shared Sub SaveFile(ByVal FileIndex As Integer, ByVal highlight As Boolean, ByVal SaveFileDialog As SaveFileDialog)
         Dim tempName As String
         ' Names shorter than four characters count as unnamed and prompt for a path.
         If Len(FileManager(FileIndex).Name) < 4 Then
@@ -132,18 +140,22 @@ Public Class FormODGrid
                     ' SaveTheFile sets the document name to whatever path it writes, so the
                     ' temporary copy must be written first; the second call then leaves the chosen
                     ' path as the document name.
-                    SaveTheFile(SaveDirectory & "tmp.zod", True)
+                    SaveTheFile(FileIndex, highlight, SaveDirectory & "tmp.zod", True)
                     'reset dirty flag if save is successful and not a temp
-                    SaveTheFile(.FileName)
+                    SaveTheFile(FileIndex, highlight, .FileName)
                 End If
             End With
         Else
             'File has a name
-            SaveTheFile(FileManager(FileIndex).Name)
+            SaveTheFile(FileIndex, highlight, FileManager(FileIndex).Name)
         End If
     End Sub
 
     Public Sub SaveAs()
+        SaveAs(FileIndex, highlight, SaveFileDialog)
+    End Sub
+
+    Public Shared Sub SaveAs(ByVal FileIndex As Integer, ByVal highlight As Boolean, ByVal SaveFileDialog As SaveFileDialog)
         Dim tempName As String
         With SaveFileDialog
             .AddExtension = True
@@ -157,20 +169,25 @@ Public Class FormODGrid
                 If Not Directory.Exists(SaveDirectory) Then Directory.CreateDirectory(SaveDirectory)
                 ' Same order as in SaveFile: the temporary write renames the document, and the
                 ' real save that follows renames it back to the chosen path.
-                SaveTheFile(SaveDirectory & "tmp.zod", True)
+                SaveTheFile(FileIndex, highlight, SaveDirectory & "tmp.zod", True)
                 'reset dirty flag if save is successful and not a temp
-                SaveTheFile(.FileName)
+                SaveTheFile(FileIndex, highlight, .FileName)
             End If
         End With
 
     End Sub
 
+    Public Sub SaveTheFile(ByVal fileName As String, Optional ByVal tempFile As Boolean = False)
+        SaveTheFile(FileIndex, highlight, fileName, tempFile)
+    End Sub
+
     ''' <summary>
     ''' Writes one tab-separated line per sample: ID, OD per wavelength, temperatures, 12 Con, 4
     ''' Pred and SampleTime. Position values are not written. The document name changes before
-    ''' writing, temporary file or not.
+    ''' writing, temporary file or not. Serves the grid and the chart views of document FileIndex.
     ''' </summary>
-    Public Sub SaveTheFile(ByVal fileName As String, Optional ByVal tempFile As Boolean = False)
+    Public Shared Sub SaveTheFile(ByVal FileIndex As Integer, ByVal highlight As Boolean, ByVal fileName As String, Optional ByVal tempFile As Boolean = False)
+        Dim dPointer As Integer = FileManager(FileIndex).sIndex
         With FileManager(FileIndex)
             .Name = fileName
         End With
@@ -215,7 +232,8 @@ Public Class FormODGrid
             SaveDirectory = fileName
             My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Veldevex\ZX-101RZRZ", "SaveDirectory", SaveDirectory)
 
-            Text = oldName
+            ' The views' UpdateData titles them with the new name.
+            If FileManager(FileIndex).GridView Then FormMain.UpdateODGrid(FileIndex)
             FileManager(FileIndex).Dirty = False
             If FileManager(FileIndex).PlotView Then FormMain.UpdateODChart(FileIndex)
             FormMain.EnableMenus("zod", False, highlight)
@@ -450,34 +468,9 @@ Public Class FormODGrid
     End Sub
 
     Public Sub Paste()
-        Dim data() As String
-        Dim line() As String
-        Dim i, j As Integer
-
         Me.Cursor = Cursors.WaitCursor
         If Clipboard.ContainsText Then
-            ' Splitting on CR then LF accepts CRLF, LF and CR line ends. With CRLF every piece
-            ' after the first starts with LF and goes through the inner split.
-            data = Clipboard.GetText.Split(vbCr)
-            For i = 0 To UBound(data)
-                ' Lets the window repaint during long pastes.
-                Application.DoEvents()
-                If InStr(data(i), vbLf) > 0 Then
-                    line = data(i).Split(vbLf)
-                    For j = 0 To UBound(line)
-                        ' Pieces of ten characters or fewer, including the empty ones the split
-                        ' leaves, are skipped.
-                        If line(j).Length > 10 Then
-                            Application.DoEvents()
-                            PasteSample(line(j), dPointer)
-                            FileManager(FileIndex).Dirty = True
-                        End If
-                    Next
-                Else
-                    PasteSample(data(i), dPointer)
-                    FileManager(FileIndex).Dirty = True
-                End If
-            Next
+            If PasteSamples(Clipboard.GetText, dPointer) Then FileManager(FileIndex).Dirty = True
         End If
         If FileManager(FileIndex).PlotView Then FormMain.UpdateODChart(FileIndex)
         UpdateData()
@@ -525,10 +518,24 @@ Public Class FormODGrid
     End Sub
 
     Public Sub Print()
-
+        ' The chart view holds the one print routine of an OD document; a chart made only to
+        ' print is never shown.
+        Dim FormODChart As New FormODChart
+        FormODChart.FileIndex = FileIndex
+        FormODChart.UpdateData()
+        FormODChart.Print()
     End Sub
 
     Private Sub Merge()
+        If Merge(FileIndex, OpenFileDialog) Then SaveFile()
+    End Sub
+
+    ''' <summary>
+    ''' Merges a constituent file into document FileIndex for either view of it, and returns True
+    ''' when it did, for the view to save the document.
+    ''' </summary>
+    Friend Shared Function Merge(ByVal FileIndex As Integer, ByVal OpenFileDialog As OpenFileDialog) As Boolean
+        Dim dPointer As Integer = FileManager(FileIndex).sIndex
         With OpenFileDialog
             .AddExtension = True
             .FileName = ""
@@ -539,15 +546,16 @@ Public Class FormODGrid
             If .ShowDialog = Windows.Forms.DialogResult.OK Then
                 numMergeCons = OpenConFile(.FileName, mergeCons)
                 ' A file yielding no constituents ends the merge with the document untouched.
-                If numMergeCons = 0 Then Exit Sub
+                If numMergeCons = 0 Then Return False
                 mergeConFile = .FileName
                 conPointer = dPointer
                 FormMergeProgress.ShowDialog()
                 ' After merging, the grid is refreshed and the document saved; an unnamed one
                 ' prompts for a path.
                 FormMain.UpdateODFiles(dPointer)
-                SaveFile()
+                Return True
             End If
         End With
-    End Sub
+        Return False
+    End Function
 End Class

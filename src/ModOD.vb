@@ -554,6 +554,39 @@ value:
     End Function
 
     ''' <summary>
+    ''' Pastes clipboard text into sample file index through PasteSample, one sample per line, for
+    ''' the grid and the chart views. Returns True when any line was handed to PasteSample.
+    ''' </summary>
+    Public Function PasteSamples(text As String, index As Integer) As Boolean
+        Dim data() As String
+        Dim line() As String
+        Dim i, j As Integer
+        PasteSamples = False
+        ' Splitting on CR then LF accepts CRLF, LF and CR line ends. With CRLF every piece
+        ' after the first starts with LF and goes through the inner split.
+        data = text.Split(vbCr)
+        For i = 0 To UBound(data)
+            ' Lets the window repaint during long pastes.
+            Application.DoEvents()
+            If InStr(data(i), vbLf) > 0 Then
+                line = data(i).Split(vbLf)
+                For j = 0 To UBound(line)
+                    ' Pieces of ten characters or fewer, including the empty ones the split
+                    ' leaves, are skipped.
+                    If line(j).Length > 10 Then
+                        Application.DoEvents()
+                        PasteSample(line(j), index)
+                        PasteSamples = True
+                    End If
+                Next
+            Else
+                PasteSample(data(i), index)
+                PasteSamples = True
+            End If
+        Next
+    End Function
+
+    ''' <summary>
     ''' Shifts every later sample down one slot and lowers the count. The old last slot keeps a
     ''' stale copy beyond numSamples. samp must be between 1 and numSamples.
     ''' </summary>

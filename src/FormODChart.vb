@@ -1,0 +1,545 @@
+''' <summary>
+''' MDI child plot of one optical-data document, the sibling of FormODGrid: FileIndex selects the
+''' FileManager entry and dPointer its SampleFiles entry. Each sample is drawn as a line of OD
+''' against wavelength; samples 1 to plotted are on the plot.
+''' </summary>
+Public Class FormODChart
+    Public FileIndex As Integer
+    Public highlight As Boolean
+    ''' <summary>
+    ''' Number of samples on the plot: UpdateData plots them all, AppendSample adds the new last
+    ''' one.
+    ''' </summary>
+    Friend plotted As Integer
+    ''' <summary>
+    ''' The highlighted sample, 0 for none.
+    ''' </summary>
+    Private selected As Integer
+    Private PrintOut As String
+    Private printedChars As Integer
+    Private CurrentPage As Integer
+    Private ReadOnly Palette() As Color = {Color.Blue, Color.Red, Color.Green, Color.DarkOrange, Color.Purple, Color.Teal, Color.Brown, Color.Magenta, Color.Olive, Color.Navy}
+
+    ''' <summary>
+    ''' Read from FileManager each time, so a chart made only to print (FormODGrid.Print) needs no
+    ''' Load.
+    ''' </summary>
+    Private ReadOnly Property dPointer As Integer
+        Get
+            Return FileManager(FileIndex).sIndex
+        End Get
+    End Property
+
+    Private Sub FormODChart_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
+        ' Size follows the main window, as the grid view's does.
+        Width = Math.Floor(FormMain.Width * 0.75)
+        Height = Math.Floor(FormMain.Height * 0.5)
+
+        ' Unnamed documents are titled with a one-based number: FileIndex 0 shows "Document 1".
+        If FileManager(FileIndex).Name = "" Then
+            Text = "Document " & (FileIndex + 1).ToString
+        End If
+        highlight = False
+        ' The Data menu reaches the user by merging into the MDI parent's menu (Insert at index
+        ' 2), so the child's own strip stays hidden.
+        MdiParent = FormMain
+        MenuStrip1.Visible = False
+        FileManager(FileIndex).PlotView = True
+        UpdateData()
+    End Sub
+
+    Private Sub FormActivated(sender As Object, e As System.EventArgs) Handles MyBase.Activated
+        UpdateODMenus()
+    End Sub
+
+    Private Sub ClosingForm(sender As Object, e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        ' No save prompt while the document is still shown in a grid view.
+        If FileManager(FileIndex).Dirty And FileManager(FileIndex).GridView = False Then
+            If MsgBox("The document has been changed." & vbNewLine & vbNewLine & "Do you want to save the changes?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, Text) = MsgBoxResult.Yes Then
+                SaveFile()
+            End If
+        End If
+        FileManager(FileIndex).PlotView = False
+        FileManagerClose(FileIndex)
+        ' When this is the only child left, the window hides and the document menus are switched
+        ' off.
+        If FormMain.MdiChildren.Length = 1 Then
+            Hide()
+            FormMain.EnableMenus("", False, highlight)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Reads a .zod as FormODGrid.SaveTheFile writes it, one sample per line through PasteSample.
+    ''' Loading stops at the first line PasteSample rejects; an empty file is an empty document.
+    ''' </summary>
+    Public Sub Open(ByVal fileName As String)
+        Dim reader As IO.StreamReader
+        Dim line As String
+
+        If Not IO.File.Exists(fileName) Then
+            Me.Hide()
+            MsgBox("File not found.", MsgBoxStyle.Critical, "Error")
+            Me.Close()
+            Exit Sub
+        End If
+
+        reader = New IO.StreamReader(fileName)
+        line = reader.ReadLine()
+        Do While line IsNot Nothing AndAlso PasteSample(line, dPointer)
+            line = reader.ReadLine()
+        Loop
+        reader.Close()
+        ' A first line PasteSample rejects means the file is not optical data for this instrument.
+        If line IsNot Nothing And SampleFiles(dPointer).numSamples = 0 Then
+            Me.Hide()
+            MsgBox("File format is incorrect for this instrument.", MsgBoxStyle.Exclamation, "Read Error.")
+            Me.Close()
+            Exit Sub
+        End If
+        FileManager(FileIndex).Name = fileName
+        FileManager(FileIndex).Dirty = False
+        UpdateData()
+    End Sub
+
+    ''' <summary>
+    ''' Reads an old optical-data file (*.dt1): fixed-length records, each a 12-byte ASCII ID
+    ''' (padded with NULs or spaces) followed by numWavelengths + numTemps Microsoft Binary Format
+    ''' singles of 4 bytes, the ODs then the temperatures. For model 101 a record is 12 + 16 * 4 =
+    ''' 76 bytes. Con and Pred are 0 and SampleTime "N/A"; the document stays unnamed and Dirty.
+    ''' </summary>
+    Public Sub Import(ByVal fileName As String)
+        Dim data() As Byte = IO.File.ReadAllBytes(fileName)
+        Dim recordLength As Integer = 12 + 4 * (numWavelengths + numTemps)
+        ' AddSample reads the latitude and longitude after the temperatures; they stay 0.
+        Dim s(numWavelengths + numTemps + 2) As Double
+        Dim p(4) As Double
+        Dim r, i As Integer
+
+        If data.Length Mod recordLength <> 0 Then
+            Me.Hide()
+            MsgBox("File format is incorrect for this instrument.", MsgBoxStyle.Exclamation, "Read Error.")
+            Me.Close()
+            Exit Sub
+        End If
+        For r = 0 To data.Length \ recordLength - 1
+            For i = 1 To numWavelengths + numTemps
+                s(i) = MBF_to_IEEE(data, r * recordLength + 12 + 4 * (i - 1))
+            Next
+            AddSample(dPointer, s, ByteToString(data, r * recordLength, 12).TrimEnd(Chr(0), " "c), p)
+            SampleFiles(dPointer).SampleArray(SampleFiles(dPointer).numSamples).SampleTime = "N/A"
+        Next
+        FileManager(FileIndex).Dirty = True
+        UpdateData()
+    End Sub
+
+    Public Sub SaveFile()
+        FormODGrid.SaveFile(FileIndex, highlight, SaveFileDialog)
+    End Sub
+
+    Public Sub SaveAs()
+        FormODGrid.SaveAs(FileIndex, highlight, SaveFileDialog)
+    End Sub
+
+    ''' <summary>
+    ''' Replots every sample of the document and drops the highlight, since samples may have moved.
+    ''' </summary>
+    Public Sub UpdateData()
+        If FileManager(FileIndex).Name <> "" Then
+            Text = FileManager(FileIndex).Name
+        End If
+        plotted = SampleFiles(dPointer).numSamples
+        selected = 0
+        highlight = False
+        Plot.Invalidate()
+    End Sub
+
+    ''' <summary>
+    ''' FormCollect calls this right after AddSample: the new last sample joins the plot.
+    ''' </summary>
+    Public Sub AppendSample()
+        plotted = plotted + 1
+        Plot.Invalidate()
+        FileManager(FileIndex).Dirty = True
+        If FileManager(FileIndex).GridView Then FormMain.UpdateODGrid(FileIndex)
+    End Sub
+
+    Public Sub UpdateODMenus()
+        FormMain.EnableMenus("zod", FileManager(FileIndex).Dirty, highlight)
+
+        ' isCollecting holds the sample-file index being collected into, or -1 when idle.
+        CollectToolStripMenuItem.Enabled = (isCollecting = -1)
+        CollectTake5ToolStripMenuItem.Enabled = (isCollecting = -1)
+        GridViewToolStripMenuItem.Enabled = Not FileManager(FileIndex).GridView
+    End Sub
+
+#Region "Edit"
+    Public Sub Copy()
+        ' Cleared first, so copying with nothing highlighted leaves the clipboard empty.
+        Clipboard.Clear()
+        If selected > 0 Then Clipboard.SetText(SampleToString(dPointer, selected))
+    End Sub
+
+    Public Sub Cut()
+        If selected = 0 Then Exit Sub
+        If MsgBox("This operation will remove the selected sample from the file. Do you still wish to continue?", MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.No Then Exit Sub
+        Clipboard.Clear()
+        Clipboard.SetText(SampleToString(dPointer, selected))
+        RemoveSelected()
+    End Sub
+
+    Public Sub Delete()
+        If selected = 0 Then Exit Sub
+        If MsgBox("Delete the selected sample?", MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.No Then Exit Sub
+        RemoveSelected()
+    End Sub
+
+    Private Sub RemoveSelected()
+        DeleteSample(dPointer, selected)
+        FileManager(FileIndex).Dirty = True
+        If FileManager(FileIndex).GridView Then FormMain.UpdateODGrid(FileIndex)
+        UpdateData()
+    End Sub
+
+    Public Sub Paste()
+        Me.Cursor = Cursors.WaitCursor
+        If Clipboard.ContainsText Then
+            If PasteSamples(Clipboard.GetText, dPointer) Then FileManager(FileIndex).Dirty = True
+        End If
+        If FileManager(FileIndex).GridView Then FormMain.UpdateODGrid(FileIndex)
+        UpdateData()
+        Me.Cursor = Cursors.Default
+    End Sub
+
+    Public Sub Search()
+        Dim found As Integer
+        If FormEnterID.ShowDialog = Windows.Forms.DialogResult.OK Then
+            ' IsSampleInFile gives a one-based sample position; zero means not found.
+            found = IsSampleInFile(IDSearch, dPointer)
+            If found > 0 Then
+                SelectSample(found)
+            Else
+                MsgBox("Sample " & IDSearch & " is not present in the file.", MsgBoxStyle.Information, "Not found")
+            End If
+        End If
+    End Sub
+
+    Public Sub MassDelete()
+        ' IDList is used from index 1; index 0 is left unused.
+        ReDim IDList(0)
+        IDListPointer = dPointer
+        If FormEnterSampleIDs.ShowDialog <> Windows.Forms.DialogResult.OK Then Exit Sub
+        If MsgBox("Delete selected samples?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Confirm") = MsgBoxResult.No Then Exit Sub
+        IDListSort()
+        For i As Integer = 1 To UBound(IDList)
+            ' Each earlier deletion shifts the later samples down by one, as in the grid.
+            DeleteSample(dPointer, IDList(i) - (i - 1))
+        Next
+        If UBound(IDList) > 0 Then
+            FileManager(FileIndex).Dirty = True
+            If FileManager(FileIndex).GridView Then FormMain.UpdateODGrid(FileIndex)
+        End If
+        UpdateData()
+    End Sub
+#End Region
+
+#Region "Plot"
+    Private Sub Plot_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles Plot.Paint
+        DrawPlot(e.Graphics, Plot.ClientRectangle)
+    End Sub
+
+    Private Sub Plot_Resize(sender As Object, e As System.EventArgs) Handles Plot.Resize
+        Plot.Invalidate()
+    End Sub
+
+    ''' <summary>
+    ''' A click within 4 pixels of a sample's line highlights that sample; a click anywhere else
+    ''' clears the highlight.
+    ''' </summary>
+    Private Sub Plot_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Plot.MouseClick
+        Dim area As Rectangle = PlotArea(Plot.ClientRectangle)
+        Dim low, high, d As Double
+        Dim best As Double = 4
+        Dim nearest As Integer = 0
+        Dim pts() As PointF
+        ODRange(low, high)
+        For i As Integer = 1 To Math.Min(plotted, SampleFiles(dPointer).numSamples)
+            pts = SamplePoints(i, area, low, high)
+            For j As Integer = 0 To pts.Length - 2
+                d = SegmentDistance(e.Location, pts(j), pts(j + 1))
+                If d <= best Then
+                    best = d
+                    nearest = i
+                End If
+            Next
+        Next
+        SelectSample(nearest)
+    End Sub
+
+    Private Sub SelectSample(ByVal samp As Integer)
+        selected = samp
+        highlight = samp > 0
+        Plot.Invalidate()
+        UpdateODMenus()
+    End Sub
+
+    ''' <summary>
+    ''' Draws the plotted samples as lines of OD against wavelength in nm into bounds, on screen or
+    ''' on a printed page: the OD scale on the left, the wavelengths below, and the highlighted
+    ''' sample drawn last and thicker, with its ID in the footer.
+    ''' </summary>
+    Private Sub DrawPlot(ByVal g As Graphics, ByVal bounds As Rectangle)
+        Dim area As Rectangle = PlotArea(bounds)
+        Dim low, high As Double
+        Dim x, y As Single
+        Dim lastRight As Single = Single.MinValue
+        Dim label As String
+        Dim size As SizeF
+
+        If area.Width < 20 Or area.Height < 20 Or numWavelengths < 2 Then Exit Sub
+        ODRange(low, high)
+        ' OD scale: five divisions with light grid lines.
+        For k As Integer = 0 To 5
+            y = area.Bottom - area.Height * k / 5
+            g.DrawLine(Pens.Gainsboro, area.Left, y, area.Right, y)
+            label = (low + (high - low) * k / 5).ToString("0.000")
+            size = g.MeasureString(label, Font)
+            g.DrawString(label, Font, Brushes.Black, area.Left - size.Width - 4, y - size.Height / 2)
+        Next
+        ' A tick per wavelength, labelled where the label does not run into the previous one.
+        For i As Integer = 1 To numWavelengths
+            x = XOf(i, area)
+            g.DrawLine(Pens.Black, x, area.Bottom, x, area.Bottom + 4)
+            label = Wavelength(i).ToString
+            size = g.MeasureString(label, Font)
+            If x - size.Width / 2 > lastRight Then
+                g.DrawString(label, Font, Brushes.Black, x - size.Width / 2, area.Bottom + 5)
+                lastRight = x + size.Width / 2 + 2
+            End If
+        Next
+        g.DrawRectangle(Pens.Black, area)
+        size = g.MeasureString("Wavelength (nm)", Font)
+        g.DrawString("Wavelength (nm)", Font, Brushes.Black, area.Left + (area.Width - size.Width) / 2, area.Bottom + 22)
+        g.DrawString("OD", Font, Brushes.Black, bounds.Left + 4, bounds.Top)
+
+        For i As Integer = 1 To Math.Min(plotted, SampleFiles(dPointer).numSamples)
+            If i <> selected Then
+                Using pen As New Pen(Palette((i - 1) Mod Palette.Length))
+                    g.DrawLines(pen, SamplePoints(i, area, low, high))
+                End Using
+            End If
+        Next
+        If selected > 0 Then
+            Using pen As New Pen(Palette((selected - 1) Mod Palette.Length), 3)
+                g.DrawLines(pen, SamplePoints(selected, area, low, high))
+            End Using
+            label = "ID: " & SampleFiles(dPointer).SampleArray(selected).ID
+            size = g.MeasureString(label, Font)
+            g.DrawString(label, Font, Brushes.Black, bounds.Left + (bounds.Width - size.Width) / 2, area.Bottom + 40)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The axes' rectangle inside bounds, leaving room for the OD scale on the left and for the
+    ''' wavelengths, their title and the footer below.
+    ''' </summary>
+    Private Function PlotArea(ByVal bounds As Rectangle) As Rectangle
+        Return New Rectangle(bounds.Left + 60, bounds.Top + 15, bounds.Width - 80, bounds.Height - 75)
+    End Function
+
+    ''' <summary>
+    ''' Lowest and highest finite OD of the plotted samples, widened by a twentieth of the span
+    ''' each way; 0 to 1 when there is none.
+    ''' </summary>
+    Private Sub ODRange(ByRef low As Double, ByRef high As Double)
+        Dim od, pad As Double
+        low = Double.MaxValue
+        high = Double.MinValue
+        For i As Integer = 1 To Math.Min(plotted, SampleFiles(dPointer).numSamples)
+            For j As Integer = 1 To numWavelengths
+                od = SampleFiles(dPointer).SampleArray(i).OD(j)
+                If Not (Double.IsNaN(od) Or Double.IsInfinity(od)) Then
+                    low = Math.Min(low, od)
+                    high = Math.Max(high, od)
+                End If
+            Next
+        Next
+        If low > high Then
+            low = 0
+            high = 1
+        ElseIf high - low < 0.001 Then
+            low = low - 0.5
+            high = high + 0.5
+        End If
+        pad = (high - low) / 20
+        low = low - pad
+        high = high + pad
+    End Sub
+
+    Private Function XOf(ByVal wave As Integer, ByVal area As Rectangle) As Single
+        Return area.Left + area.Width * (Wavelength(wave) - Wavelength(1)) / (Wavelength(numWavelengths) - Wavelength(1))
+    End Function
+
+    ''' <summary>
+    ''' The sample's line in area; an OD that is not a finite number sits on the bottom edge.
+    ''' </summary>
+    Private Function SamplePoints(ByVal samp As Integer, ByVal area As Rectangle, ByVal low As Double, ByVal high As Double) As PointF()
+        Dim pts(numWavelengths - 1) As PointF
+        Dim od As Double
+        For j As Integer = 1 To numWavelengths
+            od = SampleFiles(dPointer).SampleArray(samp).OD(j)
+            If Double.IsNaN(od) Or Double.IsInfinity(od) Then od = low
+            pts(j - 1) = New PointF(XOf(j, area), CSng(area.Bottom - area.Height * (od - low) / (high - low)))
+        Next
+        Return pts
+    End Function
+
+    Private Function SegmentDistance(ByVal p As PointF, ByVal a As PointF, ByVal b As PointF) As Double
+        Dim dx As Double = b.X - a.X
+        Dim dy As Double = b.Y - a.Y
+        Dim t As Double = 0
+        ' t is where along a to b the point nearest p lies, held to the segment.
+        If dx <> 0 Or dy <> 0 Then t = Math.Max(0, Math.Min(1, ((p.X - a.X) * dx + (p.Y - a.Y) * dy) / (dx * dx + dy * dy)))
+        Return Math.Sqrt((a.X + t * dx - p.X) ^ 2 + (a.Y + t * dy - p.Y) ^ 2)
+    End Function
+#End Region
+
+#Region "Data menu"
+    Private Sub CollectToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles CollectToolStripMenuItem.Click
+        FormMain.SetCollectingDocs(FileIndex)
+        isCollecting = dPointer
+        CollectToolStripMenuItem.Enabled = False
+        CollectTake5ToolStripMenuItem.Enabled = False
+        FormCollect.Show()
+    End Sub
+
+    Private Sub CollectTake5ToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles CollectTake5ToolStripMenuItem.Click
+        ' FormCollect reads DoTake5 as it loads: it titles itself "Collect Take 5" and numbers the
+        ' repeats.
+        DoTake5 = True
+        CollectToolStripMenuItem_Click(sender, e)
+    End Sub
+
+    Private Sub GridViewToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles GridViewToolStripMenuItem.Click
+        FormMain.GridView(FileIndex)
+    End Sub
+
+    Private Sub PredictToolStripMenuItem_Click(sender As Object, e As System.EventArgs) Handles PredictToolStripMenuItem.Click
+        predPointer = FileIndex
+        FormPredictionSetup.ShowDialog()
+    End Sub
+
+    Private Sub ReduceToolStripMenuItem_Click(sender As Object, e As System.EventArgs) Handles ReduceToolStripMenuItem.Click
+        ' Reduction needs a saved file, so a dirty document must be saved or the command is
+        ' dropped.
+        If FileManager(FileIndex).Dirty Then
+            If MsgBox("File must be saved before reduction." & vbNewLine & vbNewLine & "Do you wish to save it now?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, Text) = MsgBoxResult.Yes Then
+                SaveFile()
+            Else
+                Exit Sub
+            End If
+        End If
+        mlrPointer = FileIndex
+        mlrCancelled = False
+        FormMLRSetup.ShowDialog()
+    End Sub
+
+    Private Sub DownloadSavedSamplesToolStripMenuItem_Click(sender As Object, e As System.EventArgs) Handles DownloadSavedSamplesToolStripMenuItem.Click
+        If DownloadSavedSamples(dPointer) Then FileManager(FileIndex).Dirty = True
+        If FileManager(FileIndex).GridView Then FormMain.UpdateODGrid(FileIndex)
+        UpdateData()
+    End Sub
+
+    Private Sub MergeConstituentsToolStripMenuItem_Click(sender As Object, e As System.EventArgs) Handles MergeConstituentsToolStripMenuItem.Click
+        If FormODGrid.Merge(FileIndex, OpenFileDialog) Then SaveFile()
+    End Sub
+
+    Private Sub OWLSToolStripMenuItem_Click(sender As Object, e As System.EventArgs) Handles OWLSToolStripMenuItem.Click
+        OWLIndex = FileIndex
+        FormOWLS.ShowDialog()
+    End Sub
+#End Region
+
+#Region "Print"
+    ''' <summary>
+    ''' The one print routine of an OD document, for the chart and the grid view: the plot on the
+    ''' first page, then a line per sample over as many pages as they need.
+    ''' </summary>
+    Public Sub Print()
+        PrintDialog.Document = PrintDocument
+        If PrintDialog.ShowDialog() = DialogResult.Cancel Then
+            Exit Sub
+        End If
+        PrintDocument.Print()
+    End Sub
+
+    Private Sub BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PrintDocument.BeginPrint
+        PrintOut = PrintText()
+        printedChars = 0
+        CurrentPage = 0
+    End Sub
+
+    ''' <summary>
+    ''' A line of the wavelengths, then one line per sample: its ID and its OD at each wavelength.
+    ''' </summary>
+    Friend Function PrintText() As String
+        Dim i, j As Integer
+        Dim text As String = "ID".PadRight(13)
+        For j = 1 To numWavelengths
+            text = text & Wavelength(j).ToString.PadLeft(7)
+        Next
+        With SampleFiles(dPointer)
+            For i = 1 To .numSamples
+                text = text & vbCrLf & .SampleArray(i).ID.PadRight(13)
+                For j = 1 To numWavelengths
+                    text = text & .SampleArray(i).OD(j).ToString("0.000").PadLeft(7)
+                Next
+            Next
+        End With
+        Return text
+    End Function
+
+    Private Sub PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument.PrintPage
+        Dim printFont As New Font("Courier New", 9, FontStyle.Regular)
+        Dim printFontHead As New Font("Courier New", 12, FontStyle.Bold)
+        Dim headFormat As New StringFormat(StringFormatFlags.NoWrap)
+        Dim stringFormat As New StringFormat(StringFormatFlags.LineLimit)
+        Dim region As Rectangle
+        Dim textArea As RectangleF
+        Dim numberOfChars, numberOfLines As Integer
+        Dim printHead As String = "Veldevex Optical Data : "
+
+        ' Mono's printer graphics place and size text in points whatever the page unit, so the
+        ' page is laid out in points; MarginBounds is in hundredths of an inch.
+        e.Graphics.PageUnit = GraphicsUnit.Point
+        With e.MarginBounds
+            region = New Rectangle(.Left * 0.72, .Top * 0.72, .Width * 0.72, .Height * 0.72)
+        End With
+
+        CurrentPage += 1
+        If Len(FileManager(FileIndex).Name) > 0 Then
+            printHead += FileManager(FileIndex).Name
+        End If
+        ' A long path is cut short rather than run off the page.
+        headFormat.Trimming = StringTrimming.EllipsisPath
+        e.Graphics.DrawString(printHead, printFontHead, Brushes.Black, New RectangleF(region.Left, region.Top, region.Width, 20), headFormat)
+        e.Graphics.DrawLine(Pens.Black, region.Left, region.Top + 20, region.Right, region.Top + 20)
+        textArea = New RectangleF(region.Left, region.Top + 30, region.Width, region.Height - 30)
+
+        ' The plot takes the upper half of the first page, and the sample lines follow it.
+        If CurrentPage = 1 Then
+            DrawPlot(e.Graphics, New Rectangle(region.Left, region.Top + 30, region.Width, region.Height \ 2))
+            textArea.Y = textArea.Y + region.Height \ 2 + 10
+            textArea.Height = textArea.Height - region.Height \ 2 - 10
+        End If
+
+        ' Every line is as wide as the line of wavelengths: the font is 9 points, or smaller where
+        ' that line would not fit the page width.
+        printFont = New Font(printFont.FontFamily, Math.Min(9, 9 * (region.Width - 10) / e.Graphics.MeasureString(Split(PrintOut, vbCrLf)(0), printFont).Width))
+        e.Graphics.MeasureString(PrintOut.Substring(printedChars), printFont, textArea.Size, stringFormat, numberOfChars, numberOfLines)
+        e.Graphics.DrawString(PrintOut.Substring(printedChars), printFont, Brushes.Black, textArea, stringFormat)
+        printedChars = printedChars + numberOfChars
+        e.HasMorePages = printedChars < PrintOut.Length
+    End Sub
+#End Region
+End Class
