@@ -213,14 +213,10 @@ Public Class FormConstituentEdit
         End If
     End Sub
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim i As Integer, j As Integer
+        Dim j As Integer
         Dim TempKs As Double()
         ' Nothing reaches the grid until the whole file has passed its checks, so a bad file
-        ' leaves the current Ks unchanged.
-        ReDim TempKs(numKs)
-        ' Any failure, such as a read error, a short file or a non-integer wavelength line, lands
-        ' at L1 with the same message.
-        On Error GoTo L1
+        ' leaves the current Ks unchanged; ReadKsFile gives the format message and Nothing for it.
         With OpenFileDialog
             .AddExtension = True
             .FileName = ""
@@ -229,35 +225,8 @@ Public Class FormConstituentEdit
             .InitialDirectory = SaveDirectory
             .Multiselect = False
             If .ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-                Dim ks As String = .FileName
-                Dim ksSplit As String() = ks.Split("\"c)
-                Dim ksReader As New StreamReader(.FileName) 'create a new reader
-                Dim line As String = ksReader.ReadLine
-                ' The first line must hold numKs - 1.
-                If Val(line) <> numKs - 1 Then
-                    GoTo L1
-                End If
-                Dim testList As New List(Of String)()
-                Do While line IsNot Nothing
-                    testList.Add(line)
-                    line = ksReader.ReadLine
-                Loop
-                ' Starting at line index 2, every fifth line must match the next wavelength, and
-                ' after that each temperature entry must be the last wavelength + j.
-                i = 2
-                For j = 1 To numWavelengths
-                    If Wavelength(j) <> CInt(testList.Item(i)) Then GoTo L1
-                    i = i + 5
-                Next
-                For j = 1 To numTemps
-                    If Wavelength(numWavelengths) + j <> CInt(testList.Item(i)) Then GoTo L1
-                    i = i + 5
-                Next
-                i = i - 1
-                For j = 1 To numKs
-                    TempKs(j - 1) = Val(testList.Item(i))
-                    i = i + 1
-                Next
+                TempKs = ReadKsFile(.FileName)
+                If TempKs Is Nothing Then Exit Sub
             Else
                 Exit Sub
             End If
@@ -265,9 +234,6 @@ Public Class FormConstituentEdit
         For j = 1 To numKs
             Spread.Rows(j - 1).Cells(0).Value = TempKs(j - 1)
         Next
-        Exit Sub
-L1:
-        MsgBox("KS file format is incorrect for this instrument." & vbNewLine & vbNewLine & "There are an incorrect number of Ks.", MsgBoxStyle.Exclamation, "Incorrect File.")
     End Sub
 
 

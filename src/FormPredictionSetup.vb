@@ -35,14 +35,7 @@ Public Class FormPredictionSetup
     End Sub
 
     Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
-        On Error GoTo Incorrect
-
-        Dim Seq() As String
-        Dim s As String
-        Dim Fields As New List(Of String)
-        Dim sRead As IO.StreamReader
-        Dim ptr As Integer
-        Dim i As Integer
+        Dim Ks() As Double
 
         With OpenFileDialog
             .AddExtension = True
@@ -55,43 +48,10 @@ Public Class FormPredictionSetup
 
             If .ShowDialog = Windows.Forms.DialogResult.OK Then
 
-                Seq = .FileName.Split("\")
-                sRead = New IO.StreamReader(.FileName)
-                s = sRead.ReadLine()
-
-                ' The first line must equal numKs - 1; a non-numeric first line reads as 0 and is
-                ' rejected.
-                If Val(s) <> numKs - 1 Then
-                    GoTo Incorrect
-                End If
-
-                Do While s IsNot Nothing
-                    Fields.Add(s)
-                    s = sRead.ReadLine()
-                Loop
-                ' Fields(0) is that count line. Wavelengths start at Fields(2) and repeat every 5
-                ' lines.
-                ptr = 2
-                For i = 1 To numWavelengths
-                    If Wavelength(i) <> CInt(Fields(ptr)) Then
-                        GoTo Incorrect
-                    End If
-                    ptr = ptr + 5
-                Next i
-                For i = 1 To numTemps
-                    ' Temperature entries must read as the last wavelength plus 1, 2, and so on.
-                    If Wavelength(numWavelengths) + i <> CInt(Fields(ptr)) Then
-                        GoTo Incorrect
-                    End If
-                    ptr = ptr + 5
-                Next i
-                ' The Ks run consecutively from one line before the last stepped position.
-                ptr = ptr - 1
-                ReDim PKFile.Ks(numKs)
-                For i = 1 To numKs
-                    PKFile.Ks(i - 1) = Val(Fields(ptr))
-                    ptr = ptr + 1
-                Next i
+                ' ReadKsFile gives the format message and Nothing for a file that does not fit.
+                Ks = ReadKsFile(.FileName)
+                If Ks Is Nothing Then Exit Sub
+                PKFile.Ks = Ks
 
                 PKFile.isDirty = False
                 PKFile.FileName = .FileName
@@ -100,13 +60,6 @@ Public Class FormPredictionSetup
             End If
 
         End With
-
-Exit Sub
-
-' Any runtime error in this handler, such as a short file or a non-numeric field, also lands here.
-Incorrect:
-        MsgBox("KS file format is incorrect for this instrument." & vbCrLf & vbCrLf & "There are an incorrect number of Ks.", vbExclamation + vbOKOnly, "Incorrect File.")
-        
 
     End Sub
 

@@ -609,6 +609,57 @@ Module ModKS
         KsToString = result
     End Function
 
+    ''' <summary>
+    ''' Reads the numKs Ks of a .ks1 file, as FormKValues.SaveTheFile writes it, into elements 0 to
+    ''' numKs - 1. A file that does not fit this instrument gets the format message and returns
+    ''' Nothing.
+    ''' </summary>
+    Function ReadKsFile(ByVal fileName As String) As Double()
+        Dim sRead As IO.StreamReader = Nothing
+        Dim s As String
+        Dim Fields As New List(Of String)
+        Dim ks() As Double
+        Dim ptr As Integer
+        Dim i As Integer
+        ' Any runtime error, such as a short file or a non-integer wavelength line, also lands at
+        ' Incorrect.
+        On Error GoTo Incorrect
+
+        sRead = New IO.StreamReader(fileName)
+        s = sRead.ReadLine()
+        ' The first line must equal numKs - 1; a non-numeric first line reads as 0 and is rejected.
+        If Val(s) <> numKs - 1 Then GoTo Incorrect
+        Do While s IsNot Nothing
+            Fields.Add(s)
+            s = sRead.ReadLine()
+        Loop
+        sRead.Close()
+        ' Fields(0) is that count line. Wavelengths start at Fields(2) and repeat every 5 lines;
+        ' temperature entries must read as the last wavelength plus 1, 2, and so on.
+        ptr = 2
+        For i = 1 To numWavelengths
+            If Wavelength(i) <> CInt(Fields(ptr)) Then GoTo Incorrect
+            ptr = ptr + 5
+        Next i
+        For i = 1 To numTemps
+            If Wavelength(numWavelengths) + i <> CInt(Fields(ptr)) Then GoTo Incorrect
+            ptr = ptr + 5
+        Next i
+        ' The Ks run consecutively from one line before the last stepped position.
+        ptr = ptr - 1
+        ReDim ks(numKs)
+        For i = 1 To numKs
+            ks(i - 1) = Val(Fields(ptr))
+            ptr = ptr + 1
+        Next i
+        Return ks
+
+Incorrect:
+        If sRead IsNot Nothing Then sRead.Close()
+        MsgBox("KS file format is incorrect for this instrument." & vbCrLf & vbCrLf & "There are an incorrect number of Ks.", vbExclamation + vbOKOnly, "Incorrect File.")
+        Return Nothing
+    End Function
+
 
 End Module
 #Disable Warning BC42105 ' Function doesn't return a value on all code paths

@@ -1,3 +1,0 @@
-Public Class FormAdjustStandard
-Inherits Form
-End Class

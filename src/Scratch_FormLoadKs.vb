@@ -1,3 +1,0 @@
-Public Class FormLoadKs
-Inherits Form
-End Class

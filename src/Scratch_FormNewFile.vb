@@ -1,3 +1,0 @@
-Public Class FormNewFile
-Inherits Form
-End Class
