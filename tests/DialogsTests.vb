@@ -52,24 +52,23 @@ Public Class DialogsTests
     ''' <summary>Answers FormLoadKs: Browse for reaction 1, pick the file, then finish (again at each poll while it stays open).</summary>
     Private Sub AnswerLoadKs(path As String, finish As Action(Of FormLoadKs))
         Dim d = MyProject.Forms.FormLoadKs
-        Dim stage = 0
+        Dim browsed = False
         UI.OnDialog(Sub(f)
                         If f Is d Then
-                            If stage = 0 Then
-                                stage = 1
+                            If Not browsed Then
+                                browsed = True
                                 d.Button1.PerformClick()
-                            ElseIf stage = 2 Then
+                            ElseIf Not Application.OpenForms.Cast(Of Form).Any(Function(o) o IsNot d AndAlso o.Modal AndAlso o.Visible) Then
                                 finish(d)
                             End If
-                        ElseIf stage = 1 Then
-                            ' The file dialog: type the path and press Open.
-                            stage = 2
-                            GetType(FileDialog).GetField("fileNameComboBox", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d.OpenFileDialog).Text = path
-                            GetType(FileDialog).GetField("openSaveButton", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d.OpenFileDialog).PerformClick()
-                        Else
+                        ElseIf f.GetType.Name = "MessageBoxForm" Then
                             ' A message box while the file loads.
                             message = f.Text
                             f.Close()
+                        Else
+                            ' The file dialog: type the path and press Open (again at the next poll while it stays open).
+                            GetType(FileDialog).GetField("fileNameComboBox", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d.OpenFileDialog).Text = path
+                            GetType(FileDialog).GetField("openSaveButton", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d.OpenFileDialog).PerformClick()
                         End If
                     End Sub)
     End Sub
