@@ -216,8 +216,8 @@ Public Class FormBackup101
             Exit Sub
         End If
 
-        ' The window title is the part after the last backslash.
-        Dim parts() As String = fileName.Split("\")
+        ' The window title is the part after the last separator.
+        Dim parts() As String = fileName.Split(IO.Path.DirectorySeparatorChar)
         MyBase.Text = parts(UBound(parts))
 
         Dim fs As New IO.FileStream(fileName, IO.FileMode.Open, IO.FileAccess.Read)
@@ -580,14 +580,15 @@ trt2:
         Debug.WriteLine("Buffer size = " & buffer.Length)
         fs.Write(buffer, 0, buffer.Length)
         fs.Close()
+        FileManager(FileIndex).Name = fileName
         FormMain.SaveMRU(fileName)
         Me.Text = fileName
-        ' Rebuild the folder with a trailing backslash: "C:\Data\a.zbk" gives "C:\Data\". It is
+        ' Rebuild the folder with a trailing separator: "C:\Data\a.zbk" gives "C:\Data\". It is
         ' kept in the current user's registry as the next save folder.
-        Dim parts() As String = fileName.Split("\")
+        Dim parts() As String = fileName.Split(IO.Path.DirectorySeparatorChar)
         fileName = ""
         For index = 0 To UBound(parts) - 1
-            fileName &= parts(index) & "\"
+            fileName &= parts(index) & IO.Path.DirectorySeparatorChar
         Next index
         SaveDirectory = fileName
         My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Veldevex\ZX-101RZRZ", "SaveDirectory", SaveDirectory)
@@ -1023,6 +1024,8 @@ trt2:
                         Next
 
                     End If
+                    FileManager(FileIndex).Dirty = True
+                    FormMain.EnableMenus("zbk", True, highlight)
 
                 End If
             ElseIf FormConstituentEdit.ShowDialog() = DialogResult.OK Then
@@ -1049,10 +1052,10 @@ trt2:
 
                     ' Redraw only this row; LoadProduct reads its grid edits before redrawing.
                     LoadProduct(ProdToEdit)
-                    FileManager(FileIndex).Dirty = True
-                    FormMain.EnableMenus("zbk", True, highlight)
 
                 End If
+                FileManager(FileIndex).Dirty = True
+                FormMain.EnableMenus("zbk", True, highlight)
             End If
         End If
     End Sub

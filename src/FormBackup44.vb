@@ -210,7 +210,7 @@ Public Class FormBackup44
             Exit Sub
         End If
 
-        temp = fileName.Split("\")
+        temp = fileName.Split(IO.Path.DirectorySeparatorChar)
         Me.Text = temp(UBound(temp))
         file = New FileStream(fileName, FileMode.Open, FileAccess.Read)
         ' Buffer is sized to the exact file length.
@@ -578,11 +578,11 @@ trt:
         Me.Text = fileName
         Dim temp() As String
 
-        ' Keep every segment except the file name, so SaveDirectory ends with a backslash.
-        temp = fileName.Split("\")
+        ' Keep every segment except the file name, so SaveDirectory ends with a separator.
+        temp = fileName.Split(IO.Path.DirectorySeparatorChar)
         fileName = ""
         For product = 0 To UBound(temp) - 1
-            fileName = fileName & temp(product) & "\"
+            fileName = fileName & temp(product) & IO.Path.DirectorySeparatorChar
         Next
         SaveDirectory = fileName
         My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Veldevex\ZX-101RZRZ", "SaveDirectory", SaveDirectory)

@@ -198,8 +198,8 @@ Public Class FormBackup50IQ
             Me.Close()
             Exit Sub
         End If
-        ' Only the part after the last backslash becomes the window title.
-        splits = fileName.Split("\")
+        ' Only the part after the last separator becomes the window title.
+        splits = fileName.Split(IO.Path.DirectorySeparatorChar)
         Text = splits(UBound(splits))
         ' The whole file is read into memory at once. The size check below runs before any field
         ' is parsed.
@@ -448,12 +448,12 @@ Public Class FormBackup50IQ
         fsOutput.Close()
         FormMain.SaveMRU(fileName)
         Me.Text = fileName
-        ' The folder part of the path keeps its trailing backslash and becomes the default folder
+        ' The folder part of the path keeps its trailing separator and becomes the default folder
         ' for the next save dialog.
-        s = fileName.Split("\")
+        s = fileName.Split(IO.Path.DirectorySeparatorChar)
         fileName = ""
         For j = 0 To UBound(s) - 1
-            fileName += s(j) & "\"
+            fileName += s(j) & IO.Path.DirectorySeparatorChar
         Next
         SaveDirectory = fileName
         My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Veldevex\ZX-101RZRZ", "SaveDirectory", SaveDirectory)

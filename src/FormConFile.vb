@@ -80,7 +80,7 @@ Public Class FormConFile
         On Error GoTo PROC_ERR
 
         ' The window title is the last path segment.
-        HeadArray = fileName.Split("\")
+        HeadArray = fileName.Split(IO.Path.DirectorySeparatorChar)
         Text = HeadArray(UBound(HeadArray))
         FileRead = New StreamReader(fileName)
         Line = FileRead.ReadLine
@@ -146,7 +146,11 @@ PROC_ERR:
         ' Clearing this lets the next cell edit accept a decimal point again.
         usedPoint = False
         FileManager(FileIndex).Dirty = True
-        FormMain.EnableMenus("", True, highlight)
+        FormMain.EnableMenus("zcn", True, highlight)
+    End Sub
+    Private Sub Spread_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Spread.SelectionChanged
+        highlight = Spread.SelectedCells.Count > 0
+        UpdateMenus()
     End Sub
     Private Sub Spread_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles Spread.EditingControlShowing
 
@@ -239,18 +243,19 @@ PROC_ERR:
 
         FileWrite.Close()
 
+        FileManager(FileIndex).Name = fileName
         FormMain.SaveMRU(fileName)
-        Dim dirList() As String = fileName.Split("\")
+        Dim dirList() As String = fileName.Split(IO.Path.DirectorySeparatorChar)
 
         fileName = ""
 
-        ' This rebuilds the folder with a trailing backslash, so "C:\Data\a.zcn" gives "C:\Data\".
+        ' This rebuilds the folder with a trailing separator, so "C:\Data\a.zcn" gives "C:\Data\".
         For i = 0 To UBound(dirList) - 1
-            fileName = fileName & dirList(i) & "\"
+            fileName = fileName & dirList(i) & IO.Path.DirectorySeparatorChar
         Next
 
         SaveDirectory = fileName
-        My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Veldevex\BRARORIA-101RZRZ", "SaveDirectory", SaveDirectory)
+        My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Veldevex\ZX-101RZRZ", "SaveDirectory", SaveDirectory)
 
         Text = FileManager(FileIndex).Name
         FileManager(FileIndex).Dirty = False

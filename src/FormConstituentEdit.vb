@@ -124,12 +124,12 @@ Public Class FormConstituentEdit
 
         If ProdToEdit < 20 Then
             txtName.Text = NameToEdit
-            txtVariance.Text = FormatNumber(VarianceToEdit, 6)
+            txtVariance.Text = FormatNumber(VarianceToEdit, 6, , , TriState.False)
         End If
-        txtSlope.Text = FormatNumber(SlopeToEdit, 6)
-        txtBias.Text = FormatNumber(BiasToEdit, 6)
-        txtHigh.Text = FormatNumber(HiToEdit, 6)
-        txtLow.Text = FormatNumber(LoToEdit, 6)
+        txtSlope.Text = FormatNumber(SlopeToEdit, 6, , , TriState.False)
+        txtBias.Text = FormatNumber(BiasToEdit, 6, , , TriState.False)
+        txtHigh.Text = FormatNumber(HiToEdit, 6, , , TriState.False)
+        txtLow.Text = FormatNumber(LoToEdit, 6, , , TriState.False)
         If False = True Then
             txtABStandard.Text = FormatNumber(StdToEdit, 6)
             lblABStandard.Visible = True

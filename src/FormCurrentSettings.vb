@@ -105,7 +105,7 @@ Public Class FormCurrentSettings
     End Sub
 
     ' Make sure we don't put in too great a value
-    Private Sub Spread_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub Spread_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles Spread.CellEndEdit
         Dim i As Integer, j As Integer
 
         i = e.RowIndex
@@ -119,7 +119,7 @@ Public Class FormCurrentSettings
         End If
     End Sub
 
-    Private Sub Spread_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs)
+    Private Sub Spread_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles Spread.EditingControlShowing
         Dim box As TextBox = e.Control
 
         RemoveHandler box.KeyPress, AddressOf txtEdit_Keypress

@@ -29,27 +29,27 @@ Public Class FormKValues
         Grid.RowCount = numKs
 
         Grid.Rows(0).HeaderCell.Value = "K 0"
-        Grid.Rows(0).Cells(0).Value = 0
+        Grid.Rows(0).Cells(0).Value = CDbl(0)
 
         For loop1 = 1 To numWavelengths
             Grid.Rows(loop1).HeaderCell.Value = Str(Wavelength(loop1))
             Grid.Rows(loop1).Resizable = DataGridViewTriState.False
-            Grid.Rows(loop1).Cells(0).Value = 0
+            Grid.Rows(loop1).Cells(0).Value = CDbl(0)
         Next
 
         If numTemps = 1 Then
             Grid.Rows(numWavelengths + 1).HeaderCell.Value = "AmbT"
             Grid.Rows(numWavelengths + 1).Resizable = DataGridViewTriState.False
-            Grid.Rows(numWavelengths + 1).Cells(0).Value = 0
+            Grid.Rows(numWavelengths + 1).Cells(0).Value = CDbl(0)
 
         Else
             Grid.Rows(numWavelengths + 1).HeaderCell.Value = "SmpT"
             Grid.Rows(numWavelengths + 1).Resizable = DataGridViewTriState.False
-            Grid.Rows(numWavelengths + 1).Cells(0).Value = 0
+            Grid.Rows(numWavelengths + 1).Cells(0).Value = CDbl(0)
 
             Grid.Rows(numWavelengths + 2).HeaderCell.Value = "AmbT"
             Grid.Rows(numWavelengths + 2).Resizable = DataGridViewTriState.False
-            Grid.Rows(numWavelengths + 2).Cells(0).Value = 0
+            Grid.Rows(numWavelengths + 2).Cells(0).Value = CDbl(0)
         End If
 
         style = New DataGridViewCellStyle
@@ -70,7 +70,7 @@ Public Class FormKValues
     End Sub
 
     Private Sub UpdateMenus()
-        FormMain.EnableMenus("zbk", FileManager(FileIndex).Dirty, highlight)
+        FormMain.EnableMenus("ks1", FileManager(FileIndex).Dirty, highlight)
         FormMain.PasteToolStripMenuItem.Enabled = False
 
         ' Paste is offered only when the first clipboard line is numeric, the same test Paste
@@ -99,7 +99,7 @@ Public Class FormKValues
         ' the expected lines, ends at the same format message.
         On Error GoTo FalseFile
 
-        l = fileName.Split("\")
+        l = fileName.Split(IO.Path.DirectorySeparatorChar)
         Me.Text = l(UBound(l))
 
         reader = New StreamReader(fileName)
@@ -240,7 +240,7 @@ FalseFile:
         Next
 
         For loop1 = 1 To numKs
-            outText = outText & FormatNumber(KFile.Ks(loop1), 4) & vbCrLf
+            outText = outText & FormatNumber(KFile.Ks(loop1), 4, , , TriState.False) & vbCrLf
         Next
 
         ' Open reads only the first numKs value lines, so these trailing lines are never read
@@ -259,16 +259,16 @@ FalseFile:
         FormMain.SaveMRU(fileName)
 
         Me.Text = fileName
-        temp = fileName.Split("\")
+        temp = fileName.Split(IO.Path.DirectorySeparatorChar)
         fileName = ""
-        ' Drops the last path part, keeping the trailing backslash, e.g. C:\a\b.ks1 gives C:\a\.
+        ' Drops the last path part, keeping the trailing separator, e.g. C:\a\b.ks1 gives C:\a\.
         For loop1 = 0 To UBound(temp) - 1
-            fileName = fileName & temp(loop1) & "\"
+            fileName = fileName & temp(loop1) & IO.Path.DirectorySeparatorChar
         Next
 
         SaveDirectory = fileName
 
-        My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Veldevex\BRARORIA-101RZRZ", "SaveDirectory", SaveDirectory)
+        My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Veldevex\ZX-101RZRZ", "SaveDirectory", SaveDirectory)
 
         FileManager(FileIndex).Dirty = False
         FormMain.EnableMenus("ks1", FileManager(FileIndex).Dirty, highlight)
@@ -329,7 +329,7 @@ FalseFile:
 
             For loop1 = 0 To numKs - 1
                 If Grid.Rows(loop1).Selected Or Grid.Rows(loop1).Cells(0).Selected Then
-                    Grid.Rows(loop1).Cells(0).Value = 0
+                    Grid.Rows(loop1).Cells(0).Value = CDbl(0)
                     If Grid.Rows(loop1).Cells(0).IsInEditMode Then
                         SendKeys.Send("{DELETE}")
                     End If

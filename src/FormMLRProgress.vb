@@ -107,8 +107,8 @@ CloseDialog:
         barPercent.Maximum = 100
         lblTumbles.Text = ""
         lblTask.Text = "Initializing"
-        Dim dirs As String() = FileManager(mlrPointer).Name.Split("\"c)
-        ' Keeps the last path segment; a name with no backslash is shown whole.
+        Dim dirs As String() = FileManager(mlrPointer).Name.Split(IO.Path.DirectorySeparatorChar)
+        ' Keeps the last path segment; a name with no separator is shown whole.
         lblFileName.Text = dirs(UBound(dirs))
         lblCon.Text = ""
         lblSE.Text = ""

@@ -94,10 +94,10 @@ Public Class FormMain
             My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Veldevex\ZX-101RZRZ", "SaveDirectory", "C:\Data\")
         End If
         SaveDirectory = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Veldevex\ZX-101RZRZ", "SaveDirectory", Nothing)
-        ' Later code joins file names straight onto SaveDirectory, so it must end in a backslash.
+        ' Later code joins file names straight onto SaveDirectory, so it must end in a separator.
         ' For example, a stored "D:\Runs" becomes "D:\Runs\".
-        If SaveDirectory.Substring(SaveDirectory.Length - 1) <> "\" Then
-            SaveDirectory = SaveDirectory + "\"
+        If SaveDirectory.Substring(SaveDirectory.Length - 1) <> IO.Path.DirectorySeparatorChar Then
+            SaveDirectory = SaveDirectory + IO.Path.DirectorySeparatorChar
         End If
 
         'COMMENT IF THERE IS NO PORT SELECTION SCREEN vvvvvv
@@ -707,6 +707,10 @@ Public Class FormMain
         Me.ActiveMdiChild.Close()
     End Sub
 
+    Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
+        Me.Close()
+    End Sub
+
     Private Sub PrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintToolStripMenuItem.Click
         Dim FormODChart As FormODChart
         Dim FormODGrid As FormODGrid
@@ -933,8 +937,8 @@ Public Class FormMain
         Try
             ' The help file is looked up in the current working directory, which is not
             ' necessarily the program's folder.
-            Debug.WriteLine("Looking for help file: " & System.IO.Directory.GetCurrentDirectory() + "\ZX-101RZ.html")
-            Process.Start(System.IO.Directory.GetCurrentDirectory() + "\ZX-101RZ.html")
+            Debug.WriteLine("Looking for help file: " & System.IO.Directory.GetCurrentDirectory() + IO.Path.DirectorySeparatorChar + "ZX-101RZ.html")
+            Process.Start(System.IO.Directory.GetCurrentDirectory() + IO.Path.DirectorySeparatorChar + "ZX-101RZ.html")
         Catch
             MsgBox("Unable to load Help file. Please consult the Calibration Software Manual for assistance.", MsgBoxStyle.Exclamation, "Error")
         End Try

@@ -126,7 +126,7 @@ Public Class FormODGrid
                 If .ShowDialog = Windows.Forms.DialogResult.OK Then
                     tempName = .FileName
                     tempName.Replace(".zod", ".tmp")
-                    ' SaveDirectory must end with a backslash because the temporary name is
+                    ' SaveDirectory must end with a separator because the temporary name is
                     ' appended to it directly.
                     If Not Directory.Exists(SaveDirectory) Then Directory.CreateDirectory(SaveDirectory)
                     ' SaveTheFile sets the document name to whatever path it writes, so the
@@ -205,12 +205,12 @@ Public Class FormODGrid
         If Not tempFile Then
             FormMain.SaveMRU(fileName)
             Dim fileParts() As String
-            ' Drops the file name and keeps the trailing backslash: "C:\data\run.zod" gives
-            ' "C:\data\". A name with no backslash gives an empty directory.
-            fileParts = fileName.Split("\")
+            ' Drops the file name and keeps the trailing separator: "C:\data\run.zod" gives
+            ' "C:\data\". A name with no separator gives an empty directory.
+            fileParts = fileName.Split(IO.Path.DirectorySeparatorChar)
             fileName = ""
             For i = 0 To UBound(fileParts) - 1
-                fileName = fileName & fileParts(i) & "\"
+                fileName = fileName & fileParts(i) & IO.Path.DirectorySeparatorChar
             Next
             SaveDirectory = fileName
             My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Veldevex\ZX-101RZRZ", "SaveDirectory", SaveDirectory)

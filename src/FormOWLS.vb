@@ -792,7 +792,7 @@ Public Class FormOWLS
             Me.Close()
         Else
             ' The form caption becomes the file name without its folder.
-            words = filename.Split("\"c)
+            words = filename.Split(IO.Path.DirectorySeparatorChar)
             Text = words(UBound(words))
 
             mytFile = New StreamReader(filename)

@@ -136,7 +136,7 @@ Public Class FormStats
 
         On Error GoTo bad_file
 
-        str = fileName.Split("\")
+        str = fileName.Split(IO.Path.DirectorySeparatorChar)
         Me.Text = str(UBound(str))
 
         'Open requested file
@@ -267,24 +267,25 @@ bad_file:
         Next
 
         OutputWriter.Close()
+        FileManager(FileIndex).Name = fileName
 
         'Add the latest to the FormMain.MRU list.
         FormMain.SaveMRU(fileName)
 
         'Set the save directory
         Dim Str1() As String
-        ' The save directory keeps everything up to and including the last backslash of the path.
-        Str1 = fileName.Split("\")
+        ' The save directory keeps everything up to and including the last separator of the path.
+        Str1 = fileName.Split(IO.Path.DirectorySeparatorChar)
 
         fileName = ""
         For l As Integer = 0 To UBound(Str1) - 1
-            fileName = fileName & Str1(l) & "\"
+            fileName = fileName & Str1(l) & IO.Path.DirectorySeparatorChar
         Next
 
         SaveDirectory = fileName
 
         'Save the save directory to the registry
-        My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Veldevex\BRARORIA-101RZRZ", "SaveDirectory", SaveDirectory)
+        My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Veldevex\ZX-101RZRZ", "SaveDirectory", SaveDirectory)
 
         'Change the forms text to the filename, with no dirty flag.
         Me.Text = FileManager(FileIndex).Name
@@ -599,7 +600,7 @@ bad_file:
             'the users perception.
             p = t.PointIndex + 1
             If t.Series.Name = "Series1" Then
-                Debug.WriteLine("Sample:   ID: " & id(p) & "   Pred: " & x(p) & "    Lab: " & y(p))
+                Debug.WriteLine("Sample:   ID: " & id(p) & "   Pred: " & y(p) & "    Lab: " & x(p))
                 SetFooter(p, 1)
             ElseIf t.Series.Name = "Series2" Then
                 Debug.WriteLine("Sample:   ID: " & RID(p) & "   Pred: " & RResults(p) & "    Lab: " & RLab(p))
@@ -621,7 +622,7 @@ bad_file:
         Focussed = index
 
         If series = 1 Then
-            Me.Chart.Titles("Title2").Text = "ID: " & id(Focussed) & "   P: " & FormatNumber(x(Focussed), 2) & "   L: " & FormatNumber(y(Focussed), 2)
+            Me.Chart.Titles("Title2").Text = "ID: " & id(Focussed) & "   P: " & FormatNumber(y(Focussed), 2) & "   L: " & FormatNumber(x(Focussed), 2)
             Me.Chart.Series("Series4").Points(0).XValue = x(Focussed)
             Me.Chart.Series("Series4").Points(0).YValues(0) = y(Focussed)
         Else

@@ -1,0 +1,259 @@
+''' <summary>
+''' Documents made, edited, saved and reopened as the File menu does it: a new document comes from
+''' FormMain's own New routine, the first save goes through the form's SaveTheFile (what the Save
+''' dialog's OK calls), later saves through File > Save, and reopening through File's recent-file
+''' item, which runs the form's Open.
+''' </summary>
+Public Class FilesTests
+    Implements IDisposable
+    Private Shared ReadOnly Sep As String = IO.Path.DirectorySeparatorChar
+    Private unexpected As Integer
+
+    Private Shared Function Folder(name As String) As String
+        Dim path = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), name)
+        IO.Directory.CreateDirectory(path)
+        Return path
+    End Function
+
+    ''' <summary>Shows the main window with no document open and returns it.</summary>
+    Private Shared Function Start() As FormMain
+        Dim main = MyProject.Forms.FormMain
+        main.Show()
+        ' A newly started main window gets its handle once the splash screen has gone.
+        Dim untilTime = Now.AddSeconds(10)
+        Do While Not main.IsHandleCreated AndAlso Now < untilTime
+            UI.Pump(0.2)
+        Loop
+        main.Activate()
+        main.EnableMenus("", False)
+        Return main
+    End Function
+
+    ''' <summary>Runs one of FormMain's private New routines, as File > New does.</summary>
+    Private Shared Function NewDoc(routine As String) As Form
+        Dim main = MyProject.Forms.FormMain
+        GetType(FormMain).GetMethod(routine, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {""})
+        Return main.ActiveMdiChild
+    End Function
+
+    Private Shared Function Reopen() As Form
+        MyProject.Forms.FormMain.MRU1ToolStripMenuItem.PerformClick()
+        Return MyProject.Forms.FormMain.ActiveMdiChild
+    End Function
+
+    ''' <summary>Types text into a grid cell and leaves it, as a user does.</summary>
+    Private Shared Sub Edit(grid As DataGridView, col As Integer, row As Integer, text As String)
+        grid.CurrentCell = grid(col, row)
+        grid.BeginEdit(True)
+        grid.EditingControl.Text = text
+        grid.EndEdit()
+    End Sub
+
+    Private Shared Sub ClickCell(grid As DataGridView, col As Integer, row As Integer)
+        GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(col, row)})
+    End Sub
+
+    Private Shared Sub Press(f As Control, text As String)
+        For Each c As Control In f.Controls
+            If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = text Then
+                DirectCast(c, Button).PerformClick()
+                Exit Sub
+            End If
+            Press(c, text)
+        Next
+    End Sub
+
+    ''' <summary>Answers the dialogs that open, in turn; any further dialog is closed and counted.</summary>
+    Private Sub Answer(ParamArray actions() As Action(Of Form))
+        Dim steps As New Queue(Of Action(Of Form))(actions)
+        unexpected = 0
+        UI.OnDialog(Sub(f)
+                        If steps.Count > 0 Then
+                            steps.Dequeue()(f)
+                        Else
+                            unexpected += 1
+                            f.Close()
+                        End If
+                    End Sub)
+    End Sub
+
+    ''' <summary>Each test ends as a user ends the program, with File > Exit.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        UI.Run(Sub()
+                   Answer()
+                   ExitProgram()
+               End Sub)
+    End Sub
+
+    Private Shared Sub ExitProgram()
+        Dim main = MyProject.Forms.FormMain
+        main.ExitToolStripMenuItem.PerformClick()
+        Assert.True(main.IsDisposed)
+        ' Mono still delivers a mouse event to the closed window, which throws there; with no
+        ' handler Mono would answer it with Application.Exit and close the next main window too.
+        Dim stray As Threading.ThreadExceptionEventHandler = Sub(s, e) Assert.IsType(Of ObjectDisposedException)(e.Exception)
+        AddHandler Application.ThreadException, stray
+        UI.Pump(1)
+        RemoveHandler Application.ThreadException, stray
+    End Sub
+
+    <Fact>
+    Public Sub ConstituentFileKeepsValuesNameAndMenusThroughSaveAndReopen()
+        UI.Run(Sub()
+                   Dim main = Start()
+                   Dim path = IO.Path.Combine(Folder("con"), "a.zcn")
+                   Answer()
+                   Dim doc As FormConFile = NewDoc("NewConFile")
+                   doc.InsertToolStripMenuItem.PerformClick()
+                   Edit(doc.Spread, 0, 0, "S1")
+                   Edit(doc.Spread, 5, 0, "1234.5")
+                   ' An edited cell keeps Save and Print on, and a selected cell turns Copy on.
+                   Assert.True(main.SaveToolStripMenuItem.Enabled And main.PrintToolStripMenuItem.Enabled And main.CopyToolStripMenuItem.Enabled)
+                   doc.SaveTheFile(path)
+                   Assert.Equal(path, FileManager(doc.FileIndex).Name)
+                   Assert.Equal(IO.Path.GetDirectoryName(path) & Sep, SaveDirectory)
+                   Edit(doc.Spread, 6, 0, "7")
+                   main.SaveToolStripMenuItem.PerformClick()
+                   Assert.Equal(0, unexpected)
+                   doc.Close()
+
+                   doc = Reopen()
+                   Assert.Equal("a.zcn", doc.Text)
+                   Assert.Equal("S1", doc.Spread(0, 0).Value)
+                   Assert.Equal(1234.5, CDbl(doc.Spread(5, 0).Value))
+                   Assert.Equal(7.0, CDbl(doc.Spread(6, 0).Value))
+                   doc.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub KValuesFileKeepsValuesOfAThousandAndMore()
+        UI.Run(Sub()
+                   Dim main = Start()
+                   Dim path = IO.Path.Combine(Folder("ks"), "b.ks1")
+                   Answer()
+                   Dim doc As FormKValues = NewDoc("NewKSFile")
+                   UI.Pump(0.5)
+                   ' A K-value file keeps Cut and Copy for its selected cell.
+                   Assert.True(main.CopyToolStripMenuItem.Enabled)
+                   Edit(doc.Grid, 0, 3, "1234.5")
+                   doc.SaveTheFile(path)
+                   doc.Close()
+
+                   doc = Reopen()
+                   Assert.Equal("b.ks1", doc.Text)
+                   Assert.Equal(1234.5, CDbl(doc.Grid(0, 3).Value))
+                   doc.Close()
+                   Assert.Equal(0, unexpected)
+               End Sub)
+    End Sub
+
+    <Fact(Skip:="FormStats cannot be made under Mono 6.8: its Chart's BeginInit throws NotImplementedException")>
+    Public Sub StatisticsFileKeepsValuesAndNameAndItsFooterLabelsPoints()
+        UI.Run(Sub()
+                   Dim main = Start()
+                   Dim path = IO.Path.Combine(Folder("stats"), "c.zst")
+                   Answer()
+                   Dim doc As FormStats = NewDoc("NewStatsFile")
+                   For r = 0 To 2
+                       Edit(doc.Spread, 0, r, "S" & r)
+                       Edit(doc.Spread, 1, r, CStr(10 + r))
+                       Edit(doc.Spread, 2, r, CStr(11 + r * 2))
+                   Next
+                   doc.SaveTheFile(path)
+                   Assert.Equal(path, FileManager(doc.FileIndex).Name)
+                   Edit(doc.Spread, 1, 2, "20")
+                   main.SaveToolStripMenuItem.PerformClick()
+                   Assert.Equal(0, unexpected)
+                   doc.Close()
+
+                   doc = Reopen()
+                   Assert.Equal("c.zst", doc.Text)
+                   Assert.Equal({"S0", "10", "11", "S1", "11", "13", "S2", "20", "15"},
+                                {0, 1, 2}.SelectMany(Function(r) {0, 1, 2}.Select(Function(c) CStr(doc.Spread(c, r).Value))).ToArray())
+                   ' Clicking the first sample's point shows its prediction as P and lab value as L.
+                   GetType(FormStats).GetMethod("SetFooter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(doc, {1, 1})
+                   Assert.Equal("ID: S0   P: 11.00   L: 10.00", doc.Chart.Titles("Title2").Text)
+                   doc.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub BackupKeepsSwitchConstituentAndCurrentEditsWithItsName()
+        UI.Run(Sub()
+                   Dim main = Start()
+                   Dim path = IO.Path.Combine(Folder("backup"), "d.zbk")
+                   Dim shownHigh As String = "", shownSwitch As String = "", shownCurrent As Object = Nothing
+                   Dim doc As FormBackup101 = NewDoc("NewBackupFile")
+                   ' Switch P0-P1: upper level 1500.
+                   Answer(Sub(f)
+                              DirectCast(f, FormConstituentEdit).txtHigh.Text = "1500"
+                              DirectCast(f, FormConstituentEdit).OK_Button.PerformClick()
+                          End Sub)
+                   ClickCell(doc.Spread, 2, 0)
+                   Assert.True(FileManager(doc.FileIndex).Dirty)
+                   FileManager(doc.FileIndex).Dirty = False
+                   ' Lamp currents of product P0: the first typed as 5000 is capped at 2047.
+                   Answer(Sub(f)
+                              Dim cs As FormCurrentSettings = f
+                              Edit(cs.Spread, 0, 0, "5000")
+                              shownCurrent = cs.Spread(0, 0).Value
+                              cs.Done_Button.PerformClick()
+                          End Sub, Sub(f) Press(f, "No"))
+                   ClickCell(doc.Spread, 16, 1)
+                   Assert.Equal(2047.0, CDbl(shownCurrent))
+                   Assert.True(FileManager(doc.FileIndex).Dirty)
+                   ' Product P0, constituent 1: high value 1234.5, then the dialog again, left as shown.
+                   Answer(Sub(f)
+                              DirectCast(f, FormConstituentEdit).txtName.Text = "Protein"
+                              DirectCast(f, FormConstituentEdit).txtHigh.Text = "1234.5"
+                              DirectCast(f, FormConstituentEdit).OK_Button.PerformClick()
+                          End Sub, Sub(f) DirectCast(f, FormConstituentEdit).OK_Button.PerformClick())
+                   ClickCell(doc.Spread, 2, 1)
+                   ClickCell(doc.Spread, 2, 1)
+                   doc.SaveTheFile(path)
+                   Assert.Equal(path, FileManager(doc.FileIndex).Name)
+                   main.SaveToolStripMenuItem.PerformClick()
+                   Assert.Equal(0, unexpected)
+                   doc.Close()
+
+                   doc = Reopen()
+                   Assert.Equal("d.zbk", doc.Text)
+                   Answer(Sub(f)
+                              shownHigh = DirectCast(f, FormConstituentEdit).txtHigh.Text
+                              DirectCast(f, FormConstituentEdit).Cancel_Button.PerformClick()
+                          End Sub, Sub(f)
+                                       shownSwitch = DirectCast(f, FormConstituentEdit).txtHigh.Text
+                                       DirectCast(f, FormConstituentEdit).Cancel_Button.PerformClick()
+                                   End Sub, Sub(f)
+                                                shownCurrent = DirectCast(f, FormCurrentSettings).Spread(0, 0).Value
+                                                f.Close()
+                                            End Sub)
+                   ClickCell(doc.Spread, 2, 1)
+                   ClickCell(doc.Spread, 2, 0)
+                   ClickCell(doc.Spread, 16, 1)
+                   Assert.Equal("Protein", CStr(doc.Spread(2, 1).Value))
+                   Assert.Equal(1234.5, CDbl(shownHigh))
+                   Assert.Equal(1500.0, CDbl(shownSwitch))
+                   Assert.Equal(2047.0, CDbl(shownCurrent))
+                   doc.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SaveFolderIsReadAtTheNextStartAfterFileExit()
+        UI.Run(Sub()
+                   Start()
+                   Dim dir = Folder("restart")
+                   Answer()
+                   Dim doc As FormKValues = NewDoc("NewKSFile")
+                   doc.SaveTheFile(IO.Path.Combine(dir, "e.ks1"))
+                   doc.Close()
+                   SaveDirectory = ""
+                   ExitProgram()
+
+                   Start()
+                   Assert.Equal(dir & Sep, SaveDirectory)
+               End Sub)
+    End Sub
+End Class
