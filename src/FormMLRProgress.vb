@@ -10,10 +10,11 @@ Public Class FormMLRProgress
     End Sub
 
     ''' <summary>
-    ''' All the work runs on the UI thread inside Load. totalMLRs must exist before LoadData adjusts
-    ''' it, and Show comes first so the dialog paints while DoMLR works.
+    ''' All the work runs on the UI thread once the dialog is shown (under Mono a dialog does not
+    ''' appear until its Load returns), so it paints while DoMLR works. totalMLRs must exist
+    ''' before LoadData adjusts it.
     ''' </summary>
-    Private Sub FormMLRProgress_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FormMLRProgress_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         sIndex = FileManager(mlrPointer).sIndex
         Debug.WriteLine("Starting MLR:")
         InitDialog()
@@ -591,10 +592,10 @@ CloseDialog:
             End If
         Next i
 
-        Temp = FileManager(mlrPointer).Name.ToUpper
-        ' The name is upper-cased first, so .zod in any case is stripped: RUN.ZOD, con 3, tum 2
-        ' gives RUN-Con3Tum2.ks1, then -1, -2 and so on if that exists.
-        fileName = Temp.Replace(".ZOD", "") + "-Con" + CStr(mCon) + "Tum" + CStr(tum)
+        Temp = FileManager(mlrPointer).Name
+        ' .zod in any case is stripped and the path keeps its case: run.zod, con 3, tum 2 gives
+        ' run-Con3Tum2.ks1, then -1, -2 and so on if that exists.
+        fileName = Replace(Temp, ".ZOD", "", Compare:=CompareMethod.Text) + "-Con" + CStr(mCon) + "Tum" + CStr(tum)
         Temp = ""
         filterCount = 0
         Do While IO.File.Exists(fileName + Temp + ".ks1")

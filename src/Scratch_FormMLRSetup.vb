@@ -1,3 +1,0 @@
-Public Class FormMLRSetup
-Inherits Form
-End Class
