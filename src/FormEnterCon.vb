@@ -6,9 +6,9 @@ Public Class FormEnterCon
     Dim usedPoint As Boolean
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Dim i As Integer
-        ' Cell index is one less, so enterCon(1) gets the ID cell.
+        ' Cell 0 is the ID, so CON i is cell i.
         For i = 1 To 12
-            enterCon(i) = Spread.Rows(0).Cells(i - 1).Value
+            enterCon(i) = Spread.Rows(0).Cells(i).Value
         Next
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()

@@ -477,8 +477,8 @@ CloseDialog:
             '****************************************************************
 
             best_SD = 999999999
-            ' Each candidate is swapped out, refitted into scratch slot re, then brought back by
-            ' raising numObserves; slots 0 to numTumbles are untouched.
+            ' Each candidate is swapped out, refitted into scratch slot re, then swapped back into
+            ' its row; slots 0 to numTumbles are untouched.
             For i = 0 To numObserves - 1
 
                 Application.DoEvents()
@@ -501,13 +501,15 @@ CloseDialog:
                     PostResults(re)
                 End If
                 numObserves = numObserves + 1 'Number is artificially high at the moment.
+                RemoveSample(i)
+                numObserves = numObserves + 1
 
                 If (i + 1) Mod 5 = 0 Then
                     lblTumbles.Text = CStr(i + 1) & " of " & numObserves
                 End If
             Next
 
-            ' Swaps have moved rows, so the chosen sample is found again by its number.
+            ' The chosen sample is found again by its number.
             For SDindex = 0 To numObserves - 1
                 If m_ids(SDindex) = index Then
                     Exit For

@@ -837,6 +837,20 @@ Public Class FormMain
         End Select
     End Sub
 
+    Private Sub DeleteToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteToolStripMenuItem.Click
+        Dim FormODChart As FormODChart
+        Dim FormODGrid As FormODGrid
+
+        Select Case Me.ActiveMdiChild.Name
+            Case "FormODChart"
+                FormODChart = Me.ActiveMdiChild
+                FormODChart.Delete()
+            Case "FormODGrid"
+                FormODGrid = Me.ActiveMdiChild
+                FormODGrid.Delete()
+        End Select
+    End Sub
+
     Private Sub PasteToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PasteToolStripMenuItem.Click
         Dim FormKValues As FormKValues
         Dim FormODChart As FormODChart
@@ -1073,11 +1087,11 @@ Public Class FormMain
 #End Region
 
     ''' <summary>
-    ''' Refreshes both kinds of view that show the file at sIndex.
+    ''' Refreshes both kinds of view of the document whose sample file is sIndex.
     ''' </summary>
     Sub UpdateODFiles(ByVal sIndex As Integer)
-        UpdateODChart(sIndex)
-        UpdateODGrid(sIndex)
+        UpdateODChart(FileManagerFind(sIndex))
+        UpdateODGrid(FileManagerFind(sIndex))
     End Sub
 
     Sub UpdateODChart(ByVal index As Integer)
@@ -1109,12 +1123,14 @@ Public Class FormMain
     End Sub
 
     ''' <summary>
-    ''' Keeps the last matching grid and chart for the index. If none matches, the previous
-    ''' references are left unchanged.
+    ''' Keeps the last matching grid and chart for the index, Nothing for a kind of view the
+    ''' document does not have.
     ''' </summary>
     Sub SetCollectingDocs(ByVal index)
         Dim FormODGrid As FormODGrid
         Dim FormODChart As FormODChart
+        CollectingDocGrid = Nothing
+        CollectingDocChart = Nothing
         For Each frm In Me.MdiChildren
             If frm.Name = "FormODGrid" Then
                 FormODGrid = frm

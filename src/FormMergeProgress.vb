@@ -1,9 +1,12 @@
 Public Class FormMergeProgress
+   Private cancelled As Boolean
+
    Private Sub FormMergeProgress_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+      cancelled = False
       ProgressBar.Value = 0
       lblPercent.Text = "0%"
 
-      lblODFile.Text = "Data File: " & FileManager(conPointer).Name
+      lblODFile.Text = "Data File: " & FileManager(FileManagerFind(conPointer)).Name
       lblConFile.Text = "Con File: " & mergeConFile
 
       ' Show first so progress is visible while Merge runs inside Load.
@@ -31,7 +34,7 @@ Public Class FormMergeProgress
                   For idx = 1 To 12
                      SampleFiles(conPointer).SampleArray(i).Con(idx) = Val(enterCon(idx))
                   Next idx
-                  FileManager(conPointer).Dirty = True
+                  FileManager(FileManagerFind(conPointer)).Dirty = True
                End If
             ElseIf response = vbNo Then
                'skip this sample
@@ -46,13 +49,19 @@ Public Class FormMergeProgress
             For idx = 1 To 12
                SampleFiles(conPointer).SampleArray(i).Con(idx) = Val(mergeCons(idx, conIndex))
             Next idx
-            FileManager(conPointer).Dirty = True
+            FileManager(FileManagerFind(conPointer)).Dirty = True
          End If
          ' Sample 3 of 12 gives 25 percent.
          ProgressBar.Value = CInt(i * 100 / SampleFiles(conPointer).numSamples)
          lblPercent.Text = CInt(i * 100 / SampleFiles(conPointer).numSamples) & "%"
          System.Windows.Forms.Application.DoEvents()
+         ' Cancel stops before the next sample; samples already filled keep their new values.
+         If cancelled Then Exit Sub
       Next i
+   End Sub
+
+   Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+      cancelled = True
    End Sub
 
    Private Function FindCon(ByVal id As String) As Integer

@@ -314,6 +314,14 @@ Public Class FormODGrid
         UpdateODMenus()
     End Sub
 
+    ''' <summary>
+    ''' Cut, Copy and Delete act on the selected rows, so a row selection turns them on.
+    ''' </summary>
+    Private Sub Spread_SelectionChanged(sender As Object, e As System.EventArgs) Handles Spread.SelectionChanged
+        highlight = Spread.SelectedRows.Count > 0
+        If FormMain.ActiveMdiChild Is Me Then UpdateODMenus()
+    End Sub
+
     Public Sub UpdateODMenus()
         FormMain.EnableMenus("zod", FileManager(FileIndex).Dirty, highlight)
 
@@ -361,6 +369,7 @@ Public Class FormODGrid
             DeleteSample(dPointer, IDList(i) - (i - 1))
         Next
         If UBound(IDList) > 0 Then
+            FileManager(FileIndex).Dirty = True
             If FileManager(FileIndex).PlotView Then FormMain.UpdateODChart(FileIndex)
         End If
         UpdateData()
@@ -517,7 +526,7 @@ Public Class FormODGrid
     End Sub
 
     Private Sub ToolStripMenuItem2_Click(sender As Object, e As System.EventArgs) Handles ToolStripMenuItem2.Click
-        DownloadSavedSamples(dPointer)
+        If DownloadSavedSamples(dPointer) Then FileManager(FileIndex).Dirty = True
     End Sub
 
     Private Sub MergeConstituentsToolStripMenuItem_Click(sender As Object, e As System.EventArgs) Handles MergeConstituentsToolStripMenuItem.Click

@@ -193,12 +193,12 @@ Public Class FormPredictionView
 
         ' The endpoints lie 200 units beyond the data so the line crosses the whole plotted range.
         ' A slope of zero makes these Y values non-finite.
-        Chart.Series("Series3").Points.AddXY(minx - 200, ((miny - 200) - pStats.slopebias) / pStats.slope)
-        Chart.Series("Series3").Points.AddXY(maxx + 200, ((maxy + 200) - pStats.slopebias) / pStats.slope)
+        Chart.Series("Series3").Points.AddXY(minx - 200, ((minx - 200) - pStats.slopebias) / pStats.slope)
+        Chart.Series("Series3").Points.AddXY(maxx + 200, ((maxx + 200) - pStats.slopebias) / pStats.slope)
 
         ' The dashed reference line is also extended 200 units past the data on both ends.
-        Chart.Series("Series5").Points.AddXY(minx - 200, miny - 200)
-        Chart.Series("Series5").Points.AddXY(maxx + 200, maxy + 200)
+        Chart.Series("Series5").Points.AddXY(minx - 200, minx - 200)
+        Chart.Series("Series5").Points.AddXY(maxx + 200, maxx + 200)
 
 
     End Sub
@@ -357,10 +357,10 @@ Public Class FormPredictionView
             output = output + Format(PLab(i), "##0.000").ToString.PadRight(10)
             output = output + Format(PResults(i), "##0.000").ToString.PadRight(10)
             Output = Output + Format(PResults(i) - PLab(i), "##0.000").ToString.PadRight(10)
-            ' SBC is the prediction times the slope plus the bias. For example, 10 × 0.98 + 0.2
-            ' gives 10.000.
-            output = output + Format(PResults(i) * pStats.slope + pStats.bias, "##0.000").ToString.PadRight(10)
-            Output = Output + Format(PResults(i) * pStats.slope + pStats.bias - PLab(i), "##0.000").ToString.PadRight(10)
+            ' SBC is the prediction times the slope plus the slope bias. For example, 10 × 0.98 +
+            ' 0.2 gives 10.000.
+            output = output + Format(PResults(i) * pStats.slope + pStats.slopebias, "##0.000").ToString.PadRight(10)
+            Output = Output + Format(PResults(i) * pStats.slope + pStats.slopebias - PLab(i), "##0.000").ToString.PadRight(10)
 
             Output = Output + vbCrLf
         Next
@@ -555,11 +555,11 @@ Public Class FormPredictionView
         Chart1.ChartAreas("ChartArea").AxisY.Interval = 1.0
         Chart1.ChartAreas("ChartArea").AxisY.IntervalOffset = 1.0
 
-        Chart1.Series("Series3").Points.AddXY(minx - 200, ((miny - 200) - pStats.slopebias) / pStats.slope)
-        Chart1.Series("Series3").Points.AddXY(maxx + 200, ((maxy + 200) - pStats.slopebias) / pStats.slope)
+        Chart1.Series("Series3").Points.AddXY(minx - 200, ((minx - 200) - pStats.slopebias) / pStats.slope)
+        Chart1.Series("Series3").Points.AddXY(maxx + 200, ((maxx + 200) - pStats.slopebias) / pStats.slope)
 
-        Chart1.Series("Series5").Points.AddXY(minx - 200, miny - 200)
-        Chart1.Series("Series5").Points.AddXY(maxx + 200, maxy + 200)
+        Chart1.Series("Series5").Points.AddXY(minx - 200, minx - 200)
+        Chart1.Series("Series5").Points.AddXY(maxx + 200, maxx + 200)
 
         success = True
 
@@ -571,14 +571,13 @@ Public Class FormPredictionView
 
     Public Sub Search()
         Dim index As Integer
-        If FormEnterID.ShowDialog() = DialogResult.OK Then
-            'search for IDSearch in current ODProject
+        If FormEnterID.ShowDialog() <> DialogResult.OK Then Exit Sub
+        'search for IDSearch among the predicted (not excluded) samples
+        index = Array.IndexOf(pID, IDSearch)
 
-            index = IsSampleInFile(IDSearch, predPointer)
-
-            ' The found index is used as a Series1 position in pID, PResults and PLab.
+        ' The found index is a Series1 position in pID, PResults and PLab.
+        If index > 0 Then
             SetFooter(index, 1)
-
         Else
             MsgBox("Sample " + IDSearch + " is not present in the file.", MsgBoxStyle.Information, "Not found")
         End If

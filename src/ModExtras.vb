@@ -94,7 +94,7 @@ Module ModFileManager
                 SampleFiles(.sIndex).numSamples = 0
                 ' If this file is the one being collected, collection is stopped and its form
                 ' closed.
-                If isCollecting = Index Then
+                If isCollecting = .sIndex Then
                     isCollecting = -1
                     FormCollect.Close()
                 End If
@@ -105,6 +105,15 @@ Module ModFileManager
             End If
         End With
     End Sub
+    ''' <summary>
+    ''' Returns the FileManager index of the open document whose sample file is sIndex, or -1.
+    ''' </summary>
+    Function FileManagerFind(sIndex As Integer) As Integer
+        For i As Integer = 0 To FileIndexCount
+            If FileManager(i).InUse And FileManager(i).sIndex = sIndex Then Return i
+        Next
+        Return -1
+    End Function
 End Module
 Module ModGlobals
 #Disable Warning BC42105 ' Function doesn't return a value on all code paths

@@ -624,7 +624,7 @@ value:
     'Takes filename (full path) and the string array for the constituents
     'Returns number of constituent readings
     Public Function OpenConFile(fileName As String, ByRef cons As String(,)) As Integer
-        ' The first line is a header and is skipped. If it has fewer than two tab-separated
+        ' No header: FormConFile writes none. If the first line has fewer than two tab-separated
         ' fields, the function returns 0. Each data line becomes column i of cons, starting at 1,
         ' with 13 fields: the ID, then 12 values. Reading stops at the first blank line. Any read
         ' error shows a message and returns 0.
@@ -634,13 +634,12 @@ value:
         Dim lline() As String
 
         Dim sr As New IO.StreamReader(fileName)
-        myline = sr.ReadLine() 'Skip Headers = numCons (date, stdnumber),index
+        myline = sr.ReadLine()
         lline = myline.Split(vbTab)
         If UBound(lline) < 1 Then
             'Out of Data typically from an empty line
         Else
             i = 0 'i is a pointer to the constituent we are shifting data to ... The number of constituents to be merged
-            myline = sr.ReadLine()
             While Not myline Is Nothing
                 lline = myline.Split(vbTab)
                 If UBound(lline) < 1 _

@@ -12,6 +12,7 @@ Sub Import(f As String) : End Sub
 Sub Print() : End Sub
 Sub Copy() : End Sub
 Sub Cut() : End Sub
+Sub Delete() : End Sub
 Sub Paste() : End Sub
 Sub Search() : End Sub
 Sub MassDelete() : End Sub
