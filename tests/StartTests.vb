@@ -2,6 +2,9 @@ Public Class StartTests
     <Fact>
     Public Sub ProgramStartsAndSplashClosesIntoMainWindow()
         UI.Run(Sub()
+                   ' Another test may have started the program: start it afresh.
+                   If MyProject.Forms.FormMain.Visible Then MyProject.Forms.FormMain.Close()
+                   UI.Pump(1)
                    MyProject.Forms.FormMain.Show()
                    Assert.Equal(14, numWavelengths)
                    Assert.Equal(2, numTemps)

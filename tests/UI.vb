@@ -8,12 +8,16 @@ Imports System.Threading
 Public Module UI
     Private host As Form
     Private answer As Action(Of Form)
+    Private unhandled As Exception
     Private ReadOnly pollTimer As New Timer(AddressOf Poll)
 
     Public Sub Run(work As Action)
         If host Is Nothing Then
             Dim ready As New ManualResetEvent(False)
             Dim t As New Thread(Sub()
+                                    ' An exception in an event handler fails the running test. Mono still
+                                    ' sends events to a closed main window, which throw ObjectDisposedException.
+                                    AddHandler Application.ThreadException, Sub(s, e) If Not TypeOf e.Exception Is ObjectDisposedException Then unhandled = e.Exception
                                     host = New Form()
                                     host.CreateControl()
                                     Dim h = host.Handle
@@ -35,6 +39,8 @@ Public Module UI
                         End Try
                     End Sub)
         answer = Nothing
+        If failure Is Nothing Then failure = unhandled
+        unhandled = Nothing
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
 
