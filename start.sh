@@ -31,5 +31,10 @@ if [ -z "$(getreg SaveDirectory)" ]; then
   setreg SaveDirectory "$HOME/ZX-101RZ Data/"
 fi
 
+# The instrument: its stand-in on a pty pair, and the program's port set to the pair's other end.
+. "$top/stubs/instrument.sh"
+instrument_start
+setreg Port "$INSTRUMENT_PORT"
+
 cd "$app"
 mono CalibrationSoftware.exe "$@"

@@ -16,4 +16,7 @@ if [ -z "$DISPLAY" ]; then
   export DISPLAY=$display
   sleep 1
 fi
+# The instrument stand-in for the serial tests, which find its port in INSTRUMENT_PORT.
+. "$top/stubs/instrument.sh"
+instrument_start
 mono "$runner" tests/bin/Debug/net48/CalibrationSoftware.Tests.dll -noshadow "$@"

@@ -518,6 +518,8 @@ Public Class FormODGrid
 
     Private Sub ToolStripMenuItem2_Click(sender As Object, e As System.EventArgs) Handles ToolStripMenuItem2.Click
         DownloadSavedSamples(dPointer)
+        ' DownloadSavedSamples refreshes the views of FileIndex dPointer instead of this document's.
+        FormMain.UpdateODFiles(FileIndex)
     End Sub
 
     Private Sub MergeConstituentsToolStripMenuItem_Click(sender As Object, e As System.EventArgs) Handles MergeConstituentsToolStripMenuItem.Click

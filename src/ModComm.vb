@@ -11,8 +11,9 @@ Module ModComm
 
     ''' <summary>
     ''' Fills the command strings for InstrumentType. A command that a branch does not set keeps its
-    ''' previous value, which is Nothing before the first assignment. cmdSendSavedResults,
-    ''' cmdEraseSavedResults and cmdGetCurrents are set only for "50", and "AH" sets no cmdDisp.
+    ''' previous value, which is Nothing before the first assignment. cmdSendSavedResults and
+    ''' cmdEraseSavedResults are set only for "50", cmdGetCurrents only for "50" and "101", and "AH"
+    ''' sets no cmdDisp.
     ''' "440" and unknown types only show an error and change nothing.
     ''' </summary>
     Public Sub LoadCommSettings()
@@ -33,6 +34,7 @@ Module ModComm
                 cmdSendSavedSamples = ":SS"
                 cmdEraseSavedSamples = ":F"
                 cmdSendCurrents = ":EU"
+                cmdGetCurrents = ":ED"
                 cmdSendRaw = ":WR"
             Case "44"
                 cmdAck = ":A"
@@ -101,7 +103,7 @@ Module ModComm
     ''' </summary>
     Public Sub SavePort(ByVal PortName As String)
 
-        My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Veldevex\BRARORIA-101RZRZ", "Port", PortName)
+        My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Veldevex\ZX-101RZRZ", "Port", PortName)
         ComPort = PortName
 
     End Sub
