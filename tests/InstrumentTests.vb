@@ -310,7 +310,7 @@ Public Class InstrumentTests
                               End Try
                               settings.Done_Button.PerformClick()
                               Return True
-                          End Function, Reply("Set all products", "No"))
+                          End Function, Reply("Set all products", "No"), Reply("The document has been changed.", "No"))
                    ' The Currents cell of product P0.
                    ClickCell(doc.Spread, 16, 1)
                    doc.Close()

@@ -31,14 +31,21 @@ Public Module UI
             pollTimer.Change(200, 200)
         End If
         Dim failure As Exception = Nothing
-        host.Invoke(Sub()
-                        Try
-                            work()
-                        Catch ex As Exception
-                            failure = ex
-                        End Try
-                    End Sub)
+        Dim done = host.BeginInvoke(Sub()
+                                        Try
+                                            work()
+                                        Catch ex As Exception
+                                            failure = ex
+                                        End Try
+                                    End Sub)
+        ' A test still running after three minutes waits on a dialog nobody answers: close the
+        ' dialogs until it ends, so that it fails and the next test starts.
+        Dim timedOut = Not done.AsyncWaitHandle.WaitOne(TimeSpan.FromMinutes(3))
+        Do Until done.AsyncWaitHandle.WaitOne(1000)
+            host.BeginInvoke(Sub() Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToList().ForEach(Sub(f) f.Close()))
+        Loop
         answer = Nothing
+        If timedOut Then failure = New TimeoutException("The test did not end within three minutes.")
         If failure Is Nothing Then failure = unhandled
         unhandled = Nothing
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
