@@ -62,6 +62,15 @@ Public Class FormMLRResults
     Public Sub SetControls()
 
         Dim i As Integer
+        ' The entries come before the tabs: Mono raises SelectedIndexChanged as the first tab is
+        ' added, and its handler selects an entry.
+        Call cmbTumbles.Items.Clear()
+        ' Entries run from 0 to numTumbles, so the combo index equals the step index in tr().
+        For i = 0 To numTumbles
+
+            Call cmbTumbles.Items.Add("Tumble " & i)
+
+        Next i
         Call TabCtrl.TabPages.Clear()
         For i = 1 To 12
 
@@ -71,14 +80,6 @@ Public Class FormMLRResults
             If cResults(i).reduced = True Then
                 Call TabCtrl.TabPages.Add(CStr(i), "Con " & CStr(i))
             End If
-        Next i
-
-        Call cmbTumbles.Items.Clear()
-        ' Entries run from 0 to numTumbles, so the combo index equals the step index in tr().
-        For i = 0 To numTumbles
-
-            Call cmbTumbles.Items.Add("Tumble " & i)
-
         Next i
         Chart.Titles("Title1").Text = "Veldevex"
 

@@ -22,11 +22,13 @@ Partial Class FormODChart
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Dim ChartArea1 As System.Windows.Forms.DataVisualization.Charting.ChartArea = New System.Windows.Forms.DataVisualization.Charting.ChartArea()
+        Dim Title1 As System.Windows.Forms.DataVisualization.Charting.Title = New System.Windows.Forms.DataVisualization.Charting.Title()
         Me.SaveFileDialog = New System.Windows.Forms.SaveFileDialog()
         Me.OpenFileDialog = New System.Windows.Forms.OpenFileDialog()
         Me.PrintDialog = New System.Windows.Forms.PrintDialog()
         Me.PrintDocument = New System.Drawing.Printing.PrintDocument()
-        Me.Plot = New System.Windows.Forms.PictureBox()
+        Me.Chart = New System.Windows.Forms.DataVisualization.Charting.Chart()
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
         Me.DataToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.CollectToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -38,7 +40,7 @@ Partial Class FormODChart
         Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator()
         Me.MergeConstituentsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.OWLSToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        CType(Me.Plot, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.Chart, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.MenuStrip1.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -50,15 +52,24 @@ Partial Class FormODChart
         '
         Me.PrintDialog.UseEXDialog = True
         '
-        'Plot
+        'Chart
         '
-        Me.Plot.BackColor = System.Drawing.Color.White
-        Me.Plot.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.Plot.Location = New System.Drawing.Point(0, 24)
-        Me.Plot.Name = "Plot"
-        Me.Plot.Size = New System.Drawing.Size(284, 237)
-        Me.Plot.TabIndex = 2
-        Me.Plot.TabStop = False
+        ChartArea1.AxisX.MajorGrid.Enabled = False
+        ChartArea1.AxisX.Title = "Wavelength (nm)"
+        ChartArea1.AxisY.Title = "OD"
+        ChartArea1.Name = "ChartArea"
+        Me.Chart.ChartAreas.Add(ChartArea1)
+        Me.Chart.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.Chart.Location = New System.Drawing.Point(0, 24)
+        Me.Chart.Name = "Chart"
+        Me.Chart.Size = New System.Drawing.Size(284, 237)
+        Me.Chart.TabIndex = 2
+        Me.Chart.Text = "Chart1"
+        Title1.Alignment = System.Drawing.ContentAlignment.BottomCenter
+        Title1.Docking = System.Windows.Forms.DataVisualization.Charting.Docking.Bottom
+        Title1.Name = "Title1"
+        Title1.Visible = False
+        Me.Chart.Titles.Add(Title1)
         '
         'MenuStrip1
         '
@@ -137,11 +148,11 @@ Partial Class FormODChart
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(284, 261)
-        Me.Controls.Add(Me.Plot)
+        Me.Controls.Add(Me.Chart)
         Me.Controls.Add(Me.MenuStrip1)
         Me.Name = "FormODChart"
         Me.Text = "FormODChart"
-        CType(Me.Plot, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.Chart, System.ComponentModel.ISupportInitialize).EndInit()
         Me.MenuStrip1.ResumeLayout(False)
         Me.MenuStrip1.PerformLayout()
         Me.ResumeLayout(False)
@@ -152,7 +163,7 @@ Partial Class FormODChart
     Friend WithEvents OpenFileDialog As System.Windows.Forms.OpenFileDialog
     Friend WithEvents PrintDialog As System.Windows.Forms.PrintDialog
     Friend WithEvents PrintDocument As System.Drawing.Printing.PrintDocument
-    Friend WithEvents Plot As System.Windows.Forms.PictureBox
+    Friend WithEvents Chart As System.Windows.Forms.DataVisualization.Charting.Chart
     Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
     Friend WithEvents DataToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents CollectToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' MDI child plot of one optical-data document, the sibling of FormODGrid: FileIndex selects the
-''' FileManager entry and dPointer its SampleFiles entry. Each sample is drawn as a line of OD
-''' against wavelength; samples 1 to plotted are on the plot.
+''' FileManager entry and dPointer its SampleFiles entry. Each sample is a line series of OD
+''' against wavelength on the chart; series k - 1 is sample k, for samples 1 to plotted.
 ''' </summary>
 Public Class FormODChart
     Public FileIndex As Integer
@@ -151,7 +151,14 @@ Public Class FormODChart
         plotted = SampleFiles(dPointer).numSamples
         selected = 0
         highlight = False
-        Plot.Invalidate()
+        Chart.Titles("Title1").Visible = False
+        Chart.Series.Clear()
+        ' The wavelength axis spans the instrument's wavelengths, as the lines do.
+        Chart.ChartAreas("ChartArea").AxisX.Minimum = Wavelength(1)
+        Chart.ChartAreas("ChartArea").AxisX.Maximum = Wavelength(numWavelengths)
+        For i As Integer = 1 To plotted
+            PlotSample(i)
+        Next
     End Sub
 
     ''' <summary>
@@ -159,7 +166,7 @@ Public Class FormODChart
     ''' </summary>
     Public Sub AppendSample()
         plotted = plotted + 1
-        Plot.Invalidate()
+        PlotSample(plotted)
         FileManager(FileIndex).Dirty = True
         If FileManager(FileIndex).GridView Then FormMain.UpdateODGrid(FileIndex)
     End Sub
@@ -244,164 +251,44 @@ Public Class FormODChart
 #End Region
 
 #Region "Plot"
-    Private Sub Plot_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles Plot.Paint
-        DrawPlot(e.Graphics, Plot.ClientRectangle)
-    End Sub
-
-    Private Sub Plot_Resize(sender As Object, e As System.EventArgs) Handles Plot.Resize
-        Plot.Invalidate()
+    Private Sub PlotSample(ByVal samp As Integer)
+        Dim line As New DataVisualization.Charting.Series
+        line.ChartArea = "ChartArea"
+        line.ChartType = DataVisualization.Charting.SeriesChartType.Line
+        line.Color = Palette((samp - 1) Mod Palette.Length)
+        For j As Integer = 1 To numWavelengths
+            line.Points.AddXY(Wavelength(j), SampleFiles(dPointer).SampleArray(samp).OD(j))
+        Next
+        Chart.Series.Add(line)
     End Sub
 
     ''' <summary>
-    ''' A click within 4 pixels of a sample's line highlights that sample; a click anywhere else
-    ''' clears the highlight.
+    ''' A click on a sample's line highlights that sample; a click anywhere else clears the
+    ''' highlight.
     ''' </summary>
-    Private Sub Plot_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Plot.MouseClick
-        Dim area As Rectangle = PlotArea(Plot.ClientRectangle)
-        Dim low, high, d As Double
-        Dim best As Double = 4
-        Dim nearest As Integer = 0
-        Dim pts() As PointF
-        ODRange(low, high)
-        For i As Integer = 1 To Math.Min(plotted, SampleFiles(dPointer).numSamples)
-            pts = SamplePoints(i, area, low, high)
-            For j As Integer = 0 To pts.Length - 2
-                d = SegmentDistance(e.Location, pts(j), pts(j + 1))
-                If d <= best Then
-                    best = d
-                    nearest = i
-                End If
-            Next
-        Next
-        SelectSample(nearest)
+    Private Sub Chart_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Chart.MouseClick
+        Dim hit As DataVisualization.Charting.HitTestResult = Chart.HitTest(e.X, e.Y)
+        If hit.ChartElementType = DataVisualization.Charting.ChartElementType.DataPoint Then
+            SelectSample(Chart.Series.IndexOf(hit.Series) + 1)
+        Else
+            SelectSample(0)
+        End If
     End Sub
 
+    ''' <summary>
+    ''' The highlighted sample's line is drawn thicker, with its ID in the footer.
+    ''' </summary>
     Private Sub SelectSample(ByVal samp As Integer)
+        If selected > 0 Then Chart.Series(selected - 1).BorderWidth = 1
         selected = samp
         highlight = samp > 0
-        Plot.Invalidate()
+        If highlight Then
+            Chart.Series(samp - 1).BorderWidth = 3
+            Chart.Titles("Title1").Text = "ID: " & SampleFiles(dPointer).SampleArray(samp).ID
+        End If
+        Chart.Titles("Title1").Visible = highlight
         UpdateODMenus()
     End Sub
-
-    ''' <summary>
-    ''' Draws the plotted samples as lines of OD against wavelength in nm into bounds, on screen or
-    ''' on a printed page: the OD scale on the left, the wavelengths below, and the highlighted
-    ''' sample drawn last and thicker, with its ID in the footer.
-    ''' </summary>
-    Private Sub DrawPlot(ByVal g As Graphics, ByVal bounds As Rectangle)
-        Dim area As Rectangle = PlotArea(bounds)
-        Dim low, high As Double
-        Dim x, y As Single
-        Dim lastRight As Single = Single.MinValue
-        Dim label As String
-        Dim size As SizeF
-
-        If area.Width < 20 Or area.Height < 20 Or numWavelengths < 2 Then Exit Sub
-        ODRange(low, high)
-        ' OD scale: five divisions with light grid lines.
-        For k As Integer = 0 To 5
-            y = area.Bottom - area.Height * k / 5
-            g.DrawLine(Pens.Gainsboro, area.Left, y, area.Right, y)
-            label = (low + (high - low) * k / 5).ToString("0.000")
-            size = g.MeasureString(label, Font)
-            g.DrawString(label, Font, Brushes.Black, area.Left - size.Width - 4, y - size.Height / 2)
-        Next
-        ' A tick per wavelength, labelled where the label does not run into the previous one.
-        For i As Integer = 1 To numWavelengths
-            x = XOf(i, area)
-            g.DrawLine(Pens.Black, x, area.Bottom, x, area.Bottom + 4)
-            label = Wavelength(i).ToString
-            size = g.MeasureString(label, Font)
-            If x - size.Width / 2 > lastRight Then
-                g.DrawString(label, Font, Brushes.Black, x - size.Width / 2, area.Bottom + 5)
-                lastRight = x + size.Width / 2 + 2
-            End If
-        Next
-        g.DrawRectangle(Pens.Black, area)
-        size = g.MeasureString("Wavelength (nm)", Font)
-        g.DrawString("Wavelength (nm)", Font, Brushes.Black, area.Left + (area.Width - size.Width) / 2, area.Bottom + 22)
-        g.DrawString("OD", Font, Brushes.Black, bounds.Left + 4, bounds.Top)
-
-        For i As Integer = 1 To Math.Min(plotted, SampleFiles(dPointer).numSamples)
-            If i <> selected Then
-                Using pen As New Pen(Palette((i - 1) Mod Palette.Length))
-                    g.DrawLines(pen, SamplePoints(i, area, low, high))
-                End Using
-            End If
-        Next
-        If selected > 0 Then
-            Using pen As New Pen(Palette((selected - 1) Mod Palette.Length), 3)
-                g.DrawLines(pen, SamplePoints(selected, area, low, high))
-            End Using
-            label = "ID: " & SampleFiles(dPointer).SampleArray(selected).ID
-            size = g.MeasureString(label, Font)
-            g.DrawString(label, Font, Brushes.Black, bounds.Left + (bounds.Width - size.Width) / 2, area.Bottom + 40)
-        End If
-    End Sub
-
-    ''' <summary>
-    ''' The axes' rectangle inside bounds, leaving room for the OD scale on the left and for the
-    ''' wavelengths, their title and the footer below.
-    ''' </summary>
-    Private Function PlotArea(ByVal bounds As Rectangle) As Rectangle
-        Return New Rectangle(bounds.Left + 60, bounds.Top + 15, bounds.Width - 80, bounds.Height - 75)
-    End Function
-
-    ''' <summary>
-    ''' Lowest and highest finite OD of the plotted samples, widened by a twentieth of the span
-    ''' each way; 0 to 1 when there is none.
-    ''' </summary>
-    Private Sub ODRange(ByRef low As Double, ByRef high As Double)
-        Dim od, pad As Double
-        low = Double.MaxValue
-        high = Double.MinValue
-        For i As Integer = 1 To Math.Min(plotted, SampleFiles(dPointer).numSamples)
-            For j As Integer = 1 To numWavelengths
-                od = SampleFiles(dPointer).SampleArray(i).OD(j)
-                If Not (Double.IsNaN(od) Or Double.IsInfinity(od)) Then
-                    low = Math.Min(low, od)
-                    high = Math.Max(high, od)
-                End If
-            Next
-        Next
-        If low > high Then
-            low = 0
-            high = 1
-        ElseIf high - low < 0.001 Then
-            low = low - 0.5
-            high = high + 0.5
-        End If
-        pad = (high - low) / 20
-        low = low - pad
-        high = high + pad
-    End Sub
-
-    Private Function XOf(ByVal wave As Integer, ByVal area As Rectangle) As Single
-        Return area.Left + area.Width * (Wavelength(wave) - Wavelength(1)) / (Wavelength(numWavelengths) - Wavelength(1))
-    End Function
-
-    ''' <summary>
-    ''' The sample's line in area; an OD that is not a finite number sits on the bottom edge.
-    ''' </summary>
-    Private Function SamplePoints(ByVal samp As Integer, ByVal area As Rectangle, ByVal low As Double, ByVal high As Double) As PointF()
-        Dim pts(numWavelengths - 1) As PointF
-        Dim od As Double
-        For j As Integer = 1 To numWavelengths
-            od = SampleFiles(dPointer).SampleArray(samp).OD(j)
-            If Double.IsNaN(od) Or Double.IsInfinity(od) Then od = low
-            pts(j - 1) = New PointF(XOf(j, area), CSng(area.Bottom - area.Height * (od - low) / (high - low)))
-        Next
-        Return pts
-    End Function
-
-    Private Function SegmentDistance(ByVal p As PointF, ByVal a As PointF, ByVal b As PointF) As Double
-        Dim dx As Double = b.X - a.X
-        Dim dy As Double = b.Y - a.Y
-        Dim t As Double = 0
-        ' t is where along a to b the point nearest p lies, held to the segment.
-        If dx <> 0 Or dy <> 0 Then t = Math.Max(0, Math.Min(1, ((p.X - a.X) * dx + (p.Y - a.Y) * dy) / (dx * dx + dy * dy)))
-        Return Math.Sqrt((a.X + t * dx - p.X) ^ 2 + (a.Y + t * dy - p.Y) ^ 2)
-    End Function
 #End Region
 
 #Region "Data menu"
@@ -528,7 +415,7 @@ Public Class FormODChart
 
         ' The plot takes the upper half of the first page, and the sample lines follow it.
         If CurrentPage = 1 Then
-            DrawPlot(e.Graphics, New Rectangle(region.Left, region.Top + 30, region.Width, region.Height \ 2))
+            Chart.Printing.PrintPaint(e.Graphics, New Rectangle(region.Left, region.Top + 30, region.Width, region.Height \ 2))
             textArea.Y = textArea.Y + region.Height \ 2 + 10
             textArea.Height = textArea.Height - region.Height \ 2 - 10
         End If

@@ -621,7 +621,7 @@ bad_file:
         Focussed = index
 
         If series = 1 Then
-            Me.Chart.Titles("Title2").Text = "ID: " & id(Focussed) & "   P: " & FormatNumber(x(Focussed), 2) & "   L: " & FormatNumber(y(Focussed), 2)
+            Me.Chart.Titles("Title2").Text = "ID: " & id(Focussed) & "   P: " & FormatNumber(y(Focussed), 2) & "   L: " & FormatNumber(x(Focussed), 2)
             Me.Chart.Series("Series4").Points(0).XValue = x(Focussed)
             Me.Chart.Series("Series4").Points(0).YValues(0) = y(Focussed)
         Else

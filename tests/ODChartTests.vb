@@ -17,17 +17,24 @@ Public Class ODChartTests
     ''' Opens an OD chart through FormMain's own code: NewODFile as File > New and File > Import
     ''' do, or MRUOpen (NewODFile then Open) for a file, as File > Open and the recent list do.
     ''' </summary>
-    Private Shared Function NewChart(Optional fileName As String = "") As FormODChart
+    Friend Shared Function NewChart(Optional fileName As String = "") As FormODChart
+        Return CType(Opened(If(fileName = "", "NewODFile", "MRUOpen"), fileName), FormODChart)
+    End Function
+
+    ''' <summary>
+    ''' Runs FormMain's document opener how (NewODFile, NewStatsFile, MRUOpen, ...) on fileName and
+    ''' returns the window it opened.
+    ''' </summary>
+    Friend Shared Function Opened(how As String, fileName As String) As Form
         Dim main = MyProject.Forms.FormMain
         If Not main.Visible Then
             ' The splash screen closes into the main window, as a user sees it, before any file.
             main.Show()
             UI.Pump(3.5)
         End If
-        Dim how = If(fileName = "", "NewODFile", "MRUOpen")
         GetType(FormMain).GetMethod(how, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {fileName})
         UI.Pump(0.3)
-        Return CType(main.ActiveMdiChild, FormODChart)
+        Return main.ActiveMdiChild
     End Function
 
     Private Shared Function Samples(chart As FormODChart) As OneSampleFile
@@ -35,7 +42,7 @@ Public Class ODChartTests
     End Function
 
     ''' <summary>Adds a sample whose OD is od at every wavelength.</summary>
-    Private Shared Sub AddFlatSample(chart As FormODChart, id As String, od As Double)
+    Friend Shared Sub AddFlatSample(chart As FormODChart, id As String, od As Double)
         Dim s(numWavelengths + numTemps + 2) As Double
         For j = 1 To numWavelengths
             s(j) = od
@@ -173,13 +180,13 @@ Public Class ODChartTests
                    AddFlatSample(chart, "C", 0.5)
                    chart.UpdateData()
                    Dim cutB = Lines(chart)(1)
-                   ' The plot spans 0.17 to 0.83 (0.2 to 0.8 and a twentieth of the span each way)
-                   ' inside the axes' rectangle, 60 pixels in from the left, 15 down, 80 narrower and
-                   ' 75 shorter than the plot.
+                   ' Clicks go down the middle of the chart, at the height of B's red line (the
+                   ' second colour) or halfway between it and C's green one.
+                   Dim x = chart.Chart.Width \ 2
+                   Dim lineAt = Function(colour As Color) ChartTests.Pixels(chart.Chart, colour).First(Function(p) p.X = x).Y
                    Dim click = Sub(od As Double)
-                                   Dim r = chart.Plot.ClientRectangle
-                                   Dim y = r.Top + 15 + (r.Height - 75) * (1 - (od - 0.17) / 0.66)
-                                   GetType(Control).GetMethod("OnMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(chart.Plot, {New MouseEventArgs(MouseButtons.Left, 1, r.Left + 60 + (r.Width - 80) \ 2, CInt(y), 0)})
+                                   Dim y = If(od = 0.8, lineAt(Color.Red), (lineAt(Color.Red) + lineAt(Color.Green)) \ 2)
+                                   GetType(Control).GetMethod("OnMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(chart.Chart, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
                                End Sub
                    click(0.8)
                    Assert.True(chart.highlight)
