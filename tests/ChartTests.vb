@@ -85,8 +85,7 @@ Public Class ChartTests
                    ReDim PKFile.Ks(numKs)
                    PKFile.Ks(0) = 0.5
                    PKFile.Ks(1) = 2
-                   MyProject.Forms.FormMain.PredictionView()
-                   Dim view = CType(MyProject.Forms.FormMain.ActiveMdiChild, FormPredictionView)
+                   Dim view = CType(ODChartTests.Opened(Sub() MyProject.Forms.FormMain.PredictionView()), FormPredictionView)
                    Assert.Equal({"1,1.3", "2,0.9", "1.5,2.1"}, XY(view.Chart.Series("Series1").Points))
                    Assert.Contains("predicted by flat.ks1", view.txtStats.Text)
                    view.Close()
@@ -118,8 +117,7 @@ Public Class ChartTests
                        .pred = {0, 1.05, 2.35, 1.45}
                        ReDim .sigma2(3)
                    End With
-                   MyProject.Forms.FormMain.MLRView()
-                   Dim view = CType(MyProject.Forms.FormMain.ActiveMdiChild, FormMLRResults)
+                   Dim view = CType(ODChartTests.Opened(Sub() MyProject.Forms.FormMain.MLRView()), FormMLRResults)
                    Assert.Equal("Con 2", view.TabCtrl.TabPages(0).Text)
                    Assert.Contains("Sample S2 is 3 sigma", view.txtStats.Text)
                    Assert.Equal({"1,1.05", "2,2.35", "1.5,1.45"}, XY(view.Chart.Series("Series1").Points))

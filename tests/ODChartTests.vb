@@ -26,15 +26,22 @@ Public Class ODChartTests
     ''' returns the window it opened.
     ''' </summary>
     Friend Shared Function Opened(how As String, fileName As String) As Form
+        Return Opened(Sub() GetType(FormMain).GetMethod(how, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(MyProject.Forms.FormMain, {fileName}))
+    End Function
+
+    ''' <summary>Runs open in the program and returns the document window it opened, if any.</summary>
+    Friend Shared Function Opened(open As Action) As Form
         Dim main = MyProject.Forms.FormMain
         If Not main.Visible Then
             ' The splash screen closes into the main window, as a user sees it, before any file.
             main.Show()
             UI.Pump(3.5)
         End If
-        GetType(FormMain).GetMethod(how, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {fileName})
+        Dim before = main.MdiChildren
+        open()
         UI.Pump(0.3)
-        Return main.ActiveMdiChild
+        ' Not ActiveMdiChild: under Mono that can stay empty once other windows have come and gone.
+        Return main.MdiChildren.Except(before).FirstOrDefault()
     End Function
 
     Private Shared Function Samples(chart As FormODChart) As OneSampleFile
