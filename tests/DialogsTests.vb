@@ -1,4 +1,5 @@
 Public Class DialogsTests
+    Implements IClassFixture(Of MainWindowClosed)
 
     <Fact>
     Public Sub NewFileOkGivesEachTypeFormMainNewFileReads()

@@ -5,6 +5,7 @@
 ''' would, and any other dialog is closed and counted.
 ''' </summary>
 Public Class InstrumentTests
+    Implements IClassFixture(Of MainWindowClosed)
     Private Shared ReadOnly Port As String = Environment.GetEnvironmentVariable("INSTRUMENT_PORT")
     Private Shared ReadOnly Stubs As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs")
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "instrumenttests-" & Guid.NewGuid().ToString("N"))

@@ -1,4 +1,5 @@
 Public Class MLRSetupTests
+    Implements IClassFixture(Of MainWindowClosed)
     ''' <summary>
     ''' Opens an OD document named folder/run.zod in a grid, holding seven samples whose CON 1 is
     ''' exactly 2 + 3 OD(1) - 1.5 OD(2), and returns the grid.

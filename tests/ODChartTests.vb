@@ -1,15 +1,3 @@
-''' <summary>
-''' Closes the main window after the OD chart tests, so the next class starts the program afresh.
-''' </summary>
-Public Class MainWindowClosed
-    Implements IDisposable
-    Public Sub Dispose() Implements IDisposable.Dispose
-        UI.Run(Sub()
-                   If MyProject.Forms.FormMain.Visible Then MyProject.Forms.FormMain.Close()
-               End Sub)
-    End Sub
-End Class
-
 Public Class ODChartTests
     Implements IClassFixture(Of MainWindowClosed)
 

@@ -3,6 +3,7 @@
 ''' them: documents are opened through FileManagerOpen and shown in grid views of the main window.
 ''' </summary>
 Public Class ODDocumentTests
+    Implements IClassFixture(Of MainWindowClosed)
     ''' <summary>The main window of the UI thread (default instances are per thread).</summary>
     Private Shared ReadOnly Property Main As FormMain
         Get

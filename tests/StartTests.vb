@@ -1,10 +1,9 @@
 Public Class StartTests
     <Fact>
     Public Sub ProgramStartsAndSplashClosesIntoMainWindow()
+        ' Another test may have started the program: start it afresh.
+        UI.CloseProgram()
         UI.Run(Sub()
-                   ' Another test may have started the program: start it afresh.
-                   If MyProject.Forms.FormMain.Visible Then MyProject.Forms.FormMain.Close()
-                   UI.Pump(1)
                    MyProject.Forms.FormMain.Show()
                    Assert.Equal(14, numWavelengths)
                    Assert.Equal(2, numTemps)

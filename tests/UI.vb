@@ -56,6 +56,15 @@ Public Module UI
         answer = handler
     End Sub
 
+    ''' <summary>Closes the main window, closing the questions it asks (save changes?), so the program starts afresh.</summary>
+    Public Sub CloseProgram()
+        Run(Sub()
+                OnDialog(Sub(f) f.Close())
+                If MyProject.Forms.FormMain.Visible Then MyProject.Forms.FormMain.Close()
+                Pump(1)
+            End Sub)
+    End Sub
+
     ''' <summary>Lets the message loop run (timers, painting) for the given time.</summary>
     Public Sub Pump(seconds As Double)
         Dim untilTime = Now.AddSeconds(seconds)
@@ -75,3 +84,13 @@ Public Module UI
                          End Sub)
     End Sub
 End Module
+
+''' <summary>
+''' Closes the main window after a class's tests, so the next class starts the program afresh.
+''' </summary>
+Public Class MainWindowClosed
+    Implements IDisposable
+    Public Sub Dispose() Implements IDisposable.Dispose
+        UI.CloseProgram()
+    End Sub
+End Class
