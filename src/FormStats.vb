@@ -294,8 +294,9 @@ bad_file:
     End Sub
 
     Private Sub Spread_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles Spread.CellEndEdit
-        'if the cell is deleted, disable the cell from being used in the array.
-        If Spread.Rows.Item(e.RowIndex).Cells(e.ColumnIndex).Value = Spread.Rows.Item(e.RowIndex).Cells(e.ColumnIndex).Style.NullValue Then
+        'if the cell is deleted, disable the cell from being used in the array. Compared as text:
+        'under Mono an edited number cell holds a Double, which cannot be compared with "".
+        If CStr(Spread.Rows.Item(e.RowIndex).Cells(e.ColumnIndex).Value) = CStr(Spread.Rows.Item(e.RowIndex).Cells(e.ColumnIndex).Style.NullValue) Then
             a(e.ColumnIndex + 1, e.RowIndex + 1) = False
         Else
             'if there is a number in the cell, and the cell is not the ID cell, strip the text

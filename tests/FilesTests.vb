@@ -148,7 +148,7 @@ Public Class FilesTests
                End Sub)
     End Sub
 
-    <Fact(Skip:="FormStats cannot be made under Mono 6.8: its Chart's BeginInit throws NotImplementedException")>
+    <Fact>
     Public Sub StatisticsFileKeepsValuesAndNameAndItsFooterLabelsPoints()
         UI.Run(Sub()
                    Dim main = Start()
