@@ -9,7 +9,9 @@ runner=$(find "$HOME/.nuget/packages/xunit.runner.console" -path '*2.9.3/tools/n
 export MONO_IOMAP=all
 export HOME=$(mktemp -d)
 if [ -z "$DISPLAY" ]; then
-  display=:$((90 + RANDOM % 100))
+  n=90
+  while [ -e /tmp/.X$n-lock ]; do n=$((n + 1)); done
+  display=:$n
   Xvfb $display -screen 0 1280x1024x24 >/dev/null 2>&1 &
   xvfb=$!
   trap 'kill $xvfb 2>/dev/null' EXIT
