@@ -317,18 +317,7 @@ Public Class FormODChart
     End Sub
 
     Private Sub ReduceToolStripMenuItem_Click(sender As Object, e As System.EventArgs) Handles ReduceToolStripMenuItem.Click
-        ' Reduction needs a saved file, so a dirty document must be saved or the command is
-        ' dropped.
-        If FileManager(FileIndex).Dirty Then
-            If MsgBox("File must be saved before reduction." & vbNewLine & vbNewLine & "Do you wish to save it now?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, Text) = MsgBoxResult.Yes Then
-                SaveFile()
-            Else
-                Exit Sub
-            End If
-        End If
-        mlrPointer = FileIndex
-        mlrCancelled = False
-        FormMLRSetup.ShowDialog()
+        FormODGrid.Reduce(FileIndex, highlight, SaveFileDialog, Text)
     End Sub
 
     Private Sub DownloadSavedSamplesToolStripMenuItem_Click(sender As Object, e As System.EventArgs) Handles DownloadSavedSamplesToolStripMenuItem.Click

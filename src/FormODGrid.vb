@@ -504,11 +504,18 @@ Public Class FormODGrid
     End Sub
 
     Private Sub ReduceToolStripMenuItem_Click(sender As Object, e As System.EventArgs) Handles ReduceToolStripMenuItem.Click
+        Reduce(FileIndex, highlight, SaveFileDialog, Text)
+    End Sub
+
+    ''' <summary>
+    ''' Starts the reduction of document FileIndex for either view of it, grid or chart.
+    ''' </summary>
+    Friend Shared Sub Reduce(ByVal FileIndex As Integer, ByVal highlight As Boolean, ByVal SaveFileDialog As SaveFileDialog, ByVal Text As String)
         ' Reduction needs a saved file, so a dirty document must be saved or the command is
         ' dropped.
         If FileManager(FileIndex).Dirty Then
             If MsgBox("File must be saved before reduction." & vbNewLine & vbNewLine & "Do you wish to save it now?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, Text) = MsgBoxResult.Yes Then
-                SaveFile()
+                SaveFile(FileIndex, highlight, SaveFileDialog)
             Else
                 Exit Sub
             End If
