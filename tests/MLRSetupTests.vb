@@ -42,7 +42,7 @@ Public Class MLRSetupTests
         Dim folder = TempFolder()
         UI.Run(Sub()
                    Dim grid = OpenODDocument(folder)
-                   Dim answered As Boolean = False, resultsShown As Boolean = False
+                   Dim answered As Boolean = False
                    UI.OnDialog(Sub(f)
                                    If TypeOf f Is FormMLRSetup AndAlso Not answered Then
                                        answered = True
@@ -52,12 +52,7 @@ Public Class MLRSetupTests
                                            d.lstFilters.SetItemChecked(i, i < 2)
                                        Next
                                        d.numTumble.Value = 1
-                                       Try
-                                           d.OK_Button.PerformClick()
-                                       Catch ex As NotImplementedException When ex.StackTrace.Contains("FormMain.MLRView")
-                                           ' Mono's DataVisualization Chart is a stub: FormMLRResults cannot be built.
-                                           resultsShown = True
-                                       End Try
+                                       d.OK_Button.PerformClick()
                                    ElseIf f.GetType().Name.Contains("MessageBox") Then
                                        ' "File must be saved before reduction. ... save it now?"
                                        Answer(f, "Yes")
@@ -65,7 +60,7 @@ Public Class MLRSetupTests
                                End Sub)
                    grid.ReduceToolStripMenuItem.PerformClick()
                    Assert.True(File.Exists(Path.Combine(folder, "run.zod")))
-                   Assert.True(resultsShown Or MyProject.Forms.FormMain.MdiChildren.OfType(Of FormMLRResults).Any())
+                   Assert.True(MyProject.Forms.FormMain.MdiChildren.OfType(Of FormMLRResults).Any())
                    grid.Close()
                End Sub)
         Dim kFiles = Directory.GetFiles(folder, "*.ks1").Select(Function(n) Path.GetFileName(n)).OrderBy(Function(n) n).ToArray()
