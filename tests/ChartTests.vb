@@ -95,6 +95,46 @@ Public Class ChartTests
     End Sub
 
     <Fact>
+    Public Sub PredictionViewSearchAndSlopeBiasCorrectionSkipExcludedSamples()
+        UI.Run(Sub()
+                   Dim chart = ODDocument()
+                   ' Sample S1 excluded: S2 (prediction 0.9, lab 2), S3 (2.1, 1.5) and S4 (1.5, 1.75)
+                   ' remain on one lab-on-prediction line, so SBC gives back each lab value.
+                   ODChartTests.AddFlatSample(chart, "S4", 0.5)
+                   SampleFiles(FileManager(chart.FileIndex).sIndex).SampleArray(4).Con(1) = 1.75
+                   IDList = {0, 1}
+                   predPointer = chart.FileIndex
+                   predCon = 1
+                   PKFile.FileName = "flat.ks1"
+                   ReDim PKFile.Ks(numKs)
+                   PKFile.Ks(0) = 0.5
+                   PKFile.Ks(1) = 2
+                   Dim view = CType(ODChartTests.Opened(Sub() MyProject.Forms.FormMain.PredictionView()), FormPredictionView)
+                   Assert.Contains("S2   2.000     0.900     -1.100    2.000 ", view.txtStats.Text)
+                   Assert.Contains("S3   1.500     2.100     0.600     1.500 ", view.txtStats.Text)
+                   Dim search = "S3"
+                   UI.OnDialog(Sub(f)
+                                   If TypeOf f Is FormEnterID Then
+                                       DirectCast(f, FormEnterID).textID.Text = search
+                                       If search = "" Then DirectCast(f, FormEnterID).Cancel_Button.PerformClick() Else DirectCast(f, FormEnterID).OK_Button.PerformClick()
+                                   Else
+                                       search = "message: " & f.Text
+                                       f.Close()
+                                   End If
+                               End Sub)
+                   view.Search()
+                   Assert.Equal("ID: S3   P: 2.10   L: 1.50", view.Chart.Titles("Title2").Text)
+                   ' A cancelled search says nothing.
+                   search = ""
+                   view.Search()
+                   Assert.Equal("", search)
+                   view.Close()
+                   FileManager(chart.FileIndex).Dirty = False
+                   chart.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ReductionResultsChartTheFitAndMarkTheSampleTwoSigmaOff()
         UI.Run(Sub()
                    Dim chart = ODDocument()
