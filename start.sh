@@ -13,6 +13,10 @@ if [ -z "$DISPLAY" ]; then
   sleep 1
 fi
 
+# The printer: its stand-in, a cups-pdf queue, made the default when there is none.
+. "$top/stubs/printer.sh"
+printer_start
+
 # setreg NAME VALUE: sets a value under HKEY_CURRENT_USER\Veldevex\ZX-101RZRZ in Mono's registry.
 setreg() {
   local f="$HOME/.mono/registry/CurrentUser/veldevex/zx-101rzrz/values.xml"

@@ -8,6 +8,9 @@ dotnet build tests/CalibrationSoftware.Tests.vbproj -nologo -v q
 runner=$(find "$HOME/.nuget/packages/xunit.runner.console" -path '*2.9.3/tools/net48/xunit.console.exe' | head -1)
 export MONO_IOMAP=all
 export HOME=$(mktemp -d)
+# The print dialog needs a printer even where the tests print to a preview.
+. "$top/stubs/printer.sh"
+printer_start
 if [ -z "$DISPLAY" ]; then
   display=:$((90 + RANDOM % 100))
   Xvfb $display -screen 0 1280x1024x24 >/dev/null 2>&1 &

@@ -595,6 +595,8 @@ trt2:
     End Sub
 
     Public Sub Print()
+        ' Grid edits reach Prods only through ReadData, as SaveTheFile takes them.
+        ReadData()
         printOut = PrintSwitches()
         For prod = 1 To 10
             printOut &= PrintProduct(prod)

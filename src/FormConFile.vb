@@ -339,7 +339,8 @@ PROC_ERR:
 
         ' X is the number of characters that fit on this page, so f is the offset into PrintOut
         ' where the next page starts. On the first page the count includes the three leading line
-        ' breaks.
+        ' breaks, which are not in PrintOut.
+        If currentPage = 1 Then X = X - 6
         f = f + X
 
         If f < PrintOut.Length Then

@@ -415,7 +415,8 @@ FinishedPasting:
     End Sub
 
     Public Sub Print()
-        PrintOut = KsToString(KFile.Ks, False)
+        ' The grid rows run K 0 upward, as KsToString reads them; KFile.Ks is 1-based.
+        PrintOut = KsToString(Grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CDbl(r.Cells(0).Value)).ToArray(), False)
 
         PrintDialog.Document = PrintDocument
 

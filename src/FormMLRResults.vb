@@ -88,8 +88,9 @@ Public Class FormMLRResults
 
         Debug.WriteLine("Tab selected for con " & TabCtrl.SelectedIndex)
 
-        ' SelectedIndex is -1 while there are no pages, as when SetControls clears them.
-        If TabCtrl.SelectedIndex >= 0 Then
+        ' SelectedIndex is -1 while there are no pages, as when SetControls clears them. Mono
+        ' also raises this for the first page SetControls adds, before the tumble list is filled.
+        If TabCtrl.SelectedIndex >= 0 And cmbTumbles.Items.Count > 0 Then
 
             cmbTumbles.SelectedIndex = displayedTumble(CInt(TabCtrl.TabPages(TabCtrl.SelectedIndex).Name))
             Call LoadStats(CInt(TabCtrl.TabPages(TabCtrl.SelectedIndex).Name))

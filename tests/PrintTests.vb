@@ -1,0 +1,283 @@
+Imports System.Drawing.Printing
+Imports System.Reflection
+
+''' <summary>
+''' Each document prints through File > Print with a PreviewPrintController in place of the
+''' printer, so its pages are drawn as for a real print. The text a form prints is read back from
+''' the field its PrintPage draws from.
+''' </summary>
+''' <summary>
+''' Before and after the print tests, the save folder start.sh gives the program: a save there
+''' sets the folder from the saved file's name, and the main window reads it when it opens.
+''' </summary>
+Public Class SaveFolderSet
+    Implements IDisposable
+    Public Sub New()
+        Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Veldevex\ZX-101RZRZ", "SaveDirectory", Path.GetTempPath())
+    End Sub
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Veldevex\ZX-101RZRZ", "SaveDirectory", Path.GetTempPath())
+    End Sub
+End Class
+
+Public Class PrintTests
+    Implements IClassFixture(Of MainWindowClosed), IClassFixture(Of SaveFolderSet)
+
+    Private Shared ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "printtests-" & Guid.NewGuid().ToString("N"))
+
+    ''' <summary>
+    ''' A new document as File > New makes it (FormMain's NewXFile for kind KS, Con, Stats, Backup
+    ''' or OD), or, given a file, the document File > Open and the recent list open from it.
+    ''' </summary>
+    Private Shared Function Document(Optional kind As String = "", Optional fileName As String = "") As Form
+        Dim main = MyProject.Forms.FormMain
+        If Not main.Visible Then
+            Directory.CreateDirectory(folder)
+            main.Show()
+            UI.Pump(3.5)
+        End If
+        Dim how = If(fileName = "", "New" & kind & "File", "MRUOpen")
+        GetType(FormMain).GetMethod(how, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, {fileName})
+        Return main.ActiveMdiChild
+    End Function
+
+    ''' <summary>Presses OK on a dialog; a file dialog gets fileName typed in first.</summary>
+    Private Shared Sub Ok(f As Form, Optional fileName As String = Nothing)
+        For Each box In AllControls(f).OfType(Of ComboBox)().Where(Function(b) b.DropDownStyle = ComboBoxStyle.DropDown)
+            box.Text = fileName
+        Next
+        CType(If(f.AcceptButton, f.Controls.Find("OK_Button", True)(0)), IButtonControl).PerformClick()
+    End Sub
+
+    Private Shared Function AllControls(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(AllControls(x)))
+    End Function
+
+    ''' <summary>
+    ''' File > Print on the active document, its dialogs answered by answer (OK by default);
+    ''' returns the number of pages printed.
+    ''' </summary>
+    Private Shared Function PrintActive(doc As PrintDocument, Optional answer As Action(Of Form) = Nothing) As Integer
+        Dim preview As New PreviewPrintController
+        doc.PrintController = preview
+        UI.OnDialog(If(answer, Sub(f) Ok(f)))
+        MyProject.Forms.FormMain.PrintToolStripMenuItem.PerformClick()
+        Return preview.GetPreviewPageInfo().Length
+    End Function
+
+    Private Shared Function Field(form As Form, name As String) As Object
+        Return form.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form)
+    End Function
+
+    ''' <summary>
+    ''' Saves n samples of random ODs as an OD file and opens it; con 1 is 5 + 3 OD1 - 2 OD2 plus
+    ''' a little noise. Returns the opened document's file index.
+    ''' </summary>
+    Private Shared Function ODFile(fileName As String, n As Integer, seed As Integer) As Integer
+        Dim rnd As New Random(seed)
+        Dim made As FormODChart = Document("OD")
+        Dim sIndex = FileManager(made.FileIndex).sIndex
+        For i = 1 To n
+            Dim s(numWavelengths + numTemps + 2) As Double
+            For j = 1 To numWavelengths + numTemps
+                s(j) = rnd.NextDouble()
+            Next
+            AddSample(sIndex, s, "S" & i, {0.0, 0, 0, 0, 0})
+            SampleFiles(sIndex).SampleArray(i).Con(1) = Math.Round(5 + 3 * s(1) - 2 * s(2) + rnd.NextDouble() * 0.2, 3)
+        Next
+        FormODGrid.SaveTheFile(made.FileIndex, False, fileName)
+        made.Close()
+        Return CType(Document(fileName:=fileName), FormODChart).FileIndex
+    End Function
+
+    <Fact>
+    Public Sub KValuesPrintListsK0AndEachWavelengthsKInPlace()
+        Dim file = Path.Combine(folder, "k.ks1")
+        UI.Run(Sub()
+                   Dim made As FormKValues = Document("KS")
+                   For r = 0 To numKs - 1
+                       made.Grid.Rows(r).Cells(0).Value = r + 0.25
+                   Next
+                   made.SaveTheFile(file)
+                   Dim opened As FormKValues = Document(fileName:=file)
+                   Assert.Equal(1, PrintActive(opened.PrintDocument))
+                   Dim text = Field(opened, "PrintOut")
+                   Assert.Contains("K  0        :      0.25", text)
+                   For w = 1 To numWavelengths
+                       Assert.Contains("(" & Wavelength(w).ToString.PadLeft(4) & ") : " & (w + 0.25).ToString("0.00").PadLeft(9), text)
+                   Next
+                   Assert.Contains("(SmpT) : " & (numKs - 2 + 0.25).ToString("0.00").PadLeft(9), text)
+                   Assert.Contains("(AmbT) : " & (numKs - 1 + 0.25).ToString("0.00").PadLeft(9), text)
+                   opened.Close()
+                   made.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ConFilePrintsEachSamplesConstituentsOverItsPages()
+        Dim file = Path.Combine(folder, "c.zcn")
+        UI.Run(Sub()
+                   Dim made As FormConFile = Document("Con")
+                   For r = 0 To 39
+                       made.InsertToolStripMenuItem.PerformClick()
+                       For c = 1 To 12
+                           made.Spread.Rows(r).Cells(c).Value = r + c / 100
+                       Next
+                   Next
+                   made.SaveTheFile(file)
+                   Dim opened As FormConFile = Document(fileName:=file)
+                   ' Each page ends at the end of a line of the text, and the next page goes on
+                   ' from there.
+                   Dim rests As New List(Of String)
+                   AddHandler opened.PrintDocument.PrintPage, Sub(s, e) If e.HasMorePages Then rests.Add(Field(opened, "PrintOut").Substring(Field(opened, "f")))
+                   Assert.True(PrintActive(opened.PrintDocument) > 1)
+                   Assert.All(rests, Sub(r) Assert.StartsWith(vbCrLf, r.TrimStart(" "c)))
+                   Dim text = Field(opened, "PrintOut")
+                   Assert.Contains("Sample ID: 40" & vbCrLf & String.Concat(Enumerable.Range(1, 6).Select(Function(c) " CON " & c & "   ")) & vbCrLf & "39.0100  39.0200", text)
+                   Assert.Contains("CON 12   " & vbCrLf & "39.0700  39.0800  39.0900  39.1000  39.1100  39.1200", text)
+                   opened.Close()
+                   made.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub StatsPrintsItsStatisticsAndChart()
+        Dim file = Path.Combine(folder, "s.zst")
+        UI.Run(Sub()
+                   Dim made As FormStats = Document("Stats")
+                   For r = 0 To 9
+                       made.Spread.Rows(r).Cells(0).Value = "ID" & r
+                       made.Spread.Rows(r).Cells(1).Value = r
+                       made.Spread.Rows(r).Cells(2).Value = r + 0.5
+                   Next
+                   made.SaveTheFile(file)
+                   Dim opened As FormStats = Document(fileName:=file)
+                   Assert.Equal(1, PrintActive(opened.PrintDocument))
+                   Dim text = Field(opened, "PrintOut")
+                   Assert.Equal(opened.txtStats.Text, text)
+                   Assert.StartsWith("Samples Used      :  10", text)
+                   Assert.Contains("* Veldevex recommends that only" & vbCrLf & "*  a bias adjustment be made.", text)
+                   Assert.Equal(Enumerable.Range(0, 10).Select(Function(r) r + 0.5), opened.Chart1.Series("Series1").Points.Select(Function(p) p.YValues(0)))
+                   opened.Close()
+                   made.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Backup101PrintsItsSettingsAsTheGridShowsThem()
+        Dim file = Path.Combine(folder, "b.zbk")
+        UI.Run(Sub()
+                   Dim made As FormBackup101 = Document("Backup")
+                   made.Spread.Rows(1).Cells(0).Value = "WHEAT"
+                   made.Spread.Rows(1).Cells(1).Value = True
+                   made.Spread.Rows(1).Cells(14).Value = 31.5
+                   made.SaveTheFile(file)
+                   Dim opened As FormBackup101 = Document(fileName:=file)
+                   PrintActive(opened.PrintDocument)
+                   Dim text = Field(opened, "printOut")
+                   Assert.StartsWith("Switch # 0<B><crlf>Upper Level : 0.00<crlf>", text)
+                   Assert.Contains("Product # 0 WHEAT (enabled)<B><crlf>Point A : 0<crlf>", text)
+                   Assert.Contains("Hi ATmp : 31.50<crlf>", text)
+                   ' A name typed in the grid prints without saving first.
+                   opened.Spread.Rows(2).Cells(0).Value = "BARLEY"
+                   PrintActive(opened.PrintDocument)
+                   Assert.Contains("Product # 1 BARLEY<B>", Field(opened, "printOut"))
+                   FileManager(opened.FileIndex).Dirty = False
+                   opened.Close()
+                   made.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub MLRResultsPrintAPageForEachTumbleWithItsPlot()
+        UI.Run(Sub()
+                   ' The reduction writes its K files under the OD file's name upper-cased.
+                   Directory.CreateDirectory(folder)
+                   Environment.CurrentDirectory = folder
+                   mlrPointer = ODFile("M.ZOD", 20, 1)
+                   ' As the reduce setup leaves it: con 1 on OD 1, OD 2 and OD 3, two tumbles.
+                   ReDim IDList(0)
+                   For i = 1 To 12
+                       ConOptions(i) = (i = 1)
+                   Next
+                   For i = 1 To numWavelengths + numTemps
+                       FilterOptions(i) = (i <= 3)
+                   Next
+                   numTumbles = 2
+                   MLRFast = True
+                   MyProject.Forms.FormMLRProgress.ShowDialog()
+                   Assert.True(mlrSuccess)
+                   MyProject.Forms.FormMain.MLRView()
+                   Dim view As FormMLRResults = MyProject.Forms.FormMain.ActiveMdiChild
+                   ' Print makes sure the save folder exists.
+                   SaveDirectory = folder & Path.DirectorySeparatorChar
+                   Assert.Equal(3, PrintActive(view.PrintDocument, Sub(f)
+                                                                       If TypeOf f Is FormMLRPrintOptions Then CType(f, FormMLRPrintOptions).Opt2.Checked = True
+                                                                       Ok(f)
+                                                                   End Sub))
+                   Assert.Equal(cResults(1).tr(2).numSamples, view.Chart2.Series("Series1").Points.Count)
+                   Assert.Contains("K  1 ( 893) : " & FormatNumber(cResults(1).tr(2).KFile.Ks(1), 2, , , TriState.False).PadLeft(9), cResults(1).tr(2).Results)
+                   view.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PredictionPrintsItsStatisticsResidualsAndPlot()
+        Dim ks = Path.Combine(folder, "p.ks1")
+        UI.Run(Sub()
+                   Dim kv As FormKValues = Document("KS")
+                   kv.Grid.Rows(0).Cells(0).Value = 5
+                   kv.Grid.Rows(1).Cells(0).Value = 3
+                   kv.Grid.Rows(2).Cells(0).Value = -2
+                   kv.SaveTheFile(ks)
+                   kv.Close()
+                   ' Data > Predict on the OD document, with the Ks chosen through the setup's file
+                   ' dialog.
+                   predPointer = ODFile(Path.Combine(folder, "p.zod"), 12, 2)
+                   Dim askedForKs = False
+                   UI.OnDialog(Sub(f)
+                                   If TypeOf f Is FormPredictionSetup AndAlso Not askedForKs Then
+                                       askedForKs = True
+                                       CType(f, FormPredictionSetup).Button1.PerformClick()
+                                   ElseIf TypeOf f Is FormPredictionSetup Then
+                                       If CType(f, FormPredictionSetup).txtKFile.Text <> "" Then Ok(f)
+                                   Else
+                                       Ok(f, ks)
+                                   End If
+                               End Sub)
+                   MyProject.Forms.FormPredictionSetup.ShowDialog()
+                   Dim view As FormPredictionView = MyProject.Forms.FormMain.ActiveMdiChild
+                   Assert.Equal(1, PrintActive(view.PrintDocument))
+                   Dim text = Field(view, "printOut")
+                   Assert.StartsWith("Constituent 1 predicted by " & ks & vbCrLf & vbCrLf & "Samples Used      :  12", text)
+                   Assert.Contains(vbCrLf & "S12   " & Format(SampleFiles(FileManager(predPointer).sIndex).SampleArray(12).Con(1), "##0.000").PadRight(10), text)
+                   Assert.Equal(12, view.Chart1.Series("Series1").Points.Count)
+                   view.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OWLSResultsPrintTheSearchResults()
+        UI.Run(Sub()
+                   OWLIndex = ODFile(Path.Combine(folder, "o-cal.zod"), 20, 3)
+                   Dim acc = Path.Combine(folder, "o-acc.zod")
+                   Dim rep = Path.Combine(folder, "o-rep.zod")
+                   ODFile(acc, 8, 4)
+                   ODFile(rep, 8, 5)
+                   Dim owls = MyProject.Forms.FormOWLS
+                   owls.Show()
+                   owls.txtPredFile.Text = acc
+                   owls.txtRepeatFile.Text = rep
+                   owls.minFilters.Value = 15
+                   owls.btnStart.PerformClick()
+                   Dim view = MyProject.Forms.FormOWLSResults
+                   PrintActive(view.PrintDocument)
+                   Dim text = Field(view, "PrintOut")
+                   Assert.Equal(owlText, text)
+                   Assert.Contains("Calibration File: " & FileManager(OWLIndex).Name, text)
+                   Assert.Contains("Best 15 Filter Calibration Results:", text)
+                   ' Left open: under Mono, closing this window (shown before it becomes an MDI
+                   ' child) takes the main window with it.
+               End Sub)
+    End Sub
+End Class
