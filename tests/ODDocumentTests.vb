@@ -234,7 +234,7 @@ Public Class ODDocumentTests
                    IDList = {0}
                    mlrPointer = g.FileIndex
                    mlrCancelled = False
-                   MyProject.Forms.FormMLRProgress.ShowDialog()
+                   Call New FormMLRProgress().ShowDialog()
                    Environment.CurrentDirectory = dir
                    Assert.True(mlrSuccess)
                    Assert.Equal(6, cResults(1).tr(1).tumbleID)

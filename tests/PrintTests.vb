@@ -205,7 +205,7 @@ Public Class PrintTests
                    Next
                    numTumbles = 2
                    MLRFast = True
-                   MyProject.Forms.FormMLRProgress.ShowDialog()
+                   Call New FormMLRProgress().ShowDialog()
                    Assert.True(mlrSuccess)
                    MyProject.Forms.FormMain.MLRView()
                    Dim view As FormMLRResults = MyProject.Forms.FormMain.ActiveMdiChild
