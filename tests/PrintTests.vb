@@ -2,26 +2,33 @@ Imports System.Drawing.Printing
 Imports System.Reflection
 
 ''' <summary>
-''' Each document prints through File > Print with a PreviewPrintController in place of the
-''' printer, so its pages are drawn as for a real print. The text a form prints is read back from
-''' the field its PrintPage draws from.
+''' Around the print tests: the save folder start.sh gives the program (a save here sets it from
+''' the saved file's name, and the main window reads it when it opens); after them, documents a
+''' failed test left changed are let go without the save question, and the main window closed.
 ''' </summary>
-''' <summary>
-''' Before and after the print tests, the save folder start.sh gives the program: a save there
-''' sets the folder from the saved file's name, and the main window reads it when it opens.
-''' </summary>
-Public Class SaveFolderSet
+Public Class PrintTestsAround
     Implements IDisposable
     Public Sub New()
         Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Veldevex\ZX-101RZRZ", "SaveDirectory", Path.GetTempPath())
     End Sub
     Public Sub Dispose() Implements IDisposable.Dispose
         Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Veldevex\ZX-101RZRZ", "SaveDirectory", Path.GetTempPath())
+        UI.Run(Sub()
+                   For i = 0 To If(FileManager Is Nothing, -1, FileIndexCount)
+                       FileManager(i).Dirty = False
+                   Next
+               End Sub)
+        Call New MainWindowClosed().Dispose()
     End Sub
 End Class
 
+''' <summary>
+''' Each document prints through File > Print with a PreviewPrintController in place of the
+''' printer, so its pages are drawn as for a real print. The text a form prints is read back from
+''' the field its PrintPage draws from.
+''' </summary>
 Public Class PrintTests
-    Implements IClassFixture(Of MainWindowClosed), IClassFixture(Of SaveFolderSet)
+    Implements IClassFixture(Of PrintTestsAround)
 
     Private Shared ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "printtests-" & Guid.NewGuid().ToString("N"))
 
@@ -31,8 +38,8 @@ Public Class PrintTests
     ''' </summary>
     Private Shared Function Document(Optional kind As String = "", Optional fileName As String = "") As Form
         Dim main = MyProject.Forms.FormMain
+        Directory.CreateDirectory(folder)
         If Not main.Visible Then
-            Directory.CreateDirectory(folder)
             main.Show()
             UI.Pump(3.5)
         End If
