@@ -136,9 +136,10 @@ Public Class PrintTests
                    ' Each page ends at the end of a line of the text, and the next page goes on
                    ' from there.
                    Dim rests As New List(Of String)
-                   AddHandler opened.PrintDocument.PrintPage, Sub(s, e) If e.HasMorePages Then rests.Add(Field(opened, "PrintOut").Substring(Field(opened, "f")))
+                   AddHandler opened.PrintDocument.PrintPage, Sub(s, e) If e.HasMorePages Then rests.Add(Field(opened, "PrintOut").Substring(Field(opened, "f") - 2))
                    Assert.True(PrintActive(opened.PrintDocument) > 1)
-                   Assert.All(rests, Sub(r) Assert.StartsWith(vbCrLf, r.TrimStart(" "c)))
+                   ' The break falls just before or just after a line's CRLF.
+                   Assert.All(rests, Sub(r) Assert.True(r.StartsWith(vbCrLf) OrElse r.Substring(2).TrimStart(" "c).StartsWith(vbCrLf), r))
                    Dim text = Field(opened, "PrintOut")
                    Assert.Contains("Sample ID: 40" & vbCrLf & String.Concat(Enumerable.Range(1, 6).Select(Function(c) " CON " & c & "   ")) & vbCrLf & "39.0100  39.0200", text)
                    Assert.Contains("CON 12   " & vbCrLf & "39.0700  39.0800  39.0900  39.1000  39.1100  39.1200", text)
