@@ -395,12 +395,16 @@ trt2:
 
     End Sub
 
-    Private Sub ClosingForm(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    ' Asked while the grid still holds its values: at FormClosed its controls may be gone.
+    Private Sub AskToSave(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Dim charge As Boolean
         If FileManager(FileIndex).Dirty Then
             charge = MsgBox("The document has been changed." & vbCrLf & vbCrLf & "Do you want to save the changes?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, Text) = MsgBoxResult.Yes
             If charge Then Me.SaveFile()
         End If
+    End Sub
+
+    Private Sub ClosingForm(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ' This form still counts among the MDI children here, so 1 means it is the last one.
         If FormMain.MdiChildren.Length = 1 Then
             Me.Hide()

@@ -65,6 +65,7 @@ Partial Class FormConFile
         Me.Spread.AllowUserToResizeColumns = False
         Me.Spread.AllowUserToResizeRows = False
         Me.Spread.BackgroundColor = System.Drawing.SystemColors.Control
+        Me.Spread.ClipboardCopyMode = System.Windows.Forms.DataGridViewClipboardCopyMode.EnableWithoutHeaderText
         Me.Spread.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.Spread.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.ID, Me.CON1, Me.CON2, Me.CON3, Me.CON4, Me.CON5, Me.CON6, Me.CON7, Me.CON8, Me.CON9, Me.CON10, Me.CON11, Me.CON12})
         Me.Spread.Dock = System.Windows.Forms.DockStyle.Fill

@@ -112,13 +112,15 @@ PROC_ERR:
         Close()
         Exit Sub
     End Sub
-    Private Sub ClosingForm(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    ' Asked while the grid still holds its rows: at FormClosed its controls may be gone.
+    Private Sub AskToSave(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If FileManager(FileIndex).Dirty Then
             If MsgBox("The document has been changed." + vbCrLf + vbCrLf + "Do you want to save the changes?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, Text) = MsgBoxResult.Yes Then
                 SaveFile()
             End If
         End If
-
+    End Sub
+    Private Sub ClosingForm(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         'If last file, clean up
         If FormMain.MdiChildren.Length = 1 Then
             Me.Hide()
@@ -424,6 +426,7 @@ PROC_ERR:
             For Each cell In Spread.SelectedCells
                 cell.Value = 0
             Next
+            FileManager(FileIndex).Dirty = True
 
         Else
             cond = Spread.EditingControl
@@ -495,10 +498,12 @@ PROC_ERR:
                     Else
                         Spread.CurrentCell.Value = Lines(0)
                     End If
+                    FileManager(FileIndex).Dirty = True
 
                 End If
 
             End If
+            FormMain.EnableMenus("zcn", FileManager(FileIndex).Dirty, highlight)
         End If
 
 
@@ -530,8 +535,9 @@ PROC_ERR:
         Spread.CurrentCell = Spread(0, Spread.RowCount - 1)
         Spread.Rows(Spread.RowCount - 1).Cells(0).Value = TrimWhitespace(hold(0))
 
+        ' A row copied from the grid holds its numbers as shown, with digit grouping.
         For index = 1 To 12
-            Spread.Rows(Spread.RowCount - 1).Cells(index).Value = Val(TrimWhitespace(hold(index)))
+            Spread.Rows(Spread.RowCount - 1).Cells(index).Value = Val(TrimWhitespace(hold(index)).Replace(",", ""))
         Next index
 
         FileManager(FileIndex).Dirty = True
@@ -550,8 +556,9 @@ PROC_ERR:
             'Find row and return
             p = -1
             For i = 1 To Spread.RowCount
-                ' After Exit For, i equals p, so the row below is the match.
-                If Spread.Rows(i - 1).Cells(0).Value = IDSearch Then
+                ' After Exit For, i equals p, so the row below is the match. Compared as text: a cut
+                ' ID cell holds the number 0.
+                If CStr(Spread.Rows(i - 1).Cells(0).Value) = IDSearch Then
                     p = i
                     Exit For
                 End If

@@ -159,14 +159,18 @@ FalseFile:
         Me.Close()
     End Sub
 
-    Private Sub ClosingForm(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
-        ' This runs after the window has closed, so the only choice offered is to save or discard.
+    ' Asked while the grid still holds its rows: at FormClosed its controls may be gone. The only
+    ' choice offered is to save or discard.
+    Private Sub AskToSave(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
         If FileManager(FileIndex).Dirty Then
             If MsgBox("The document has been changed." & vbCrLf & vbCrLf & _
                 "Do you want to save the changes?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, Me.Text) = vbYes Then
                 Call SaveFile()
             End If
         End If
+    End Sub
+
+    Private Sub ClosingForm(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
         FileManagerClose(FileIndex)
 
         ' A count of 1 is taken as this window being the last document open, so the menus fall
@@ -333,8 +337,10 @@ FalseFile:
                     If Grid.Rows(loop1).Cells(0).IsInEditMode Then
                         SendKeys.Send("{DELETE}")
                     End If
+                    FileManager(FileIndex).Dirty = True
                 End If
             Next
+            FormMain.EnableMenus("ks1", FileManager(FileIndex).Dirty, highlight)
 
         End If
 
@@ -347,7 +353,7 @@ FalseFile:
         PrintOut = ""
         For loop1 = 0 To numKs - 1
             If Grid.Rows(loop1).Selected Or Grid.Rows(loop1).Cells(0).Selected Then
-                PrintOut = PrintOut & FormatNumber(Grid.Rows(loop1).Cells(0).Value, 4) & vbCrLf
+                PrintOut = PrintOut & FormatNumber(Grid.Rows(loop1).Cells(0).Value, 4, , , TriState.False) & vbCrLf
             End If
         Next
 
@@ -401,6 +407,7 @@ FinishedCopy:
                     ' The first non-numeric line ends the paste, and so does the last grid row.
                     If IsNumeric(l(loop2)) Then
                         Grid.Rows(loop1).Cells(0).Value = Val(l(loop2))
+                        FileManager(FileIndex).Dirty = True
                         loop1 = loop1 + 1
                         loop2 = loop2 + 1
                     Else
@@ -409,6 +416,7 @@ FinishedCopy:
                 End While
             End If
 FinishedPasting:
+            FormMain.EnableMenus("ks1", FileManager(FileIndex).Dirty, highlight)
 
         End If
 

@@ -184,6 +184,7 @@ Public Class FormStats
 
                 line = inputReader.ReadLine()
             End While
+            inputReader.Close()
 
             'Display the data in the spreadview and stats.
             UpdateView()
@@ -198,15 +199,18 @@ bad_file:
         Me.Close()
     End Sub
 
-    Private Sub ClosingForm(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        'This ensures that if when closing a file, if it has changes, prompt to save them.
+    Private Sub AskToSave(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        'This ensures that if when closing a file, if it has changes, prompt to save them, while
+        'the grid still holds its values (at FormClosed its controls may be gone).
 
         If FileManager(FileIndex).Dirty Then
             If MsgBox("The document has been changed." & vbCrLf & vbCrLf & "Do you want to save the changes?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, Me.Text) = MsgBoxResult.Yes Then
                 SaveFile()
             End If
         End If
+    End Sub
 
+    Private Sub ClosingForm(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ' This form still counts among the MDI children here, so a count of 1 means the last
         ' document is closing.
         If FormMain.MdiChildren.Length = 1 Then
@@ -835,6 +839,7 @@ bad_file:
                     oneCell.Value = ""
                     a(oneCell.ColumnIndex + 1, oneCell.RowIndex + 1) = False
                 Next
+                FileManager(FileIndex).Dirty = True
 
             End With
         Else ' if the cell is in edit mode
@@ -897,6 +902,8 @@ bad_file:
             For l As Integer = 0 To UBound(allLines)
                 PasteCells(allLines(l))
             Next
+            FileManager(FileIndex).Dirty = True
+            FormMain.EnableMenus("zst", True, highlight)
 
             UpdateView()
 

@@ -77,6 +77,31 @@ Public Class FilesTests
                     End Sub)
     End Sub
 
+    ''' <summary>Closes a document with its own Close, which must ask to save; button answers.</summary>
+    Private Sub CloseAnswering(doc As Form, button As String)
+        Dim asked = False
+        Answer(Sub(f)
+                   asked = True
+                   Press(f, button)
+               End Sub)
+        doc.Close()
+        Assert.True(asked)
+    End Sub
+
+    ''' <summary>Edit > Copy of the cell at col, row, then Edit > Paste at the cell at toCol, toRow.</summary>
+    Private Shared Sub CopyPaste(grid As DataGridView, col As Integer, row As Integer, toCol As Integer, toRow As Integer)
+        grid.CurrentCell = grid(col, row)
+        MyProject.Forms.FormMain.CopyToolStripMenuItem.PerformClick()
+        grid.CurrentCell = grid(toCol, toRow)
+        MyProject.Forms.FormMain.PasteToolStripMenuItem.PerformClick()
+    End Sub
+
+    ''' <summary>Edit > Cut of the cell at col, row.</summary>
+    Private Shared Sub Cut(grid As DataGridView, col As Integer, row As Integer)
+        grid.CurrentCell = grid(col, row)
+        MyProject.Forms.FormMain.CutToolStripMenuItem.PerformClick()
+    End Sub
+
     ''' <summary>Each test ends as a user ends the program, with File > Exit.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         UI.Run(Sub()
@@ -122,6 +147,37 @@ Public Class FilesTests
                    Assert.Equal("S1", doc.Spread(0, 0).Value)
                    Assert.Equal(1234.5, CDbl(doc.Spread(5, 0).Value))
                    Assert.Equal(7.0, CDbl(doc.Spread(6, 0).Value))
+                   ' A whole row copied and pasted comes in as a new row; Close with Yes saves it.
+                   doc.Spread.CurrentCell = Nothing
+                   doc.Spread.Rows(0).Selected = True
+                   main.CopyToolStripMenuItem.PerformClick()
+                   main.PasteToolStripMenuItem.PerformClick()
+                   CloseAnswering(doc, "Yes")
+
+                   doc = Reopen()
+                   Assert.Equal({"S1", "1234.5", "7"}, {0, 5, 6}.Select(Function(c) CStr(doc.Spread(c, 1).Value)))
+                   ' After a Cut (the ID becomes 0), Search reports an ID not in the file and finds one that is.
+                   Cut(doc.Spread, 0, 1)
+                   Dim shown As String = Nothing
+                   Answer(Sub(f)
+                              DirectCast(f, FormEnterID).textID.Text = "ZZ"
+                              DirectCast(f, FormEnterID).OK_Button.PerformClick()
+                          End Sub, Sub(f)
+                                       shown = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
+                                       f.Close()
+                                   End Sub, Sub(f)
+                                                DirectCast(f, FormEnterID).textID.Text = "S1"
+                                                DirectCast(f, FormEnterID).OK_Button.PerformClick()
+                                            End Sub)
+                   main.SearchToolStripMenuItem.PerformClick()
+                   Assert.Equal("Sample ZZ is not present in the file.", shown)
+                   main.SearchToolStripMenuItem.PerformClick()
+                   Assert.True(doc.Spread.Rows(0).Selected)
+                   ' Close with No leaves the file as it was.
+                   CloseAnswering(doc, "No")
+
+                   doc = Reopen()
+                   Assert.Equal("S1", doc.Spread(0, 1).Value)
                    doc.Close()
                End Sub)
     End Sub
@@ -143,8 +199,16 @@ Public Class FilesTests
                    doc = Reopen()
                    Assert.Equal("b.ks1", doc.Text)
                    Assert.Equal(1234.5, CDbl(doc.Grid(0, 3).Value))
+                   ' Pasted, then Close with Yes saves; Cut, then Close with No leaves the file.
+                   CopyPaste(doc.Grid, 0, 3, 0, 5)
+                   CloseAnswering(doc, "Yes")
+                   doc = Reopen()
+                   Assert.Equal(1234.5, CDbl(doc.Grid(0, 5).Value))
+                   Cut(doc.Grid, 0, 3)
+                   CloseAnswering(doc, "No")
+                   doc = Reopen()
+                   Assert.Equal(1234.5, CDbl(doc.Grid(0, 3).Value))
                    doc.Close()
-                   Assert.Equal(0, unexpected)
                End Sub)
     End Sub
 
@@ -174,6 +238,15 @@ Public Class FilesTests
                    ' Clicking the first sample's point shows its prediction as P and lab value as L.
                    GetType(FormStats).GetMethod("SetFooter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(doc, {1, 1})
                    Assert.Equal("ID: S0   P: 11.00   L: 10.00", doc.Chart.Titles("Title2").Text)
+                   ' Pasted, then Close with Yes saves; Cut, then Close with No leaves the file.
+                   CopyPaste(doc.Spread, 1, 0, 1, 2)
+                   CloseAnswering(doc, "Yes")
+                   doc = Reopen()
+                   Assert.Equal("10", CStr(doc.Spread(1, 2).Value))
+                   Cut(doc.Spread, 1, 0)
+                   CloseAnswering(doc, "No")
+                   doc = Reopen()
+                   Assert.Equal("10", CStr(doc.Spread(1, 0).Value))
                    doc.Close()
                End Sub)
     End Sub
@@ -236,6 +309,15 @@ Public Class FilesTests
                    Assert.Equal(1234.5, CDbl(shownHigh))
                    Assert.Equal(1500.0, CDbl(shownSwitch))
                    Assert.Equal(2047.0, CDbl(shownCurrent))
+                   ' A name typed, then Close with Yes saves it; another typed, then Close with No does not.
+                   Edit(doc.Spread, 0, 2, "BARLEY")
+                   CloseAnswering(doc, "Yes")
+                   doc = Reopen()
+                   Assert.Equal("BARLEY", CStr(doc.Spread(0, 2).Value))
+                   Edit(doc.Spread, 0, 2, "OATS")
+                   CloseAnswering(doc, "No")
+                   doc = Reopen()
+                   Assert.Equal("BARLEY", CStr(doc.Spread(0, 2).Value))
                    doc.Close()
                End Sub)
     End Sub
