@@ -203,6 +203,9 @@ Public Class FormOWLS
         PrintResults()
 
         FormMessage.Hide()
+        ' make the results an mdi child of the main form before it is shown, such that it always
+        ' is displayed within the boundaries of the main form and also moves with the main form
+        FormOWLSResults.MdiParent = FormMain
         FormOWLSResults.Show()
         Me.Close()
     End Sub

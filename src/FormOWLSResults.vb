@@ -16,10 +16,6 @@ Public Class FormOWLSResults
         ' Sized relative to the main window, e.g. 1000 by 800 gives 750 by 400.
         Me.Height = Int(FormMain.Height * 0.5)
 
-        ' make this an mdi child of the form such that it always is displayed within the
-        ' boundaries of the main form and also so that it moves with the main form
-        Me.MdiParent = FormMain
-
         ' grab the text result from the global variable in ModMLR
         ' the name owlText is a little misleading as the results are now the same for 
         ' all the calibration methods.
