@@ -25,6 +25,8 @@ Public Class ChartTests
         Clipboard.SetText("A" & vbTab & "1" & vbTab & "1.1" & vbCrLf & "B" & vbTab & "5" & vbTab & "5.2" & vbCrLf & "C" & vbTab & "9" & vbTab & "8.9" & vbCrLf)
         stats.Spread.CurrentCell = stats.Spread(0, 0)
         stats.Paste()
+        ' The paste marks the document changed: the save question at its Close is let go.
+        UI.OnDialog(Sub(f) f.Close())
         Return stats
     End Function
 
