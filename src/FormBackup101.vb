@@ -629,13 +629,16 @@ trt2:
         Dim TopMargin As Integer
         Dim swap As Integer
 
+        ' The page is laid out in points, as Mono's printer graphics place and measure text in
+        ' points whatever the page unit; the page settings are in hundredths of an inch.
+        e.Graphics.PageUnit = GraphicsUnit.Point
         With PrintDocument.DefaultPageSettings
             ' The print area reaches 40 past each margin. Paper 1100 high with top and bottom
-            ' margins of 100 gives LineHeight 980 and TopMargin 60.
-            LineHeight = .PaperSize.Height - .Margins.Top - .Margins.Bottom + 80
-            LineWidth = .PaperSize.Width - .Margins.Left - .Margins.Right + 80
-            LeftMargin = .Margins.Left - 40
-            TopMargin = .Margins.Top - 40
+            ' margins of 100 gives LineHeight 980 and TopMargin 60 hundredths: 706 and 43 points.
+            LineHeight = (.PaperSize.Height - .Margins.Top - .Margins.Bottom + 80) * 0.72
+            LineWidth = (.PaperSize.Width - .Margins.Left - .Margins.Right + 80) * 0.72
+            LeftMargin = (.Margins.Left - 40) * 0.72
+            TopMargin = (.Margins.Top - 40) * 0.72
         End With
         ' In landscape the printable width and height trade places.
         If PrintDocument.DefaultPageSettings.Landscape Then
@@ -653,7 +656,7 @@ trt2:
         newStringFormat, Charsfitted, lines)
 
         e.Graphics.DrawString(TheHeader, newFontBold, Brushes.Black, myPrintArea, newStringFormat)
-        e.Graphics.DrawLine(Pens.Black, LeftMargin, TopMargin + 20, LineWidth, TopMargin + 20)
+        e.Graphics.DrawLine(Pens.Black, LeftMargin, TopMargin + 20 * 0.72!, LineWidth, TopMargin + 20 * 0.72!)
         e.Graphics.DrawString(vbCrLf & vbCrLf & vbCrLf, newFontNorm, Brushes.Black, myPrintArea, newStringFormat)
         Dim delemiters(1) As String
         delemiters(0) = "<crlf>"
@@ -662,7 +665,7 @@ trt2:
         sb = printOut.Split(delemiters, StringSplitOptions.None)
 
         Dim printLine As Point
-        printLine = New Point(LeftMargin, TopMargin + 40)
+        printLine = New Point(LeftMargin, TopMargin + 40 * 0.72)
         Dim SizeOfElement As New SizeF
 
         e.HasMorePages = False

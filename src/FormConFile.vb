@@ -300,14 +300,17 @@ PROC_ERR:
         font = New Font("Courier New", 10, FontStyle.Regular)
         fontH1 = New Font("Courier New", 10, FontStyle.Bold)
 
+        ' The page is laid out in points, as Mono's printer graphics place and measure text in
+        ' points whatever the page unit; the page settings are in hundredths of an inch.
+        e.Graphics.PageUnit = GraphicsUnit.Point
         With PrintDocument.DefaultPageSettings
             ' Adding 80 and pulling the margins in by 40 widens the print area by 40 on each side.
-            ' With 100 margins, the left edge is at 60.
-            pageHeight = .PaperSize.Height - .Margins.Top - .Margins.Bottom + 80
-            pageWidth = .PaperSize.Width - .Margins.Left - .Margins.Right + 80
+            ' With 100 margins, the left edge is at 60 hundredths, 43 points.
+            pageHeight = (.PaperSize.Height - .Margins.Top - .Margins.Bottom + 80) * 0.72
+            pageWidth = (.PaperSize.Width - .Margins.Left - .Margins.Right + 80) * 0.72
 
-            marginLeft = .Margins.Left - 40
-            marginTop = .Margins.Top - 40
+            marginLeft = (.Margins.Left - 40) * 0.72
+            marginTop = (.Margins.Top - 40) * 0.72
         End With
 
         'swap PageHeight and PageWidth if landscape
@@ -330,7 +333,7 @@ PROC_ERR:
                                      New SizeF(pageWidth, pageHeight), printFormat, X, Y)
 
             e.Graphics.DrawString(heading, fontH1, Brushes.Black, rect1, printFormat)
-            e.Graphics.DrawLine(Pens.Black, marginLeft, marginTop + 20, pageWidth, marginTop + 20)
+            e.Graphics.DrawLine(Pens.Black, marginLeft, marginTop + 20 * 0.72!, pageWidth, marginTop + 20 * 0.72!)
 
             e.Graphics.DrawString("" + vbCrLf + vbCrLf + vbCrLf + Mid(PrintOut, f + 1), font, _
                                      Brushes.Black, rect1, printFormat)

@@ -438,11 +438,14 @@ FinishedPasting:
         printFont = New Font("Courier New", 10, FontStyle.Regular)
         titleFont = New Font("Courier New", 14, FontStyle.Bold)
 
+        ' The page is laid out in points, as Mono's printer graphics place and measure text in
+        ' points whatever the page unit; the page settings are in hundredths of an inch.
+        e.Graphics.PageUnit = GraphicsUnit.Point
         page = PrintDocument.DefaultPageSettings
-        textArea = page.PaperSize.Height - page.Margins.Top - page.Margins.Bottom + 80
-        textWidth = page.PaperSize.Width - page.Margins.Left - page.Margins.Right + 80
-        marginX = page.Margins.Left - 40
-        marginY = page.Margins.Top - 40
+        textArea = (page.PaperSize.Height - page.Margins.Top - page.Margins.Bottom + 80) * 0.72
+        textWidth = (page.PaperSize.Width - page.Margins.Left - page.Margins.Right + 80) * 0.72
+        marginX = (page.Margins.Left - 40) * 0.72
+        marginY = (page.Margins.Top - 40) * 0.72
         page = Nothing
 
         ' In landscape the printable height and width trade places.
@@ -461,7 +464,7 @@ FinishedPasting:
 
         e.Graphics.DrawString(title, titleFont, Brushes.Black, r, printFormat)
 
-        e.Graphics.DrawLine(Pens.Black, marginX, marginY + 20, textWidth, marginY + 20)
+        e.Graphics.DrawLine(Pens.Black, marginX, marginY + 20 * 0.72!, textWidth, marginY + 20 * 0.72!)
 
         e.Graphics.DrawString(vbCrLf & vbCrLf & vbCrLf & Mid(PrintOut, g + 1), printFont, Brushes.Black, r, printFormat)
 

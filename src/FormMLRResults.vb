@@ -496,11 +496,14 @@ Public Class FormMLRResults
         Dim leftMargin As Integer
         Dim topMargin As Integer
 
+        ' The page is laid out in points, as Mono's printer graphics place and measure text in
+        ' points whatever the page unit; the page settings are in hundredths of an inch.
+        e.Graphics.PageUnit = GraphicsUnit.Point
         ' The printable area is widened by 40 on every side beyond the page margins.
-        printHeight = settings.PaperSize.Height - settings.Margins.Top - settings.Margins.Bottom + 80
-        printWidth = settings.PaperSize.Width - settings.Margins.Left - settings.Margins.Right + 80
-        leftMargin = settings.Margins.Left - 40
-        topMargin = settings.Margins.Top - 40
+        printHeight = (settings.PaperSize.Height - settings.Margins.Top - settings.Margins.Bottom + 80) * 0.72
+        printWidth = (settings.PaperSize.Width - settings.Margins.Left - settings.Margins.Right + 80) * 0.72
+        leftMargin = (settings.Margins.Left - 40) * 0.72
+        topMargin = (settings.Margins.Top - 40) * 0.72
 
         settings = Nothing
         Dim tempSize As Integer
@@ -520,7 +523,7 @@ Public Class FormMLRResults
         Dim f As New Font("Courier New", 14, FontStyle.Bold)
 
         e.Graphics.DrawString(t, f, Brushes.Black, printRectf, sf)
-        e.Graphics.DrawLine(Pens.Black, leftMargin, topMargin + 40, printWidth, topMargin + 40)
+        e.Graphics.DrawLine(Pens.Black, leftMargin, topMargin + 40 * 0.72!, printWidth, topMargin + 40 * 0.72!)
 
 
         ' Four leading blank lines move the body below the title and the rule drawn above it.
@@ -532,9 +535,9 @@ Public Class FormMLRResults
             End If
 
             ' Chart2 stays hidden and is drawn only here, so printing leaves the on-screen chart
-            ' and its highlight point untouched. Its position is fixed and not scaled to the paper
-            ' size.
-            Chart2.Printing.PrintPaint(e.Graphics, New Rectangle(375, 150, 400, 400))
+            ' and its highlight point untouched. Its position is fixed (in hundredths of an inch,
+            ' given in points) and not scaled to the paper size.
+            Chart2.Printing.PrintPaint(e.Graphics, New Rectangle(375 * 0.72, 150 * 0.72, 400 * 0.72, 400 * 0.72))
 
         End If
 

@@ -48,13 +48,16 @@ Public Class FormOWLSResults
         Dim rectPrintingArea As RectangleF
         Dim myStringFormat As StringFormat
         Dim marginLeftX, marginTopY As Integer ' coordinates of uppper left corner of printing area
+        ' The page is laid out in points, as Mono's printer graphics place and measure text in
+        ' points whatever the page unit; the page settings are in hundredths of an inch.
+        e.Graphics.PageUnit = GraphicsUnit.Point
         With PrintDocument.DefaultPageSettings ' obtain size of printig area taking orientation into account
             ' The area reaches 40 units past each margin. With margins of 100 and paper 850 wide,
-            ' the width is 730 and the left edge is 60.
-            stringHeight = .PaperSize.Height - .Margins.Top - .Margins.Bottom + 80
-            stringWidth = .PaperSize.Width - .Margins.Left - .Margins.Right + 80
-            marginLeftX = .Margins.Left - 40
-            marginTopY = .Margins.Top - 40
+            ' the width is 730 and the left edge is 60 hundredths: 526 and 43 points.
+            stringHeight = (.PaperSize.Height - .Margins.Top - .Margins.Bottom + 80) * 0.72
+            stringWidth = (.PaperSize.Width - .Margins.Left - .Margins.Right + 80) * 0.72
+            marginLeftX = (.Margins.Left - 40) * 0.72
+            marginTopY = (.Margins.Top - 40) * 0.72
         End With
         ' PaperSize keeps portrait dimensions, so height and width are swapped for landscape.
         If PrintDocument.DefaultPageSettings.Landscape = True Then
@@ -76,7 +79,7 @@ Public Class FormOWLSResults
         ' print header
         e.Graphics.DrawString(PrintText, myHeaderFont, Brushes.Black, rectPrintingArea, myStringFormat)
         ' draw a line
-        e.Graphics.DrawLine(Pens.Black, marginLeftX, marginTopY + 20, stringWidth, marginTopY + 20)
+        e.Graphics.DrawLine(Pens.Black, marginLeftX, marginTopY + 20 * 0.72!, stringWidth, marginTopY + 20 * 0.72!)
 
         ' The three line breaks leave room for the header above the body text. Mid is one-based,
         ' hence h + 1.

@@ -444,14 +444,17 @@ Public Class FormPredictionView
 
 
         'Calculate page Height, Width and margin
+        ' The page is laid out in points, as Mono's printer graphics place and measure text in
+        ' points whatever the page unit; the page settings are in hundredths of an inch.
+        e.Graphics.PageUnit = GraphicsUnit.Point
         With PrintDocument.DefaultPageSettings
             ' The print area is 80 units larger and shifted 40 up and left, so each margin shrinks
             ' by 40 hundredths of an inch.
-            areaHeight = .PaperSize.Height - .Margins.Top - .Margins.Bottom + 80
+            areaHeight = (.PaperSize.Height - .Margins.Top - .Margins.Bottom + 80) * 0.72
 
-            areaWidth = .PaperSize.Width - .Margins.Left - .Margins.Right + 80
-            areaLeft = .Margins.Left - 40
-            areaTop = .Margins.Top - 40
+            areaWidth = (.PaperSize.Width - .Margins.Left - .Margins.Right + 80) * 0.72
+            areaLeft = (.Margins.Left - 40) * 0.72
+            areaTop = (.Margins.Top - 40) * 0.72
 
 
         End With
@@ -486,16 +489,16 @@ Public Class FormPredictionView
 
         'draw the heading on the page
         e.Graphics.DrawString(HeadingText, printFont2, Brushes.Black, printArea, stringFormatting)
-        e.Graphics.DrawLine(Pens.Black, areaLeft, areaTop + 20, areaWidth, areaTop + 20)
+        e.Graphics.DrawLine(Pens.Black, areaLeft, areaTop + 20 * 0.72!, areaWidth, areaTop + 20 * 0.72!)
         'Draw the remainder of the page
         e.Graphics.DrawString(vbCrLf + vbCrLf + vbCrLf + Mid(PrintOut, j + 1),
                                        printFont, Brushes.Black, printArea, stringFormatting)
 
-        ' The plot is drawn only on the first page, at a fixed spot beside the text. PrintPlot
-        ' sizes Chart1 to the same 375 square.
+        ' The plot is drawn only on the first page, at a fixed spot beside the text, its hundredths
+        ' of an inch given in points. PrintPlot sizes Chart1 to a 375 square.
         If currentpage = 1 And PPrintPlot Then
             If PrintPlot() Then
-                Chart1.Printing.PrintPaint(e.Graphics, New Rectangle(375, 135, 375, 375))
+                Chart1.Printing.PrintPaint(e.Graphics, New Rectangle(375 * 0.72, 135 * 0.72, 375 * 0.72, 375 * 0.72))
             End If
         End If
         'Increment the charCount

@@ -683,13 +683,16 @@ bad_file:
         'and use the font's height to determine how many lines we can print on a page.
         'Otherwise if we have a new printer with higher resolution, this page will print it out larger
         'And most likely be off the page.
+        ' The page is laid out in points, as Mono's printer graphics place and measure text in
+        ' points whatever the page unit.
+        e.Graphics.PageUnit = GraphicsUnit.Point
         With PrintDocument.DefaultPageSettings
             ' Page settings are in hundredths of an inch, so the region reaches 0.4 inch past each
-            ' margin (-40 at the edge, +80 across).
-            PrintHeight = .PaperSize.Height - .Margins.Top - .Margins.Bottom + 80
-            PrintWidth = .PaperSize.Width - .Margins.Left - .Margins.Right + 80
-            LeftMargin = .Margins.Left - 40
-            TopMargin = .Margins.Top - 40
+            ' margin (-40 at the edge, +80 across); times 0.72 gives points.
+            PrintHeight = (.PaperSize.Height - .Margins.Top - .Margins.Bottom + 80) * 0.72
+            PrintWidth = (.PaperSize.Width - .Margins.Left - .Margins.Right + 80) * 0.72
+            LeftMargin = (.Margins.Left - 40) * 0.72
+            TopMargin = (.Margins.Top - 40) * 0.72
         End With
 
         ' PaperSize gives the sheet in portrait, so landscape swaps the two extents.
@@ -716,7 +719,7 @@ bad_file:
         'Print the heading
         e.Graphics.DrawString(printHead, PrintFontHead, Brushes.Black, Region, stringFormat)
 
-        e.Graphics.DrawLine(Pens.Black, LeftMargin, TopMargin + 20, PrintWidth, TopMargin + 20)
+        e.Graphics.DrawLine(Pens.Black, LeftMargin, TopMargin + 20 * 0.72!, PrintWidth, TopMargin + 20 * 0.72!)
 
         'Print the statistics
         e.Graphics.DrawString("" + vbCrLf + vbCrLf + vbCrLf + Mid(PrintOut, m + 1), printFont, Brushes.Black, Region, stringFormat)
@@ -726,7 +729,7 @@ bad_file:
             If PrintPlot() Then
                 ' Chart1 is a hidden copy drawn only for printing, so printing leaves the points
                 ' of the on-screen chart as they are.
-                Chart1.Printing.PrintPaint(e.Graphics, New Rectangle(375, 135, 375, 375))
+                Chart1.Printing.PrintPaint(e.Graphics, New Rectangle(375 * 0.72, 135 * 0.72, 375 * 0.72, 375 * 0.72))
             End If
         End If
 
