@@ -8,7 +8,7 @@ dotnet build tests/CalibrationSoftware.Tests.vbproj -nologo -v q
 runner=$(find "$HOME/.nuget/packages/xunit.runner.console" -path '*2.9.3/tools/net48/xunit.console.exe' | head -1)
 export MONO_IOMAP=all
 export HOME=$(mktemp -d)
-# The print dialog needs a printer even where the tests print to a preview.
+# The print tests print to the default printer, the cups-pdf stand-in; the print dialog needs one too.
 . "$top/stubs/printer.sh"
 printer_start
 if [ -z "$DISPLAY" ]; then

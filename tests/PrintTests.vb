@@ -1,4 +1,3 @@
-Imports System.Drawing.Printing
 Imports System.Reflection
 
 ''' <summary>
@@ -23,9 +22,9 @@ Public Class PrintTestsAround
 End Class
 
 ''' <summary>
-''' Each document prints through File > Print with a PreviewPrintController in place of the
-''' printer, so its pages are drawn as for a real print. The text a form prints is read back from
-''' the field its PrintPage draws from.
+''' Each document prints through File > Print to the default printer, the cups-pdf stand-in, and
+''' the text of the PDF it writes is read back with pdftotext; the text a form prints is also read
+''' from the field its PrintPage draws from.
 ''' </summary>
 Public Class PrintTests
     Implements IClassFixture(Of PrintTestsAround)
@@ -61,15 +60,36 @@ Public Class PrintTests
     End Function
 
     ''' <summary>
-    ''' File > Print on the active document, its dialogs answered by answer (OK by default);
-    ''' returns the number of pages printed.
+    ''' File > Print on the active document, its dialogs answered by answer (OK by default); waits
+    ''' for the PDF the printer writes and returns its text (OneSpace), each page ended by a form
+    ''' feed.
     ''' </summary>
-    Private Shared Function PrintActive(doc As PrintDocument, Optional answer As Action(Of Form) = Nothing) As Integer
-        Dim preview As New PreviewPrintController
-        doc.PrintController = preview
+    Private Shared Function PrintActive(Optional answer As Action(Of Form) = Nothing) As String
+        ' cups-pdf writes into the printing user's home, not the tests' scratch HOME.
+        Dim pdfs = Path.Combine(File.ReadLines("/etc/passwd").Select(Function(l) l.Split(":"c)).First(Function(u) u(0) = Environment.UserName)(5), "PDF")
+        Dim since = Date.Now
         UI.OnDialog(If(answer, Sub(f) Ok(f)))
         MyProject.Forms.FormMain.PrintToolStripMenuItem.PerformClick()
-        Return preview.GetPreviewPageInfo().Length
+        For i = 1 To 120
+            UI.Pump(0.5)
+            Dim pdf = If(Directory.Exists(pdfs), New DirectoryInfo(pdfs).GetFiles("*.pdf").FirstOrDefault(Function(f) f.LastWriteTime > since), Nothing)
+            If pdf IsNot Nothing AndAlso Run("lpstat", "-o") = "" Then
+                Dim text = Run("pdftotext", "-layout """ & pdf.FullName & """ -")
+                pdf.Delete()
+                Return OneSpace(text)
+            End If
+        Next
+        Throw New TimeoutException("No PDF was printed.")
+    End Function
+
+    Private Shared Function Run(command As String, args As String) As String
+        Dim p = Process.Start(New ProcessStartInfo(command, args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Return p.StandardOutput.ReadToEnd()
+    End Function
+
+    ''' <summary>Runs of blanks as one space: pdftotext spaces words by where they print.</summary>
+    Private Shared Function OneSpace(s As String) As String
+        Return Regex.Replace(s, "[ \t]+", " ").Trim(" "c)
     End Function
 
     Private Shared Function Field(form As Form, name As String) As Object
@@ -107,14 +127,15 @@ Public Class PrintTests
                    Next
                    made.SaveTheFile(file)
                    Dim opened As FormKValues = Document(fileName:=file)
-                   Assert.Equal(1, PrintActive(opened.PrintDocument))
+                   Dim pdf = PrintActive()
+                   Assert.Equal(1, Split(pdf, vbFormFeed).Length - 1)
                    Dim text = Field(opened, "PrintOut")
                    Assert.Contains("K  0        :      0.25", text)
                    For w = 1 To numWavelengths
                        Assert.Contains("(" & Wavelength(w).ToString.PadLeft(4) & ") : " & (w + 0.25).ToString("0.00").PadLeft(9), text)
                    Next
                    Assert.Contains("(SmpT) : " & (numKs - 2 + 0.25).ToString("0.00").PadLeft(9), text)
-                   Assert.Contains("(AmbT) : " & (numKs - 1 + 0.25).ToString("0.00").PadLeft(9), text)
+                   Assert.Contains("K 16 (AmbT) : 16.25", pdf)
                    opened.Close()
                    made.Close()
                End Sub)
@@ -125,7 +146,7 @@ Public Class PrintTests
         Dim file = Path.Combine(folder, "c.zcn")
         UI.Run(Sub()
                    Dim made As FormConFile = Document("Con")
-                   For r = 0 To 39
+                   For r = 0 To 59
                        made.InsertToolStripMenuItem.PerformClick()
                        For c = 1 To 12
                            made.Spread.Rows(r).Cells(c).Value = r + c / 100
@@ -137,12 +158,16 @@ Public Class PrintTests
                    ' from there.
                    Dim rests As New List(Of String)
                    AddHandler opened.PrintDocument.PrintPage, Sub(s, e) If e.HasMorePages Then rests.Add(Field(opened, "PrintOut").Substring(Field(opened, "f") - 2))
-                   Assert.True(PrintActive(opened.PrintDocument) > 1)
+                   Dim pdf = PrintActive()
+                   Assert.True(Split(pdf, vbFormFeed).Length > 2)
                    ' The break falls just before or just after a line's CRLF.
                    Assert.All(rests, Sub(r) Assert.True(r.StartsWith(vbCrLf) OrElse r.Substring(2).TrimStart(" "c).StartsWith(vbCrLf), r))
                    Dim text = Field(opened, "PrintOut")
-                   Assert.Contains("Sample ID: 40" & vbCrLf & String.Concat(Enumerable.Range(1, 6).Select(Function(c) " CON " & c & "   ")) & vbCrLf & "39.0100  39.0200", text)
-                   Assert.Contains("CON 12   " & vbCrLf & "39.0700  39.0800  39.0900  39.1000  39.1100  39.1200", text)
+                   Assert.Contains("Sample ID: 60" & vbCrLf & String.Concat(Enumerable.Range(1, 6).Select(Function(c) " CON " & c & "   ")) & vbCrLf & "59.0100  59.0200", text)
+                   Assert.Contains("CON 12   " & vbCrLf & "59.0700  59.0800  59.0900  59.1000  59.1100  59.1200", text)
+                   ' Every sample once and in order, up to the last line.
+                   Assert.Equal(Enumerable.Range(1, 60).Select(Function(i) "Sample ID: " & i), Regex.Matches(pdf, "Sample ID: \d+").Cast(Of Match).Select(Function(m) m.Value))
+                   Assert.Contains("59.0700 59.0800 59.0900 59.1000 59.1100 59.1200", pdf)
                    opened.Close()
                    made.Close()
                End Sub)
@@ -153,19 +178,20 @@ Public Class PrintTests
         Dim file = Path.Combine(folder, "s.zst")
         UI.Run(Sub()
                    Dim made As FormStats = Document("Stats")
-                   For r = 0 To 9
+                   For r = 0 To 39
                        made.Spread.Rows(r).Cells(0).Value = "ID" & r
                        made.Spread.Rows(r).Cells(1).Value = r
                        made.Spread.Rows(r).Cells(2).Value = r + 0.5
                    Next
                    made.SaveTheFile(file)
                    Dim opened As FormStats = Document(fileName:=file)
-                   Assert.Equal(1, PrintActive(opened.PrintDocument))
+                   Dim pdf = PrintActive()
                    Dim text = Field(opened, "PrintOut")
                    Assert.Equal(opened.txtStats.Text, text)
-                   Assert.StartsWith("Samples Used      :  10", text)
+                   Assert.StartsWith("Samples Used      :  40", text)
                    Assert.Contains("* Veldevex recommends that only" & vbCrLf & "*  a bias adjustment be made.", text)
-                   Assert.Equal(Enumerable.Range(0, 10).Select(Function(r) r + 0.5), opened.Chart1.Series("Series1").Points.Select(Function(p) p.YValues(0)))
+                   Assert.Contains(OneSpace(Split(text.TrimEnd(), vbCrLf).Last()), pdf)
+                   Assert.Equal(Enumerable.Range(0, 40).Select(Function(r) r + 0.5), opened.Chart1.Series("Series1").Points.Select(Function(p) p.YValues(0)))
                    opened.Close()
                    made.Close()
                End Sub)
@@ -179,16 +205,28 @@ Public Class PrintTests
                    made.Spread.Rows(1).Cells(0).Value = "WHEAT"
                    made.Spread.Rows(1).Cells(1).Value = True
                    made.Spread.Rows(1).Cells(14).Value = 31.5
+                   made.Spread.Rows(2).Cells(0).Value = "OATS"
+                   made.Spread.Rows(3).Cells(0).Value = "RYE"
+                   ' Products 0 to 2 each with constituent 1, named in its dialog.
+                   UI.OnDialog(Sub(f)
+                                   CType(f, FormConstituentEdit).txtName.Text = "PROTEIN"
+                                   Ok(f)
+                               End Sub)
+                   For r = 1 To 3
+                       GetType(FormBackup101).GetMethod("CellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(made, {made.Spread, New DataGridViewCellEventArgs(2, r)})
+                   Next
                    made.SaveTheFile(file)
                    Dim opened As FormBackup101 = Document(fileName:=file)
-                   PrintActive(opened.PrintDocument)
+                   Dim pdf = PrintActive()
                    Dim text = Field(opened, "printOut")
                    Assert.StartsWith("Switch # 0<B><crlf>Upper Level : 0.00<crlf>", text)
                    Assert.Contains("Product # 0 WHEAT (enabled)<B><crlf>Point A : 0<crlf>", text)
                    Assert.Contains("Hi ATmp : 31.50<crlf>", text)
+                   Assert.EndsWith("Low Value  :     0.00<crlf> <crlf>", text)
+                   Assert.Contains("Low Value : 0.00", pdf.Substring(pdf.IndexOf("Product # 2 RYE")))
                    ' A name typed in the grid prints without saving first.
                    opened.Spread.Rows(2).Cells(0).Value = "BARLEY"
-                   PrintActive(opened.PrintDocument)
+                   PrintActive()
                    Assert.Contains("Product # 1 BARLEY<B>", Field(opened, "printOut"))
                    FileManager(opened.FileIndex).Dirty = False
                    opened.Close()
@@ -203,7 +241,9 @@ Public Class PrintTests
                    Directory.CreateDirectory(folder)
                    Environment.CurrentDirectory = folder
                    mlrPointer = ODFile("M.ZOD", 20, 1)
-                   ' As the reduce setup leaves it: con 1 on OD 1, OD 2 and OD 3, two tumbles.
+                   ' As Reduce and the reduce setup leave it: not cancelled, con 1 on OD 1, OD 2
+                   ' and OD 3, two tumbles.
+                   mlrCancelled = False
                    ReDim IDList(0)
                    For i = 1 To 12
                        ConOptions(i) = (i = 1)
@@ -219,12 +259,14 @@ Public Class PrintTests
                    Dim view As FormMLRResults = MyProject.Forms.FormMain.ActiveMdiChild
                    ' Print makes sure the save folder exists.
                    SaveDirectory = folder & Path.DirectorySeparatorChar
-                   Assert.Equal(3, PrintActive(view.PrintDocument, Sub(f)
-                                                                       If TypeOf f Is FormMLRPrintOptions Then CType(f, FormMLRPrintOptions).Opt2.Checked = True
-                                                                       Ok(f)
-                                                                   End Sub))
+                   Dim pdf = PrintActive(Sub(f)
+                                             If TypeOf f Is FormMLRPrintOptions Then CType(f, FormMLRPrintOptions).Opt2.Checked = True
+                                             Ok(f)
+                                         End Sub)
+                   Assert.Equal(3, Split(pdf, vbFormFeed).Length - 1)
                    Assert.Equal(cResults(1).tr(2).numSamples, view.Chart2.Series("Series1").Points.Count)
                    Assert.Contains("K  1 ( 893) : " & FormatNumber(cResults(1).tr(2).KFile.Ks(1), 2, , , TriState.False).PadLeft(9), cResults(1).tr(2).Results)
+                   Assert.Contains(OneSpace(Split(cResults(1).tr(2).Results.TrimEnd(), vbCrLf).Last()), Split(pdf, vbFormFeed)(2))
                    view.Close()
                End Sub)
     End Sub
@@ -241,7 +283,7 @@ Public Class PrintTests
                    kv.Close()
                    ' Data > Predict on the OD document, with the Ks chosen through the setup's file
                    ' dialog.
-                   predPointer = ODFile(Path.Combine(folder, "p.zod"), 12, 2)
+                   predPointer = ODFile(Path.Combine(folder, "p.zod"), 30, 2)
                    Dim askedForKs = False
                    UI.OnDialog(Sub(f)
                                    If TypeOf f Is FormPredictionSetup AndAlso Not askedForKs Then
@@ -255,11 +297,14 @@ Public Class PrintTests
                                End Sub)
                    MyProject.Forms.FormPredictionSetup.ShowDialog()
                    Dim view As FormPredictionView = MyProject.Forms.FormMain.ActiveMdiChild
-                   Assert.Equal(1, PrintActive(view.PrintDocument))
+                   Dim pdf = PrintActive()
+                   Assert.True(Split(pdf, vbFormFeed).Length > 2)
                    Dim text = Field(view, "printOut")
-                   Assert.StartsWith("Constituent 1 predicted by " & ks & vbCrLf & vbCrLf & "Samples Used      :  12", text)
-                   Assert.Contains(vbCrLf & "S12   " & Format(SampleFiles(FileManager(predPointer).sIndex).SampleArray(12).Con(1), "##0.000").PadRight(10), text)
-                   Assert.Equal(12, view.Chart1.Series("Series1").Points.Count)
+                   Assert.StartsWith("Constituent 1 predicted by " & ks & vbCrLf & vbCrLf & "Samples Used      :  30", text)
+                   Dim last = "S30   " & Format(SampleFiles(FileManager(predPointer).sIndex).SampleArray(30).Con(1), "##0.000").PadRight(10)
+                   Assert.Contains(vbCrLf & last, text)
+                   Assert.Contains(OneSpace(last), pdf)
+                   Assert.Equal(30, view.Chart1.Series("Series1").Points.Count)
                    view.Close()
                End Sub)
     End Sub
@@ -276,14 +321,18 @@ Public Class PrintTests
                    owls.Show()
                    owls.txtPredFile.Text = acc
                    owls.txtRepeatFile.Text = rep
-                   owls.minFilters.Value = 15
+                   ' The 10 best of 14 and of 15 filters by each of the three rankings: 60 entries.
+                   owls.minFilters.Value = 14
+                   owls.maxFilters.Value = 15
                    owls.btnStart.PerformClick()
                    Dim view = MyProject.Forms.FormOWLSResults
-                   PrintActive(view.PrintDocument)
+                   Dim pdf = PrintActive()
                    Dim text = Field(view, "PrintOut")
                    Assert.Equal(owlText, text)
                    Assert.Contains("Calibration File: " & FileManager(OWLIndex).Name, text)
                    Assert.Contains("Best 15 Filter Calibration Results:", text)
+                   Assert.Equal(60, Regex.Matches(pdf, "\d+ Filters: ").Count)
+                   Assert.Contains(OneSpace(Split(text.TrimEnd(), vbCrLf).Last()), pdf)
                    ' Left open: under Mono, closing this window (shown before it becomes an MDI
                    ' child) takes the main window with it.
                End Sub)
