@@ -333,8 +333,15 @@ Public Class PrintTests
                    Assert.Contains("Best 15 Filter Calibration Results:", text)
                    Assert.Equal(60, Regex.Matches(pdf, "\d+ Filters: ").Count)
                    Assert.Contains(OneSpace(Split(text.TrimEnd(), vbCrLf).Last()), pdf)
-                   ' Left open: under Mono, closing this window (shown before it becomes an MDI
-                   ' child) takes the main window with it.
+                   ' Closing the results leaves the main window, with nothing sent to the closed form.
+                   Dim stray As Exception = Nothing
+                   Dim record As Threading.ThreadExceptionEventHandler = Sub(s, e) stray = e.Exception
+                   AddHandler Application.ThreadException, record
+                   view.Close()
+                   UI.Pump(1)
+                   RemoveHandler Application.ThreadException, record
+                   Assert.Null(stray)
+                   Assert.True(MyProject.Forms.FormMain.Visible)
                End Sub)
     End Sub
 End Class
