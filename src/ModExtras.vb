@@ -178,6 +178,8 @@ Module ModGlobals
         ieee(2) = ms(offset + 2)
         ieee(3) = ms(offset + 3)
         exponent = ieee(3)
+        ' MBF writes zero as an exponent byte of 0, whatever the mantissa.
+        If exponent = 0 Then Return 0
         ' The 24 accounts for reading the mantissa as a 24-bit integer instead of a fraction below
         ' 1.
         exponent = exponent - &H80 - 24

@@ -121,11 +121,14 @@ Public Class ODChartTests
         IO.Directory.CreateDirectory(dir)
         Dim captions As New List(Of String)
         UI.Run(Sub()
+                   ' The main window sets numWavelengths before the file is built.
+                   Dim chart = NewChart()
                    Dim data As New List(Of Byte)
                    For Each id In {"S-1" & New String(Chr(0), 9), "SAMPLE 2    "}
                        data.AddRange(Text.Encoding.ASCII.GetBytes(id))
                        For j = 1 To numWavelengths
-                           data.AddRange(Mbf(CSng(j / 8 - data.Count)))
+                           ' The first OD is MBF zero: an exponent byte of 0.
+                           data.AddRange(If(data.Count = 12, New Byte(3) {}, Mbf(CSng(j / 8 - data.Count))))
                        Next
                        data.AddRange(Mbf(24.5F))
                        data.AddRange(Mbf(-3.25F))
@@ -134,7 +137,6 @@ Public Class ODChartTests
                    data.Add(0)
                    IO.File.WriteAllBytes(dir & "/odd.dt1", data.ToArray())
 
-                   Dim chart = NewChart()
                    chart.Import(dir & "/old.dt1")
                    Dim sf = Samples(chart)
                    Assert.Equal(2, sf.numSamples)
@@ -143,7 +145,7 @@ Public Class ODChartTests
                    ' wrong place shows.
                    Dim record = 12 + 4 * (numWavelengths + 2)
                    For j = 1 To numWavelengths
-                       Assert.Equal(j / 8 - (12 + 4 * (j - 1)), sf.SampleArray(1).OD(j))
+                       Assert.Equal(If(j = 1, 0, j / 8 - (12 + 4 * (j - 1))), sf.SampleArray(1).OD(j))
                        Assert.Equal(j / 8 - (record + 12 + 4 * (j - 1)), sf.SampleArray(2).OD(j))
                    Next
                    Assert.Equal({24.5, -3.25}, {sf.SampleArray(2).Temp(1), sf.SampleArray(2).Temp(2)})
@@ -152,6 +154,8 @@ Public Class ODChartTests
                    Assert.Equal("", FileManager(chart.FileIndex).Name)
                    Assert.True(FileManager(chart.FileIndex).Dirty)
                    Assert.Equal(2, chart.plotted)
+                   FormODGrid.SaveTheFile(chart.FileIndex, False, dir & "/old.zod")
+                   Assert.Equal("0", IO.File.ReadAllLines(dir & "/old.zod")(0).Split(vbTab)(1))
                    Discard(chart)
 
                    UI.OnDialog(Sub(f)
