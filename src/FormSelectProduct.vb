@@ -36,7 +36,7 @@ Public Class FormSelectProduct
             Dim strTemp As String = ""
             Select Case "101"
                 Case "101"
-                    strTemp = cProds101(i).pname
+                    strTemp = cProds101(i).pname.Trim(Chr(0))
                 Case "50"
                     ' cProds101 is indexed by i, the others by i - 1.
                     strTemp = TrimWhitespace(cProds50(i - 1).pname & "")

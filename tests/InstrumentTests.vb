@@ -194,7 +194,7 @@ Public Class InstrumentTests
                           End Function, SaveAs(fileName))
                    Dim grid = NewODGrid(main)
                    Collect(grid, "P1")
-                   Assert.StartsWith("Product #3 : WHEAT", listed(3))
+                   Assert.Equal({"Product #0 : <EMPTY>", "Product #3 : WHEAT"}, {listed(0), listed(3)})
                    Dim s = SampleFiles(FileManager(grid.FileIndex).sIndex).SampleArray(1)
                    Dim protein = (1.5 + 2 * s.OD(1) - 0.5 * s.OD(14) + 0.125 * s.Temp(1)) * 1.25 - 0.25
                    Dim moisture = 10 + 0.25 * s.Temp(2)
@@ -203,6 +203,25 @@ Public Class InstrumentTests
                    Assert.Equal((protein + moisture) / 2, s.Pred(3), 9)
                    Assert.Equal("PROTEIN = " & FormatNumber(protein, 1), shown)
                    Assert.True(File.Exists(fileName))
+                   Assert.Equal(0, unexpected)
+
+                   ' A blank product is refused with the program's message; then Cancel, as it offers.
+                   Dim refused = "Selected product is empty.  Select another product or choose Cancel", tried As Boolean
+                   Answer(Reply("Predict a product from the instrument", "Yes"), Reply(refused, "OK"), Reply("Save this sample?", "No"),
+                          Function(f)
+                              If Not TypeOf f Is FormSelectProduct Then Return False
+                              Dim chooser = DirectCast(f, FormSelectProduct)
+                              If Not tried Then
+                                  tried = True
+                                  chooser.ProdList.SelectedIndex = 0
+                                  chooser.OK_Button.PerformClick()
+                              ElseIf messages.Contains(refused) Then
+                                  chooser.Cancel_Button.PerformClick()
+                              End If
+                              Return True
+                          End Function)
+                   Collect(grid, "P2")
+                   Assert.Contains(refused, messages)
                    grid.Close()
                    Assert.Equal(0, unexpected)
                End Sub)
