@@ -71,6 +71,9 @@ Public Class FormMLRSetup
             lstFilters.Items.Add("AmbT", True)
         End If
 
+        ' Setting the value the box already holds leaves Mono's NumericUpDown deaf to the first
+        ' typed edit, so the 0 is set as a change.
+        numTumble.Value = 1
         numTumble.Value = 0
         chkFast.Checked = False
 

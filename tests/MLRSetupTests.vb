@@ -42,6 +42,8 @@ Public Class MLRSetupTests
         Dim folder = TempFolder()
         UI.Run(Sub()
                    Dim grid = OpenODDocument(folder)
+                   ' A setup form opened for the first time, as after the program starts.
+                   MyProject.Forms.FormMLRSetup = Nothing
                    Dim answered As Boolean = False
                    UI.OnDialog(Sub(f)
                                    If TypeOf f Is FormMLRSetup AndAlso Not answered Then
@@ -51,7 +53,8 @@ Public Class MLRSetupTests
                                        For i = 0 To d.lstFilters.Items.Count - 1
                                            d.lstFilters.SetItemChecked(i, i < 2)
                                        Next
-                                       d.numTumble.Value = 1
+                                       ' Typed into the box, not set with its arrows.
+                                       d.numTumble.Controls.OfType(Of TextBox).Single().Text = "2"
                                        d.OK_Button.PerformClick()
                                    ElseIf f.GetType().Name.Contains("MessageBox") Then
                                        ' "File must be saved before reduction. ... save it now?"
@@ -64,7 +67,7 @@ Public Class MLRSetupTests
                    grid.Close()
                End Sub)
         Dim kFiles = Directory.GetFiles(folder, "*.ks1").Select(Function(n) Path.GetFileName(n)).OrderBy(Function(n) n).ToArray()
-        Assert.Equal({"run-Con1Tum0.ks1", "run-Con1Tum1.ks1"}, kFiles)
+        Assert.Equal({"run-Con1Tum0.ks1", "run-Con1Tum1.ks1", "run-Con1Tum2.ks1"}, kFiles)
         For Each name In Directory.GetFiles(folder, "*.ks1")
             ' Line 0 is numKs - 1, then five lines per wavelength and temperature, then the Ks.
             Dim lines = File.ReadAllLines(name)
