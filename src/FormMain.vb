@@ -951,8 +951,14 @@ Public Class FormMain
         Try
             ' The help file is looked up in the current working directory, which is not
             ' necessarily the program's folder.
-            Debug.WriteLine("Looking for help file: " & System.IO.Directory.GetCurrentDirectory() + IO.Path.DirectorySeparatorChar + "ZX-101RZ.html")
-            Process.Start(System.IO.Directory.GetCurrentDirectory() + IO.Path.DirectorySeparatorChar + "ZX-101RZ.html")
+            Dim helpFile As String = System.IO.Directory.GetCurrentDirectory() + IO.Path.DirectorySeparatorChar + "ZX-101RZ.html"
+            Debug.WriteLine("Looking for help file: " & helpFile)
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then
+                Process.Start(helpFile)
+            Else
+                ' Mono's Process.Start would try to run the page itself; the desktop's opener shows it.
+                Process.Start("xdg-open", """" & helpFile & """")
+            End If
         Catch
             MsgBox("Unable to load Help file. Please consult the Calibration Software Manual for assistance.", MsgBoxStyle.Exclamation, "Error")
         End Try

@@ -124,4 +124,38 @@ Public Class DialogsTests
                    Assert.Equal("", MyProject.Forms.FormLoadKs.txtKFile1.Text)
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub HelpContentsHandsThePageToTheDesktopsOpener()
+        ' Given no display, xdg-open hands a page to BROWSER: here a script noting its argument, so
+        ' no browser is left running.
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "help-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        IO.File.WriteAllText(dir & "/browser", "#!/bin/sh" & vbLf & "echo ""$1"" > " & dir & "/o && mv " & dir & "/o " & dir & "/opened" & vbLf)
+        Process.Start("chmod", "+x " & dir & "/browser").WaitForExit()
+        Environment.SetEnvironmentVariable("BROWSER", dir & "/browser")
+        ' Run in the program's folder, where the page lies, as start.sh runs it (the tests' folder
+        ' holds a copy).
+        Dim cwd = Environment.CurrentDirectory
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        Dim captions As New List(Of String)
+        UI.Run(Sub()
+                   UI.OnDialog(Sub(f)
+                                   captions.Add(f.Text)
+                                   f.Close()
+                               End Sub)
+                   ' Only the opener goes without: the program is already on the display.
+                   Dim display = Environment.GetEnvironmentVariable("DISPLAY")
+                   Environment.SetEnvironmentVariable("DISPLAY", Nothing)
+                   MyProject.Forms.FormMain.ContentsToolStripMenuItem.PerformClick()
+                   Environment.SetEnvironmentVariable("DISPLAY", display)
+                   Dim deadline = Now.AddSeconds(20)
+                   Do Until IO.File.Exists(dir & "/opened") OrElse Now > deadline
+                       UI.Pump(0.2)
+                   Loop
+               End Sub)
+        Environment.CurrentDirectory = cwd
+        Assert.Empty(captions)
+        Assert.Equal(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ZX-101RZ.html"), IO.File.ReadAllText(dir & "/opened").Trim())
+    End Sub
 End Class
