@@ -39,7 +39,6 @@ Partial Class FormSelectProduct
         '
         'OK_Button
         '
-        Me.OK_Button.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.OK_Button.Location = New System.Drawing.Point(25, 168)
         Me.OK_Button.Name = "OK_Button"
         Me.OK_Button.Size = New System.Drawing.Size(67, 23)

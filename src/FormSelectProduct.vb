@@ -7,8 +7,8 @@ Public Class FormSelectProduct
 
         If isEmpty(ProdList.SelectedIndex + 1) = True Then
             MsgBox("Selected product is empty.  Select another product or choose Cancel", MsgBoxStyle.Exclamation, "Error")
-            ' OK_Button's DialogResult is Cancel, so None must be set here to keep the dialog
-            ' open.
+            ' None keeps the dialog open for another choice. OK_Button has no DialogResult of its
+            ' own: under Mono a button's result closes a dialog before its Click handler runs.
             Me.DialogResult = Windows.Forms.DialogResult.None
         Else
             ' Stored 1-based, so the row "Product #3" gives 4.

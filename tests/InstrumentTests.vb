@@ -206,7 +206,7 @@ Public Class InstrumentTests
                    Assert.Equal(0, unexpected)
 
                    ' A blank product is refused with the program's message; then Cancel, as it offers.
-                   Dim refused = "Selected product is empty.  Select another product or choose Cancel", tried As Boolean
+                   Dim refused = "Selected product is empty.  Select another product or choose Cancel", tried, offeredAgain As Boolean
                    Answer(Reply("Predict a product from the instrument", "Yes"), Reply(refused, "OK"), Reply("Save this sample?", "No"),
                           Function(f)
                               If Not TypeOf f Is FormSelectProduct Then Return False
@@ -216,12 +216,14 @@ Public Class InstrumentTests
                                   chooser.ProdList.SelectedIndex = 0
                                   chooser.OK_Button.PerformClick()
                               ElseIf messages.Contains(refused) Then
+                                  offeredAgain = True
                                   chooser.Cancel_Button.PerformClick()
                               End If
                               Return True
                           End Function)
                    Collect(grid, "P2")
                    Assert.Contains(refused, messages)
+                   Assert.True(offeredAgain)
                    grid.Close()
                    Assert.Equal(0, unexpected)
                End Sub)
