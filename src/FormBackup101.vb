@@ -731,7 +731,7 @@ trt2:
         PrintProduct = ""
         Dim userK(32) As Double
         With Prods(index)
-            name = TrimWhitespace(.pname)
+            name = TrimWhitespace(.pname & "")
             ' Products and constituents without a name are left out of the report.
             If name = "" Or name = Nothing Then Exit Function
             PrintProduct &= "Product # " & index - 1 & " " & name
@@ -746,7 +746,7 @@ trt2:
             PrintProduct &= "Hi ATmp : " & FormatNumber(.hi_atemp, 2, , , TriState.False) & "<crlf>"
             PrintProduct &= "Lo ATmp : " & FormatNumber(.lo_atemp, 2, , , TriState.False) & "<crlf>"
             For PT = 1 To 4
-                name = TrimWhitespace(.con(PT).cname)
+                name = TrimWhitespace(.con(PT).cname & "")
                 If name = "" Or name = Nothing Then Continue For
                 PrintProduct &= vbTab & "Constituent # " & PT & " " & name
                 If (.enable_flags And (1 << (PT - 1))) Then PrintProduct &= " (enabled)"

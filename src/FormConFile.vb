@@ -497,7 +497,7 @@ PROC_ERR:
                     PasteCon(Lines(line))
                 Else
                     If Spread.CurrentCell.ColumnIndex > 0 Then
-                        Spread.CurrentCell.Value = Val(Lines(0))
+                        Spread.CurrentCell.Value = Val(Lines(0).Replace(",", ""))
                     Else
                         Spread.CurrentCell.Value = Lines(0)
                     End If

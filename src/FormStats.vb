@@ -893,9 +893,9 @@ bad_file:
 
             'Seperate the lines
             copiedText = Clipboard.GetText()
-            ' Splitting on CR alone leaves the LF of each CRLF at the start of the next piece. A
-            ' trailing CR gives an empty last piece, which PasteCells ignores.
-            allLines = copiedText.Split(Chr(13))
+            ' Rows end in CRLF (Windows) or LF alone (Mono). A trailing line break gives an empty
+            ' last piece, which PasteCells ignores.
+            allLines = copiedText.Replace(vbCrLf, vbLf).Split(Chr(10))
 
             'Paste them in a line at a time
             pCol = Spread.CurrentCell.ColumnIndex
@@ -936,8 +936,8 @@ bad_file:
                         If h = 0 Then
                             Spread.Rows(pRow).Cells(h).Value = cols(g)
                         Else
-                            ' There is no comma replacement here, so Val reads "1,5" as 1.
-                            Spread.Rows(pRow).Cells(h).Value = Val(cols(g))
+                            ' Digit grouping ("1,234.500") is dropped before Val.
+                            Spread.Rows(pRow).Cells(h).Value = Val(cols(g).Replace(",", ""))
                         End If
                         a(h + 1, pRow + 1) = True
                         If pRow + 1 > maxRow Then maxRow = pRow + 1

@@ -252,6 +252,64 @@ Public Class FilesTests
     End Sub
 
     <Fact>
+    Public Sub StatisticsPasteOfSeveralRowsPutsEachInItsOwnRow()
+        UI.Run(Sub()
+                   Start()
+                   Answer()
+                   Dim doc As FormStats = NewDoc("NewStatsFile")
+                   For r = 0 To 1
+                       Edit(doc.Spread, 0, r, "S" & r)
+                       Edit(doc.Spread, 1, r, CStr(10 + r))
+                       Edit(doc.Spread, 2, r, CStr(10.4 + r))
+                   Next
+                   doc.Spread.ClearSelection()
+                   doc.Spread.Rows(0).Selected = True
+                   doc.Spread.Rows(1).Selected = True
+                   MyProject.Forms.FormMain.CopyToolStripMenuItem.PerformClick()
+                   doc.Spread.CurrentCell = doc.Spread(0, 3)
+                   MyProject.Forms.FormMain.PasteToolStripMenuItem.PerformClick()
+                   ' Text with CRLF line breaks, as Windows copies it, pastes the same.
+                   Clipboard.SetText("S0" & vbTab & "10" & vbTab & "10.4" & vbCrLf & "S1" & vbTab & "11" & vbTab & "11.4" & vbCrLf)
+                   doc.Spread.CurrentCell = doc.Spread(0, 6)
+                   MyProject.Forms.FormMain.PasteToolStripMenuItem.PerformClick()
+                   For Each r In {3, 6}
+                       Assert.Equal({"S0", "10", "10.4", "S1", "11", "11.4"},
+                                    {r, r + 1}.SelectMany(Function(row) {0, 1, 2}.Select(Function(c) CStr(doc.Spread(c, row).Value))).ToArray())
+                   Next
+                   FileManager(doc.FileIndex).Dirty = False
+                   doc.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NumbersOfAThousandAndMoreCopiedAndPastedKeepTheirValue()
+        UI.Run(Sub()
+                   Start()
+                   Answer()
+                   Dim stats As FormStats = NewDoc("NewStatsFile")
+                   Edit(stats.Spread, 0, 0, "S1")
+                   Edit(stats.Spread, 1, 0, "1234.5")
+                   CopyPaste(stats.Spread, 1, 0, 2, 0)
+                   stats.SaveTheFile(IO.Path.Combine(Folder("grouped"), "f.zst"))
+                   stats.Close()
+                   stats = Reopen()
+                   Assert.Equal(1234.5, CDbl(stats.Spread(2, 0).Value))
+                   stats.Close()
+
+                   Dim con As FormConFile = NewDoc("NewConFile")
+                   con.InsertToolStripMenuItem.PerformClick()
+                   Edit(con.Spread, 0, 0, "S1")
+                   Edit(con.Spread, 5, 0, "1234.5")
+                   CopyPaste(con.Spread, 5, 0, 6, 0)
+                   con.SaveTheFile(IO.Path.Combine(Folder("grouped"), "f.zcn"))
+                   con.Close()
+                   con = Reopen()
+                   Assert.Equal(1234.5, CDbl(con.Spread(6, 0).Value))
+                   con.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub BackupKeepsSwitchConstituentAndCurrentEditsWithItsName()
         UI.Run(Sub()
                    Dim main = Start()

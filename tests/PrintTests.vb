@@ -235,6 +235,24 @@ Public Class PrintTests
     End Sub
 
     <Fact>
+    Public Sub NewBackupPrintsItsSwitchesThenTheProductsNamed()
+        UI.Run(Sub()
+                   Dim made As FormBackup101 = Document("Backup")
+                   Dim pdf = PrintActive()
+                   Assert.Contains("Switch # 0", pdf)
+                   Assert.DoesNotContain("Product #", pdf)
+                   made.Spread.Rows(1).Cells(0).Value = "WHEAT"
+                   made.Spread.Rows(2).Cells(0).Value = "OATS"
+                   pdf = PrintActive()
+                   Assert.Contains("Product # 0 WHEAT", pdf)
+                   Assert.Contains("Product # 1 OATS", pdf)
+                   Assert.DoesNotContain("Product # 2", pdf)
+                   FileManager(made.FileIndex).Dirty = False
+                   made.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub MLRResultsPrintAPageForEachTumbleWithItsPlot()
         UI.Run(Sub()
                    ' The reduction writes its K files under the OD file's name upper-cased.
