@@ -101,9 +101,10 @@ SkipQuestions:
       If (take5count > 0) And (take5count < 5) Then
         ' While a take-5 run is in progress, the last character is replaced with the next repeat
         ' number. For example, "ABC-1" becomes "ABC-2". At a count of 0 or 5 the box is cleared
-        ' instead.
+        ' instead, and the next ID starts a new run.
         txtID.Text = txtID.Text.Substring(0, txtID.Text.Length - 1) & take5count + 1
       Else
+        take5count = 0
         txtID.Text = ""
       End If
     Else

@@ -75,7 +75,7 @@ Public Class FormCurrentSettings
             Spread.Rows(numWavelengths + 1 - 1).HeaderCell.Value = "Tmp"
             Spread.Rows(numWavelengths + 1 - 1).Resizable = DataGridViewTriState.False
             Spread.Rows(numWavelengths + 1 - 1).Cells(0).Value = KsToEdit(i)
-            Spread.Rows(numWavelengths + 1 - 1).Cells(1).Value = KsToEdit(i)
+            Spread.Rows(numWavelengths + 1 - 1).Cells(1).Value = 0
             Spread.Rows(numWavelengths + 2 - 1).HeaderCell.Value = "Dark"
             Spread.Rows(numWavelengths + 2 - 1).Resizable = DataGridViewTriState.False
             ' Dark takes the entry after that one, numWavelengths + 2.

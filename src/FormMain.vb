@@ -949,9 +949,9 @@ Public Class FormMain
 
     Private Sub ContentsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ContentsToolStripMenuItem.Click
         Try
-            ' The help file is looked up in the current working directory, which is not
-            ' necessarily the program's folder.
-            Dim helpFile As String = System.IO.Directory.GetCurrentDirectory() + IO.Path.DirectorySeparatorChar + "ZX-101RZ.html"
+            ' The help file lies in the program's folder; the working directory moves with the file
+            ' dialogs.
+            Dim helpFile As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ZX-101RZ.html")
             Debug.WriteLine("Looking for help file: " & helpFile)
             If Environment.OSVersion.Platform = PlatformID.Win32NT Then
                 Process.Start(helpFile)

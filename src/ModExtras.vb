@@ -98,11 +98,11 @@ Module ModFileManager
                     isCollecting = -1
                     FormCollect.Close()
                 End If
-                .Dirty = False
-                .Name = ""
-                .Type = ""
-                .InUse = False
             End If
+            .Dirty = False
+            .Name = ""
+            .Type = ""
+            .InUse = False
         End With
     End Sub
     ''' <summary>
@@ -219,6 +219,7 @@ Module ModGlobals
         ieee(6) = ms(offset + 6)
         ieee(7) = ms(offset + 7)
         exponent = ieee(7)
+        If exponent = 0 Then Return 0
         exponent = exponent - &H80 - 56
         exponent = 2 ^ exponent
         If (ieee(6) And &H80) Then

@@ -300,8 +300,8 @@ Module ModOD
                 ' 2nd 23
                 'Dark 24
 
-                WaveNumber(860) = 1
-                WaveNumber(877) = 2
+                WaveNumber(810) = 1
+                WaveNumber(860) = 2
                 WaveNumber(893) = 3
                 WaveNumber(910) = 4
                 WaveNumber(920) = 5
@@ -435,7 +435,8 @@ Module ModOD
             Return success
         End If
         ' Any line whose column count differs from ODFileSize is widened to ODFileSize() + 21
-        ' elements so the indexed reads below stay in range. The added entries are Nothing.
+        ' elements so the indexed reads below stay in range. The added entries are Nothing, read as
+        ' empty text.
         If UBound(temp) <> ODFileSize() - 1 Then 'Larger tolerance for errors originating from previous calibration data.
             ReDim Preserve temp(ODFileSize() + 20)
         End If
@@ -443,7 +444,7 @@ Module ModOD
         For i = 1 To numWavelengths + numTemps + 12 + 4
             ' Val reads only a period as the decimal point and stops at a comma, so "0,52" would
             ' give 0. SampleToString writes numbers in the current culture, which may use commas.
-            temp(i) = temp(i).Replace(",", ".")
+            temp(i) = (temp(i) & "").Replace(",", ".")
         Next
 
         With SampleFiles(index)
@@ -734,9 +735,9 @@ err:
     Public Function ConvertLat2String(lat As Double) As String
         If lat <= 0 Then Return "N/A" 'No latitude recorded from this sample 0 or -1
         If lat >= 10000 Then
-            Return Str(lat).Insert(3, " ") 'Format for lat from SampleArray
+            Return Str(lat).Insert(4, " ") 'Format for lat from SampleArray
         Else
-            Return Str(lat).Insert(2, " ") 'Format for lat from SampleArray
+            Return Str(lat).Insert(3, " ") 'Format for lat from SampleArray
         End If
     End Function
 
@@ -746,9 +747,9 @@ err:
     Public Function ConvertLon2String(lon As Double) As String
         If lon <= 0 Then Return "N/A" 'No longitude recorded from this sample
         If lon >= 10000 Then
-            Return Str(lon).Insert(3, " ") 'Format for lon from SampleArray
+            Return Str(lon).Insert(4, " ") 'Format for lon from SampleArray
         Else
-            Return Str(lon).Insert(2, " ") 'Format for lon from SampleArray
+            Return Str(lon).Insert(3, " ") 'Format for lon from SampleArray
         End If
     End Function
 

@@ -134,10 +134,10 @@ Public Class DialogsTests
         IO.File.WriteAllText(dir & "/browser", "#!/bin/sh" & vbLf & "echo ""$1"" > " & dir & "/o && mv " & dir & "/o " & dir & "/opened" & vbLf)
         Process.Start("chmod", "+x " & dir & "/browser").WaitForExit()
         Environment.SetEnvironmentVariable("BROWSER", dir & "/browser")
-        ' Run in the program's folder, where the page lies, as start.sh runs it (the tests' folder
-        ' holds a copy).
+        ' The page lies in the program's folder (the tests' folder holds a copy), wherever a file
+        ' dialog has moved the working directory.
         Dim cwd = Environment.CurrentDirectory
-        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        Environment.CurrentDirectory = dir
         Dim captions As New List(Of String)
         UI.Run(Sub()
                    UI.OnDialog(Sub(f)

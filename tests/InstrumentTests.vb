@@ -151,6 +151,29 @@ Public Class InstrumentTests
     End Sub
 
     <Fact>
+    Public Sub CollectTake5NumbersFiveRepeatsThenTheNextIDStartsAgain()
+        UI.Run(Sub()
+                   Dim main = Start()
+                   Answer(Reply("Save this sample?", "Yes"), SaveAs(Path.Combine(folder, "take5.zod")))
+                   GetType(FormMain).GetMethod("NewODFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {""})
+                   Dim chart As FormODChart = main.ActiveMdiChild
+                   chart.CollectTake5ToolStripMenuItem.PerformClick()
+                   Dim collect = MyProject.Forms.FormCollect
+                   collect.txtID.Text = "A"
+                   For i = 1 To 5
+                       collect.btnCollect.PerformClick()
+                   Next
+                   collect.txtID.Text = "B"
+                   collect.btnCollect.PerformClick()
+                   collect.btnCancel.PerformClick()
+                   Dim samples = SampleFiles(FileManager(chart.FileIndex).sIndex)
+                   Assert.Equal({"A-1", "A-2", "A-3", "A-4", "A-5", "B-1"}, Enumerable.Range(1, samples.numSamples).Select(Function(i) samples.SampleArray(i).ID))
+                   chart.Close()
+                   Assert.Equal(0, unexpected)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub CollectPredictsWithTheKsOfTheProductChosenFromTheInstrument()
         UI.Run(Sub()
                    Dim main = Start()

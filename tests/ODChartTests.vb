@@ -204,6 +204,11 @@ Public Class ODChartTests
                    Assert.Equal(3, Samples(chart).numSamples)
                    Assert.Equal(cutB, Lines(chart)(2))
                    Assert.Equal(3, chart.plotted)
+                   ' A line of only the ID, ODs and temperatures is a sample with no constituents.
+                   Clipboard.SetText("D" & vbTab & String.Join(vbTab, Enumerable.Repeat("0.5", numWavelengths + numTemps)))
+                   chart.Paste()
+                   Assert.Equal("D", Samples(chart).SampleArray(4).ID)
+                   Assert.Equal(0.5, Samples(chart).SampleArray(4).Temp(2))
                    Discard(chart)
                End Sub)
     End Sub

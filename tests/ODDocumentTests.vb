@@ -63,9 +63,14 @@ Public Class ODDocumentTests
                    Start()
                    Dim g = NewGrid("A1")
                    Add(g.FileIndex, "A2", 0)
+                   ' A position is degrees, then minutes: latitude 4512.5 and longitude 12030.5.
+                   Samples(g.FileIndex).SampleArray(2).Lat = 4512.5
+                   Samples(g.FileIndex).SampleArray(2).Lon = 12030.5
                    Main.UpdateODFiles(FileManager(g.FileIndex).sIndex)
                    Assert.Equal(2, g.Spread.RowCount)
                    Assert.Equal("A2", g.Spread.Rows(1).Cells(0).Value)
+                   Assert.Equal(" 45 12.5", g.Spread.Rows(1).Cells(numWavelengths + numTemps + 17).Value)
+                   Assert.Equal(" 120 30.5", g.Spread.Rows(1).Cells(numWavelengths + numTemps + 19).Value)
                End Sub)
     End Sub
 
