@@ -420,7 +420,7 @@ Public Class FormODGrid
         Dim txt As TextBox
         If Spread.IsCurrentCellInEditMode Then
             txt = CType(Spread.EditingControl, TextBox)
-            Clipboard.SetText(txt.SelectedText)
+            If txt.SelectedText <> "" Then Clipboard.SetText(txt.SelectedText)
             txt.SelectedText = ""
             FileManager(FileIndex).Dirty = True
         Else
@@ -456,7 +456,7 @@ Public Class FormODGrid
 
         If Spread.IsCurrentCellInEditMode Then
             txt = CType(Spread.EditingControl, TextBox)
-            Clipboard.SetText(txt.SelectedText)
+            If txt.SelectedText <> "" Then Clipboard.SetText(txt.SelectedText)
         Else
             Dim data As String = ""
             For i As Integer = SampleFiles(dPointer).numSamples To 1 Step -1
@@ -516,6 +516,7 @@ Public Class FormODGrid
         If FileManager(FileIndex).Dirty Then
             If MsgBox("File must be saved before reduction." & vbNewLine & vbNewLine & "Do you wish to save it now?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, Text) = MsgBoxResult.Yes Then
                 SaveFile(FileIndex, highlight, SaveFileDialog)
+                If FileManager(FileIndex).Dirty Then Exit Sub
             Else
                 Exit Sub
             End If

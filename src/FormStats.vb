@@ -194,6 +194,7 @@ Public Class FormStats
         End If
 
 bad_file:
+        If inputReader IsNot Nothing Then inputReader.Close()
         Me.Hide()
         MsgBox("File format is incorrect.", 48, "Read Error.")
         Me.Close()
@@ -617,10 +618,9 @@ bad_file:
 
     Private Sub SetFooter(ByVal index As Integer, ByVal series As Integer)
 
-        ' Series4 holds the single highlight marker. It is cleared on every redraw that resets
-        ' Focussed to -1, so the first click after that re-creates it and later clicks only move
-        ' it.
-        If Focussed = -1 Then 'First time no points focussed yet
+        ' Series4 holds the single highlight marker. It is cleared on every redraw, so the first
+        ' click after that re-creates it and later clicks only move it.
+        If Chart.Series("Series4").Points.Count = 0 Then 'First time no points focussed yet
             Chart.Series("Series4").Points.AddXY(0, 0)
         End If
 
@@ -849,7 +849,7 @@ bad_file:
             Dim txt As TextBox = CType(Spread.EditingControl, TextBox)
 
             ' Put the selected text in the control on the Clipboard.
-            Clipboard.SetText(txt.SelectedText)
+            If txt.SelectedText <> "" Then Clipboard.SetText(txt.SelectedText)
         End If
 
 
@@ -879,7 +879,7 @@ bad_file:
         Else ' if the cell is in edit mode
             Dim txt As TextBox = CType(Spread.EditingControl, TextBox)
             ' Copy the selected text in the control and put it on the Clipboard.
-            Clipboard.SetText(txt.SelectedText)
+            If txt.SelectedText <> "" Then Clipboard.SetText(txt.SelectedText)
         End If
 
         FormMain.EnableMenus("zst", FileManager(FileIndex).Dirty, highlight)

@@ -248,6 +248,13 @@ Public Class FilesTests
                    doc = Reopen()
                    Assert.Equal("10", CStr(doc.Spread(1, 0).Value))
                    doc.Close()
+                   ' A file with a format error is let go: it can be written again at once.
+                   Dim bad = IO.Path.Combine(Folder("stats"), "bad.zst")
+                   IO.File.WriteAllText(bad, "S0")
+                   Answer(Sub(f) Press(f, "OK"))
+                   doc = NewDoc("NewStatsFile")
+                   doc.Open(bad)
+                   IO.File.WriteAllText(bad, "S0" & vbTab & "10" & vbTab & "11")
                End Sub)
     End Sub
 
@@ -276,6 +283,14 @@ Public Class FilesTests
                        Assert.Equal({"S0", "10", "10.4", "S1", "11", "11.4"},
                                     {r, r + 1}.SelectMany(Function(row) {0, 1, 2}.Select(Function(c) CStr(doc.Spread(c, row).Value))).ToArray())
                    Next
+                   ' Copy and Cut in a cell being edited with no text selected leave the clipboard empty.
+                   doc.Spread.CurrentCell = doc.Spread(0, 0)
+                   doc.Spread.BeginEdit(False)
+                   CType(doc.Spread.EditingControl, TextBox).SelectionLength = 0
+                   doc.Copy()
+                   doc.Cut()
+                   Assert.False(Clipboard.ContainsText())
+                   doc.Spread.EndEdit()
                    FileManager(doc.FileIndex).Dirty = False
                    doc.Close()
                End Sub)

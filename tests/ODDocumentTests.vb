@@ -206,6 +206,13 @@ Public Class ODDocumentTests
                    Assert.Equal("S3", Samples(g.FileIndex).SampleArray(2).ID)
                    Assert.Equal(2, g.Spread.RowCount)
                    Assert.True(FileManager(g.FileIndex).Dirty)
+                   ' Copy and Cut in a cell being edited with no text selected leave the clipboard empty.
+                   g.Spread.CurrentCell = g.Spread(0, 0)
+                   g.Spread.BeginEdit(False)
+                   CType(g.Spread.EditingControl, TextBox).SelectionLength = 0
+                   g.Copy()
+                   g.Cut()
+                   Assert.False(Clipboard.ContainsText())
                End Sub)
     End Sub
 
