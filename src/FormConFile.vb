@@ -165,9 +165,12 @@ PROC_ERR:
     End Sub
     Private Sub txtEdit_Keypress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
         'Only accept numbers in cells 1-12
+        Dim tb As TextBox = DirectCast(sender, TextBox)
 
         If Spread.CurrentCell.ColumnIndex > 0 Then
-            ' usedPoint allows one decimal point per edit. It is cleared only in CellEndEdit.
+            ' usedPoint allows one decimal point in a cell: the text outside the selection may hold
+            ' none.
+            usedPoint = tb.Text.Remove(tb.SelectionStart, tb.SelectionLength).Contains(".")
             If IsNumeric(e.KeyChar.ToString) Or e.KeyChar = "-" Or e.KeyChar = Chr(8) Or (e.KeyChar = "." And Not usedPoint) Then
                 e.Handled = False
                 If e.KeyChar = "." Then usedPoint = True
@@ -433,7 +436,8 @@ PROC_ERR:
 
         Else
             cond = Spread.EditingControl
-            Clipboard.SetText(cond.SelectedText)
+            If cond.SelectedText <> "" Then Clipboard.SetText(cond.SelectedText)
+            cond.SelectedText = ""
         End If
 
         FormMain.EnableMenus("zcn", FileManager(FileIndex).Dirty, highlight)
@@ -453,7 +457,7 @@ PROC_ERR:
 
         Else
             cond = Spread.EditingControl
-            Clipboard.SetText(cond.SelectedText)
+            If cond.SelectedText <> "" Then Clipboard.SetText(cond.SelectedText)
 
         End If
 
@@ -467,8 +471,9 @@ PROC_ERR:
 
         If Clipboard.ContainsText() Then
 
-            str = Clipboard.GetText.Replace(vbLf, vbCrLf)
-            str = str.Replace(vbCr, vbCrLf)
+            ' Line breaks (CRLF, LF or CR) become CR, and one after the last line is dropped.
+            str = Clipboard.GetText.Replace(vbCrLf, vbCr)
+            str = str.Replace(vbLf, vbCr).TrimEnd(ControlChars.Cr)
 
             'See how many lines to paste
             Lines = str.Split(vbCr)
@@ -492,10 +497,10 @@ PROC_ERR:
                 Dim subs() As String = Lines(0).Split(vbTab)
 
                 ' A single line with tabs becomes a new row. A single value goes into the current
-                ' cell, as a number outside the ID column.
+                ' cell, if there is one, as a number outside the ID column.
                 If UBound(subs) > 0 Then
                     PasteCon(Lines(line))
-                Else
+                ElseIf Spread.CurrentCell IsNot Nothing Then
                     If Spread.CurrentCell.ColumnIndex > 0 Then
                         Spread.CurrentCell.Value = Val(Lines(0).Replace(",", ""))
                     Else
@@ -524,8 +529,7 @@ PROC_ERR:
         hold = con.Split(vbTab)
 
         ' A line is skipped when it has no tab, an empty ID, or an ID that is one control
-        ' character. After the split in Paste, a trailing line break leaves a piece holding only
-        ' vbLf, which this rejects.
+        ' character.
         If UBound(hold) < 1 Or hold(0).Length = 0 Or (hold(0).Length = 1 And Asc(hold(0).Substring(0, 1)) < 32) Then Exit Function
 
         ' SaveTheFile ends every field with a tab, so a saved row splits into 14 entries and the

@@ -173,6 +173,20 @@ Public Class FilesTests
                    Assert.Equal("Sample ZZ is not present in the file.", shown)
                    main.SearchToolStripMenuItem.PerformClick()
                    Assert.True(doc.Spread.Rows(0).Selected)
+                   ' Paste with no current cell, as Search leaves the grid, changes nothing.
+                   main.PasteToolStripMenuItem.PerformClick()
+                   Assert.Equal(2, doc.Spread.RowCount)
+                   ' A value copied with a line break after it, as other programs copy a cell, pastes
+                   ' into the current cell.
+                   Clipboard.SetText("2.5" & vbCrLf)
+                   doc.Spread.CurrentCell = doc.Spread(7, 1)
+                   main.PasteToolStripMenuItem.PerformClick()
+                   Assert.Equal(2.5, CDbl(doc.Spread(7, 1).Value))
+                   ' Copy while a cell is edited with nothing selected in it copies nothing.
+                   doc.Spread.BeginEdit(False)
+                   DirectCast(doc.Spread.EditingControl, TextBox).SelectionLength = 0
+                   main.CopyToolStripMenuItem.PerformClick()
+                   doc.Spread.EndEdit()
                    ' Close with No leaves the file as it was.
                    CloseAnswering(doc, "No")
 
