@@ -1,6 +1,6 @@
 Public Class FormEnterCon
     ''' <summary>
-    ''' Set once a decimal point is typed; cleared on load and at each edit end, so a cell takes one
+    ''' Set while the edit box holds a decimal point outside its selection, so a cell takes one
     ''' point.
     ''' </summary>
     Dim usedPoint As Boolean
@@ -22,6 +22,8 @@ Public Class FormEnterCon
     Private Sub FormEnterCon_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Spread.RowCount = 1
         usedPoint = False
+        ' Mono keeps the last result from one ShowDialog to the next, so the close box would give OK.
+        Me.DialogResult = System.Windows.Forms.DialogResult.None
 
     End Sub
 
@@ -48,7 +50,9 @@ Public Class FormEnterCon
     End Sub
 
     Private Sub txtEdit_Keypress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
+        Dim tb As TextBox = DirectCast(sender, TextBox)
         If Spread.CurrentCell.ColumnIndex > 0 Then
+            usedPoint = tb.Text.Remove(tb.SelectionStart, tb.SelectionLength).Contains(".")
             ' ChrW(8) is backspace; minus is accepted at any position.
             If (IsNumeric(e.KeyChar.ToString) Or e.KeyChar = "-" Or e.KeyChar = ChrW(8) Or (e.KeyChar = "." And usedPoint = False)) Then
                 e.Handled = False

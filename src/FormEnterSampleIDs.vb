@@ -10,6 +10,11 @@ Public Class FormEnterSampleIDs
         Me.Close()
     End Sub
 
+    ' The close box cancels too, so it restores IDList as Cancel does.
+    Private Sub FormEnterSampleIDs_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        If Me.DialogResult <> Windows.Forms.DialogResult.OK Then ReDim Preserve IDList(initNum)
+    End Sub
+
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         ' With an empty list, OK is reported as Cancel.
         If listID.Items.Count > 0 Then
@@ -66,6 +71,8 @@ Public Class FormEnterSampleIDs
         Dim k As Integer
 
         ' Initialize
+        ' Mono keeps the last result from one ShowDialog to the next, so the close box would give OK.
+        Me.DialogResult = Windows.Forms.DialogResult.None
         txtID.Text = ""
         listID.Items.Clear()
 

@@ -158,4 +158,42 @@ Public Class DialogsTests
         Assert.Empty(captions)
         Assert.Equal(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ZX-101RZ.html"), IO.File.ReadAllText(dir & "/opened").Trim())
     End Sub
+
+    <Fact>
+    Public Sub SampleIDsClosedWithTheCloseBoxKeepNoneAdded()
+        UI.Run(Sub()
+                   Dim kept = SampleFiles
+                   ReDim SampleFiles(0)
+                   ReDim SampleFiles(0).SampleArray(1)
+                   SampleFiles(0).SampleArray(1).ID = "S1"
+                   SampleFiles(0).numSamples = 1
+                   IDListPointer = 0
+                   Dim d = MyProject.Forms.FormEnterSampleIDs
+                   Dim results As New List(Of DialogResult)
+                   ' Once with OK, then again with the close box.
+                   For Each closeBox In {False, True}
+                       ReDim IDList(0)
+                       UI.OnDialog(Sub(f)
+                                       d.txtID.Text = "S1"
+                                       d.Add_Button.PerformClick()
+                                       If closeBox Then f.Close() Else d.Button1.PerformClick()
+                                   End Sub)
+                       results.Add(d.ShowDialog())
+                   Next
+                   SampleFiles = kept
+                   Assert.Equal(New DialogResult() {DialogResult.OK, DialogResult.Cancel}, results.ToArray())
+                   Assert.Equal(0, UBound(IDList))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub EnterConClosedWithTheCloseBoxAfterAnOkIsCancel()
+        UI.Run(Sub()
+                   Dim d = MyProject.Forms.FormEnterCon
+                   UI.OnDialog(Sub(f) d.OK_Button.PerformClick())
+                   Assert.Equal(DialogResult.OK, d.ShowDialog())
+                   UI.OnDialog(Sub(f) f.Close())
+                   Assert.Equal(DialogResult.Cancel, d.ShowDialog())
+               End Sub)
+    End Sub
 End Class
