@@ -302,6 +302,9 @@ FalseFile:
 
         If Grid.CurrentCell.ColumnIndex <> 0 Then Exit Sub
 
+        ' One point per value: the text outside the selection may hold none.
+        txt = CType(sender, TextBox)
+        usedPoint = txt.Text.Remove(txt.SelectionStart, txt.SelectionLength).Contains(".")
         ' And binds tighter than Or, so digits and backspace always pass and a point passes only
         ' while usedPoint is False.
         If IsNumeric(e.KeyChar.ToString()) Or e.KeyChar = ChrW(&H8) Or e.KeyChar = "." And usedPoint = False Then
