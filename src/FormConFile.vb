@@ -145,7 +145,6 @@ PROC_ERR:
             If Spread.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = "" Then Spread.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = "0"
         End If
 
-        ' Clearing this lets the next cell edit accept a decimal point again.
         usedPoint = False
         FileManager(FileIndex).Dirty = True
         FormMain.EnableMenus("zcn", True, highlight)
