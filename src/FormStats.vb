@@ -848,8 +848,9 @@ bad_file:
         Else ' if the cell is in edit mode
             Dim txt As TextBox = CType(Spread.EditingControl, TextBox)
 
-            ' Put the selected text in the control on the Clipboard.
+            ' Put the selected text in the control on the Clipboard, and take it out of the control.
             If txt.SelectedText <> "" Then Clipboard.SetText(txt.SelectedText)
+            txt.SelectedText = ""
         End If
 
 
