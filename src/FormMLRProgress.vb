@@ -75,11 +75,11 @@ Public Class FormMLRProgress
                 'Perform the Linear Regression
 
                 If (LinearRegression() = False) Then
-                    Exit Sub
+                    GoTo CloseDialog
                 End If
                 'Compute the fit statistics for this MLR
                 If (ComputeResults(i) = False) Then
-                    Exit Sub
+                    GoTo CloseDialog
                 End If
                 'Write MLR data to KS FILE
                 PrintKsFile(i)
@@ -87,11 +87,11 @@ Public Class FormMLRProgress
                 If i < numTumbles Then
                     TumbleID = TumbleOne(i)
                     ' Every LinearRegression call advances currentMLR, including those inside
-                    ' TumbleOne; one step is taken back here.
-                    currentMLR -= 1  ' Decrement this extra MLR we did
+                    ' a full-mode TumbleOne; there one step is taken back here.
+                    If MLRFast = False Then currentMLR -= 1  ' Decrement this extra MLR we did
                     ' Negative means a cancel or a failed regression inside TumbleOne.
                     If TumbleID < 0 Then
-                        Exit For
+                        GoTo CloseDialog
                     End If
                 End If
             Next

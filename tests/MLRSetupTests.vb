@@ -65,6 +65,43 @@ Public Class MLRSetupTests
                    Assert.True(File.Exists(Path.Combine(folder, "run.zod")))
                    Assert.True(MyProject.Forms.FormMain.MdiChildren.OfType(Of FormMLRResults).Any())
                    grid.Close()
+                   ' OD 2 zeroed in all seven samples leaves the first fit no unique solution, in
+                   ' the first six the tumble that removes S7: the message ends the run, its dialog
+                   ' closes and no results are shown.
+                   For Each zeroed In {7, 6}
+                       Dim failing = OpenODDocument(TempFolder())
+                       FileManager(failing.FileIndex).Dirty = False
+                       For k = 1 To zeroed
+                           SampleFiles(FileManager(failing.FileIndex).sIndex).SampleArray(k).OD(2) = 0
+                       Next
+                       Dim views = MyProject.Forms.FormMain.MdiChildren.OfType(Of FormMLRResults).Count()
+                       Dim setUp = False, told = False, stuck = False
+                       MyProject.Forms.FormMLRSetup = Nothing
+                       UI.OnDialog(Sub(f)
+                                       If TypeOf f Is FormMLRSetup AndAlso Not setUp Then
+                                           setUp = True
+                                           Dim d = DirectCast(f, FormMLRSetup)
+                                           d.lstCons.SetItemChecked(0, True)
+                                           For i = 0 To d.lstFilters.Items.Count - 1
+                                               d.lstFilters.SetItemChecked(i, i < 2)
+                                           Next
+                                           d.numTumble.Controls.OfType(Of TextBox).Single().Text = "1"
+                                           d.OK_Button.PerformClick()
+                                       ElseIf TypeOf f Is FormMLRProgress AndAlso told Then
+                                           stuck = True
+                                           f.Close()
+                                       ElseIf f.GetType().Name.Contains("MessageBox") Then
+                                           told = True
+                                           Answer(f, "OK")
+                                       End If
+                                   End Sub)
+                       failing.ReduceToolStripMenuItem.PerformClick()
+                       Assert.True(told)
+                       Assert.False(stuck)
+                       Assert.False(mlrSuccess)
+                       Assert.Equal(views, MyProject.Forms.FormMain.MdiChildren.OfType(Of FormMLRResults).Count())
+                       failing.Close()
+                   Next
                End Sub)
         Dim kFiles = Directory.GetFiles(folder, "*.ks1").Select(Function(n) Path.GetFileName(n)).OrderBy(Function(n) n).ToArray()
         Assert.Equal({"run-Con1Tum0.ks1", "run-Con1Tum1.ks1", "run-Con1Tum2.ks1"}, kFiles)
