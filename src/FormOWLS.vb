@@ -195,6 +195,8 @@ Public Class FormOWLS
                 ' apply those same m_coefs to the other two files, and CompareResults then reads
                 ' mlrResults, aResults and rResults together.
                 Call DoOwlsMLR()
+                ' A combination whose fit failed is not ranked.
+                If Not mlrSuccess Then Continue While
                 Call CalcOwls(aIndex, aResults)
                 Call CalcOwls(rIndex, rResults)
                 CompareResults()
@@ -685,7 +687,7 @@ Public Class FormOWLS
             owlText = owlText & "Best " & k & " Filter Repeats Results:" & vbCrLf
             SortResults(oREP, k, bestFilterindex)      ' sorts the repeats results
             For j = 1 To 10
-                If owlResults(oACC, bestFilterindex(j), k).tSD < 900 Then
+                If owlResults(oREP, bestFilterindex(j), k).tSD < 900 Then
                     owlText = owlText & " " & k & " Filters: "
                     For i = 1 To numWavelengths + numTemps
                         If owlResults(oREP, bestFilterindex(j), k).Filters(i) = True Then
@@ -729,7 +731,7 @@ Public Class FormOWLS
                     picked(i) = False
                 Next
                 For j = 1 To 10
-                    bestnum = 999.999
+                    bestnum = Double.MaxValue
                     best = 1
                     For i = 1 To 10
                         ' picked keeps a slot that is already placed from being chosen again.
@@ -747,7 +749,7 @@ Public Class FormOWLS
                     picked(i) = False
                 Next
                 For j = 1 To 10
-                    bestnum = 999.999
+                    bestnum = Double.MaxValue
                     best = 1
                     For i = 1 To 10
                         If aStats(oACC, i, num).Ebias < bestnum And (Not picked(i)) Then
@@ -764,7 +766,7 @@ Public Class FormOWLS
                     picked(i) = False
                 Next
                 For j = 1 To 10
-                    bestnum = 999.999
+                    bestnum = Double.MaxValue
                     best = 1
                     For i = 1 To 10
                         If rStats(oREP, i, num).Ebias < bestnum And (Not picked(i)) Then

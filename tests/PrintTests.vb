@@ -360,6 +360,26 @@ Public Class PrintTests
                    RemoveHandler Application.ThreadException, record
                    Assert.Null(stray)
                    Assert.True(MyProject.Forms.FormMain.Visible)
+                   ' Wavelengths 1 to 12 kept and 13 and 14 either way give two 15-filter
+                   ' combinations; with wavelength 14 at 0 in every calibration sample the one
+                   ' using it has no unique solution. The other is listed once in each ranking.
+                   For k = 1 To SampleFiles(FileManager(OWLIndex).sIndex).numSamples
+                       SampleFiles(FileManager(OWLIndex).sIndex).SampleArray(k).OD(14) = 0
+                   Next
+                   owls = MyProject.Forms.FormOWLS
+                   owls.Show()
+                   owls.txtPredFile.Text = acc
+                   owls.txtRepeatFile.Text = rep
+                   For i = 0 To 11
+                       owls.listWV.Items(i).ImageIndex = 2
+                   Next
+                   owls.minFilters.Value = 15
+                   owls.maxFilters.Value = 15
+                   UI.OnDialog(Sub(f) f.Close())
+                   owls.btnStart.PerformClick()
+                   Assert.Equal(3, Regex.Matches(owlText, "15 Filters: ").Count)
+                   Assert.Equal(3, Regex.Matches(owlText, "15 Filters: 1 2 3 4 5 6 7 8 9 10 11 12 13 15 16 ").Count)
+                   MyProject.Forms.FormOWLSResults.Close()
                End Sub)
     End Sub
 End Class
