@@ -187,7 +187,7 @@ Public Class FormMLRResults
                         .Results = .Results & "Lab Maximum        : " & Format(.tMax, "##0.000").ToString.PadLeft(7) & vbCrLf
                         .Results = .Results & "Range              : " & Format(.tMax - .tMin, "##0.000").ToString.PadLeft(7) & vbCrLf
                         If (cResults(i).ZeroCon Is Nothing) Then
-                            .Results = .Results & "Samples            : " & Format(SampleFiles(sIndex).numSamples - k, "####").ToString.PadLeft(7) & vbCrLf & vbCrLf
+                            .Results = .Results & "Samples            : " & Format(SampleFiles(sIndex).numSamples - k - UBound(IDList), "####").ToString.PadLeft(7) & vbCrLf & vbCrLf
                         Else
                             ' Each step removes one sample, and UBound gives the count of each
                             ' 1-based exclusion list. For example, 200 samples at step 3 with 2
@@ -523,11 +523,14 @@ Public Class FormMLRResults
         Dim f As New Font("Courier New", 14, FontStyle.Bold)
 
         e.Graphics.DrawString(t, f, Brushes.Black, printRectf, sf)
-        e.Graphics.DrawLine(Pens.Black, leftMargin, topMargin + 40 * 0.72!, printWidth, topMargin + 40 * 0.72!)
-
+        e.Graphics.DrawLine(Pens.Black, leftMargin, topMargin + 40 * 0.72!, leftMargin + printWidth, topMargin + 40 * 0.72!)
+        f.Dispose()
+        f = New Font("Courier New", 10)
 
         ' Four leading blank lines move the body below the title and the rule drawn above it.
-        e.Graphics.DrawString(vbCrLf & vbCrLf & vbCrLf & vbCrLf & "Constituent : " & ConToPrint & vbCrLf & cResults(ConToPrint).tr(TumToPrint).Header & cResults(ConToPrint).tr(TumToPrint).Chosen & cResults(ConToPrint).tr(TumToPrint).Results, New Font("Courier New", 10), Brushes.Black, printRectf, sf)
+        e.Graphics.DrawString(vbCrLf & vbCrLf & vbCrLf & vbCrLf & "Constituent : " & ConToPrint & vbCrLf & cResults(ConToPrint).tr(TumToPrint).Header & cResults(ConToPrint).tr(TumToPrint).Chosen & cResults(ConToPrint).tr(TumToPrint).Results, f, Brushes.Black, printRectf, sf)
+        f.Dispose()
+        sf.Dispose()
 
         If PrintChart Then
             If Not PrintPlot(ConToPrint, TumToPrint) Then

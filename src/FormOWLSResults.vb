@@ -75,11 +75,14 @@ Public Class FormOWLSResults
         ' print header
         e.Graphics.DrawString(PrintText, myHeaderFont, Brushes.Black, rectPrintingArea, myStringFormat)
         ' draw a line
-        e.Graphics.DrawLine(Pens.Black, marginLeftX, marginTopY + 20 * 0.72!, stringWidth, marginTopY + 20 * 0.72!)
+        e.Graphics.DrawLine(Pens.Black, marginLeftX, marginTopY + 20 * 0.72!, marginLeftX + stringWidth, marginTopY + 20 * 0.72!)
 
         ' The three line breaks leave room for the header above the body text. Mid is one-based,
         ' hence h + 1.
         e.Graphics.DrawString(vbCrLf & vbCrLf & vbCrLf & Mid(PrintOut, h + 1), printFont, Brushes.Black, rectPrintingArea, myStringFormat)
+        printFont.Dispose()
+        myHeaderFont.Dispose()
+        myStringFormat.Dispose()
         ' set h to the position where printing should continue
         h = h + (numChar - 6)
         ' After the last page h goes back to 0, so the next print starts at the beginning of the

@@ -489,10 +489,13 @@ Public Class FormPredictionView
 
         'draw the heading on the page
         e.Graphics.DrawString(HeadingText, printFont2, Brushes.Black, printArea, stringFormatting)
-        e.Graphics.DrawLine(Pens.Black, areaLeft, areaTop + 20 * 0.72!, areaWidth, areaTop + 20 * 0.72!)
+        e.Graphics.DrawLine(Pens.Black, areaLeft, areaTop + 20 * 0.72!, areaLeft + areaWidth, areaTop + 20 * 0.72!)
         'Draw the remainder of the page
         e.Graphics.DrawString(vbCrLf + vbCrLf + vbCrLf + Mid(PrintOut, j + 1),
                                        printFont, Brushes.Black, printArea, stringFormatting)
+        printFont.Dispose()
+        printFont2.Dispose()
+        stringFormatting.Dispose()
 
         ' The plot is drawn only on the first page, at a fixed spot beside the text, its hundredths
         ' of an inch given in points. PrintPlot sizes Chart1 to a 375 square.

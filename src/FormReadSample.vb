@@ -139,8 +139,8 @@ Public Class FormReadSample
     Private Sub btnPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrint.Click
         ' The text is built at click time from the header boxes, so header edits made after the
         ' reading still print.
-        printOut = txtComp.Text + vbCrLf + txtAddy.Text + vbCrLf + vbCrLf + "Product: product" + vbCrLf + "ID: " _
-        + txtID.Text + vbCrLf + vbCrLf + txtResults1.Text + vbCrLf _
+        printOut = txtComp.Text + vbCrLf + txtAddy.Text + vbCrLf + vbCrLf + Replace(txtProd.Text, vbTab, vbCrLf) _
+        + vbCrLf + vbCrLf + txtResults1.Text + vbCrLf _
         + txtResults2.Text + vbCrLf + txtResults3.Text + vbCrLf + txtResults4.Text
         currentpage = 0                                         'Printing from page 1
         PrintDialog.Document = PrintDocument                    'Seting it to print from PrintDocument
@@ -194,8 +194,11 @@ Public Class FormReadSample
         pageHeight), format, nChars, nLines)
 
         e.Graphics.DrawString(strTitleTime, mySubTitleFont, Brushes.Black, rtf, format)                                       'Drawing title
-        e.Graphics.DrawLine(Pens.Black, leftMargin, topMargin + 20, pageWidth, topMargin + 20)                                'Drawing line
+        e.Graphics.DrawLine(Pens.Black, leftMargin, topMargin + 20, leftMargin + pageWidth, topMargin + 20)                                'Drawing line
         e.Graphics.DrawString("" + vbCrLf + vbCrLf + vbCrLf + Mid(printOut, l + 1), myTitleFont, Brushes.Black, rtf, format)  'Drawing the reading
+        myTitleFont.Dispose()
+        mySubTitleFont.Dispose()
+        format.Dispose()
         ' The three leading line breaks are six characters that MeasureString counts in nChars, so
         ' they are taken off to leave only characters of printOut used on this page.
         l += nChars - 6                                                                                                       'l stores how many characters have been printed so far

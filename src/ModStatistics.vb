@@ -49,10 +49,10 @@ Module ModStatistics
 		s.Eslopebias = 0
 		s.Erms = 0
 		s.Correlation = 0
-		s.Xmin = 99999
-		s.Ymin = 99999
-		s.Xmax = -99
-		s.Ymax = -99
+		s.Xmin = Double.MaxValue
+		s.Ymin = Double.MaxValue
+		s.Xmax = Double.MinValue
+		s.Ymax = Double.MinValue
 
 		' UBound gives the last index, and the loop starts at 1, so element 0 is never read. Both
 		' arrays must be filled from index 1, and x needs at least as many elements as y.
@@ -109,6 +109,8 @@ Module ModStatistics
 		s.Xdev = A / (s.Number - 1)
 		If s.Xdev > 0 Then
 			s.Xdev = Math.Sqrt(s.Xdev)
+		Else
+			s.Xdev = 0
 		End If
 		s.Ydev = B / (s.Number - 1)
 		If s.Ydev > 0 Then

@@ -159,14 +159,33 @@ Public Class ChartTests
                        .pred = {0, 1.05, 2.35, 1.45}
                        ReDim .sigma2(3)
                    End With
+                   ' S1 excluded by the user: two of the three samples are counted.
+                   IDList = {0, 1}
                    Dim view = CType(ODChartTests.Opened(Sub() MyProject.Forms.FormMain.MLRView()), FormMLRResults)
                    Assert.Equal("Con 2", view.TabCtrl.TabPages(0).Text)
                    Assert.Contains("Sample S2 is 3 sigma", view.txtStats.Text)
+                   Assert.Contains("Samples            :       2" & vbCrLf, view.txtStats.Text)
                    Assert.Equal({"1,1.05", "2,2.35", "1.5,1.45"}, XY(view.Chart.Series("Series1").Points))
                    Assert.Equal({"2,2.35"}, XY(view.Chart.Series("Series2").Points))
                    view.Close()
                    FileManager(chart.FileIndex).Dirty = False
                    chart.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ReadSamplePrintsTheProductRead()
+        UI.Run(Sub()
+                   Dim form As New FormReadSample
+                   form.Show()
+                   form.txtID.Text = "A7"
+                   form.btnRead.PerformClick()
+                   ' The print dialog is cancelled; the text to print is built before it.
+                   UI.OnDialog(Sub(f) f.Close())
+                   form.btnPrint.PerformClick()
+                   Dim text As String = GetType(FormReadSample).GetField("printOut", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form)
+                   Assert.Contains(vbCrLf & "Product: SOYBEAN" & vbCrLf & "ID: A7" & vbCrLf, text)
+                   form.Dispose()
                End Sub)
     End Sub
 End Class
