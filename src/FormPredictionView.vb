@@ -239,7 +239,7 @@ Public Class FormPredictionView
 
 
         'add the pinned point if there is none yet
-        If Focussed = -1 Then
+        If Chart.Series("Series4").Points.Count = 0 Then
             ' Series4 only ever holds this one point, and later clicks move it rather than add
             ' more.
             Chart.Series("Series4").Points.AddXY(0, 0)
