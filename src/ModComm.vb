@@ -244,6 +244,7 @@ Done:
     Public Sub SendCommand(ByVal cmd As String, Optional ByVal message As String = "")   'Reading
         If Not FormMain.SerialPort.IsOpen Then
             If Not Connect() Then Exit Sub
+            FormMain.SerialPort.Open()
         End If
         If message.Length = 0 Then
             FormMain.SerialPort.Write(cmd)
@@ -297,8 +298,8 @@ Done:
     End Function
 
     ''' <summary>
-    ''' Same as GetResponse, but drops every character below a space. Carriage returns and line
-    ''' feeds never reach rxBuf and do not count toward the length.
+    ''' Same as GetResponse, but drops every character below a space, and a reply without Header
+    ''' fails. Carriage returns and line feeds never reach rxBuf and do not count toward the length.
     ''' </summary>
     Public Function GetResponse2(ByVal Header As String, Optional ByVal length As Integer = 0, Optional ByVal Wait As Boolean = False) As Boolean	  'Reading
         Dim s As String
@@ -322,7 +323,7 @@ Done:
                     Application.DoEvents()
                 Loop
 
-30:             If rxBuf.Length < intLength Or InStr(rxBuf, Header) < 0 Then
+30:             If rxBuf.Length < intLength Or InStr(rxBuf, Header) = 0 Then
                     GetResponse2 = False
                     If Wait = True Then GoTo 10
                 End If
@@ -587,7 +588,7 @@ Done2:
 
                 If (MsgBox(msg) = MsgBoxResult.Ok) Then
                     Debug.WriteLine("     Asking for Raw Sample " & CStr(i))
-                    ReadRaw(raw, False)
+                    If Not ReadRaw(raw, False) Then GoTo Done3
                     For j = 0 To 17
                         samps(j) = samps(j) + raw(j + 1)
                     Next
@@ -604,7 +605,7 @@ Done2:
             msg = "Remove sample and press measure."
             If (MsgBox(msg) = MsgBoxResult.Ok) Then
                 Debug.WriteLine("     Asking for 2nd Std Raw")
-                ReadRaw(raw, False)
+                If Not ReadRaw(raw, False) Then GoTo Done3
                 For j = 0 To 17
                     stds(j) = stds(j) + raw(j + 1)
                 Next
@@ -674,7 +675,7 @@ Done3:
                     FormMessage.Message.Text = "Downloading product #" & CStr(i - 1)
                     SendCommand(cmdDownload, CStr(i - 1))
                     GetResponse("T", InstrumentSize * 2 + 5, True)
-                    If isCancelled = True Then GoTo Done
+                    If isCancelled = True Then Get101XLProduct = False : GoTo Done
                     Convert101XLPacket(prods(i))
                     If FormMain.ActiveMdiChild.Name = "FormBackup101" Then
                         FormBackup101.LoadProduct(i, False)
@@ -688,7 +689,7 @@ Done3:
                         FormMessage.Message.Text = "Downloading switch #" & CStr(1)
                         SendCommand(cmdDLoadSwitch, CStr(i - 1))
                         GetResponse("T", SwitchSize * 2 + 3, True)
-                        If isCancelled = True Then GoTo Done
+                        If isCancelled = True Then Get101XLProduct = False : GoTo Done
                         ConvertSwitchPacket(switch(i))
                     Next
                 End If
@@ -747,6 +748,7 @@ Done:
                     GetResponse("T", InstrumentSize * 2 + 5, True)
                     Debug.WriteLine("Got product " & CStr(i - 1))
                     If isCancelled Then
+                        Get44XLProduct = False
                         GoTo Done
                     End If
                     Convert44XLPacket(prods(i - 1))
@@ -810,7 +812,7 @@ Done:
                     FormMessage.Message.Text = "Downloading product #" & CStr(i)
                     SendCommand(cmdDownload, CStr(i))
                     GetResponse("T", InstrumentSize * 2 + 5, True)
-                    If isCancelled Then GoTo Done
+                    If isCancelled Then Get50Product = False : GoTo Done
                     Convert50Packet(prods(i))
                     If FormMain.ActiveMdiChild.Name = "FormBackup50USB" Then
                         Form50XL.LoadProduct(CShort(i), False)
@@ -865,7 +867,7 @@ Done:
                 FormMessage.Message.Text = "Downloading product #" & CStr(i)
                 SendCommand(cmdDownload, CStr(i))
                 GetResponse("T", InstrumentSize * 2 + 5, True)
-                If isCancelled Then GoTo Done
+                If isCancelled Then Get50IQProduct = False : GoTo Done
                 Convert50Packet(prods(i))
                 If FormMain.ActiveMdiChild.Name = "FormBackup50IQ" Then Form50XL.LoadProduct(i, False)
             Next
@@ -918,7 +920,7 @@ Done:
                     Thread.Sleep(100)
                     FormMain.SerialPort.Write(CStr(i - 1))
                     GetResponse("T", 639 * 2 + 5, True)
-                    If isCancelled = True Then GoTo Done
+                    If isCancelled = True Then GetAHProduct = False : GoTo Done
                     ConvertAHPacket(prods(i - 1))
                     If FormMain.ActiveMdiChild.Name = "FormBackupAccuHarvest" Then FormBackup44.LoadProduct(i - 1, False)
                 Next
