@@ -445,7 +445,7 @@ trt2:
     End Sub
     Public Sub SaveTheFile(ByVal fileName As String)
         ReadData()
-        Dim fs As New IO.FileStream(fileName, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
+        Dim fs As New IO.FileStream(fileName, IO.FileMode.Create, IO.FileAccess.Write)
         Dim buffer(4730) As Byte
         ' New Byte(4890) {} holds 4891 bytes. That is the 4731-byte plain size plus the 4-byte
         ' Standard field for each of the 40 constituents, 160 bytes in all.

@@ -78,7 +78,9 @@ Public Class FormBackup44
             Spread.Rows(row).Cells(9).Value = 0.0
             Spread.Rows(row).Cells(10).Value = 0.0
         Next
-        
+        ReDim Switch(1).kval(numKs)
+        ReDim Switch(2).kval(numKs)
+
         ReDim KsToEdit(numKs)
 
         Dim CenterStyle As New DataGridViewCellStyle()
@@ -137,7 +139,7 @@ Public Class FormBackup44
             Prods(productIndex).enable_flags = 0
             Prods(productIndex).pname = ""
             For conIndex = 1 To 4
-                For i = 0 To 16
+                For i = 0 To 18
                     Prods(productIndex).con(conIndex).kval(i) = 0.0
                 Next
             Next
@@ -405,7 +407,7 @@ trt:
 
     End Sub
 
-    Private Sub ClosingForm(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+    Private Sub ClosingForm(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         If (FileManager(FileIndex).Dirty = True) Then
             If (MsgBox("The document has been changed." & vbCrLf & vbCrLf & "Do you want to save the changes?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, Me.Text) = MsgBoxResult.Yes) Then
                 SaveFile()
@@ -458,7 +460,7 @@ trt:
         ReadData()
 
         Dim file As FileStream
-        file = New FileStream(fileName, FileMode.OpenOrCreate, FileAccess.Write)
+        file = New FileStream(fileName, FileMode.Create, FileAccess.Write)
 
         Dim Buffer() As Byte
         ' The upper bound 4920 gives 4921 bytes. The last byte stays zero, and Open accepts this
@@ -781,6 +783,7 @@ trt:
                             Next
                         Next
                     End If
+                    FileManager(FileIndex).Dirty = True
                 End If
             Else
                 If (FormConstituentEdit.ShowDialog() = Windows.Forms.DialogResult.OK) Then

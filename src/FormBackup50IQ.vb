@@ -36,7 +36,7 @@ Public Class FormBackup50IQ
         '==================================================
         '   Init spreadsheet form
         '==================================================
-        Spread.ColumnCount = 16
+        Spread.ColumnCount = 17
         Spread.RowCount = 10
         For j = 0 To 9
             Spread.Rows(j).HeaderCell.Value = "P" & CStr(j)
@@ -283,7 +283,7 @@ Public Class FormBackup50IQ
         LoadProduct()
     End Sub
 
-    Private Sub ClosingForm(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+    Private Sub ClosingForm(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         If FileManager(FileIndex).Dirty Then
             If MsgBox("The document has been changed." & vbCrLf & vbCrLf & "Do you want to save the changes?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, Me.Text) = MsgBoxResult.Yes Then
                 SaveFile()
@@ -338,7 +338,7 @@ Public Class FormBackup50IQ
         ' Constituent and current data already live only in Prods.
         ReadData()
         ' The full fixed-size buffer is always written from position 0.
-        fsOutput = New System.IO.FileStream(fileName, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
+        fsOutput = New System.IO.FileStream(fileName, IO.FileMode.Create, IO.FileAccess.Write)
 
         offset = 0
         j = 0
@@ -462,8 +462,10 @@ Public Class FormBackup50IQ
     Public Sub Print()
         Dim i As Integer
 
-        ' The whole report is built as one string before the dialog opens. Lines are separated by
-        ' "<crlf>", and bold headings end in a "<B>" or "<b>" marker.
+        ' The whole report is built as one string before the dialog opens, from Prods after ReadData
+        ' has taken the grid's edits. Lines are separated by "<crlf>", and bold headings end in a
+        ' "<B>" or "<b>" marker.
+        ReadData()
         printOut = ""
         For i = 0 To 9
             printOut += PrintProduct(i)
@@ -569,12 +571,12 @@ Public Class FormBackup50IQ
         Dim k(32) As Double
         Dim pname As String
         With Prods(index)
-            pname = TrimWhitespace(.pname)
+            pname = TrimWhitespace(.pname & "")
             ' Products without a name produce no output at all.
             If pname = "" Or pname = Nothing Then
                 Return output
             End If
-            output += "Product # " & (index - 1) & " " & pname
+            output += "Product # " & index & " " & pname
             output += "<B><crlf>"
             output += "Point A : " & Wavelength(.curve_order(1)) & "<crlf>"
             output += "Point B : " & Wavelength(.curve_order(2)) & "<crlf>"
@@ -596,12 +598,12 @@ Public Class FormBackup50IQ
                 output &= "Sample reading is in low gain.<crlf>"
             End If
             For i = 1 To 4
-                pname = TrimWhitespace(.con(i).cname)
+                pname = TrimWhitespace(.con(i).cname & "")
                 If pname = "" Or pname = Nothing Then
                     Continue For
                 End If
                 output &= vbTab & "Constituent # " & i & " " & pname
-                If (.enable_flags And 1) Then
+                If (.enable_flags And (1 << (i - 1))) Then
                     output &= " (enabled)"
                 End If
                 output &= "<b><crlf>"
@@ -814,6 +816,7 @@ Public Class FormBackup50IQ
                             Next
                         Next
                     End If
+                    FileManager(FileIndex).Dirty = True
                 End If
             Else
                 If FormConstituentEdit.ShowDialog() = Windows.Forms.DialogResult.OK Then

@@ -291,8 +291,114 @@ Public Class InstrumentTests
                    Assert.Equal(File.ReadAllBytes(Path.Combine(folder, "sent.zbk")), backup)
                    ' Switch 1 (after ten 456-byte products) came back with its edited K 0.
                    Assert.Equal(1.5F, BitConverter.ToSingle(backup, 4561))
+                   ' A download cancelled from product #2 on, as the message box's Cancel does, is no success.
+                   Dim cancel As New System.Windows.Forms.Timer With {.Interval = 10}, reached As Boolean
+                   AddHandler cancel.Tick, Sub()
+                                               reached = reached OrElse MyProject.Forms.FormMessage.Message.Text = "Downloading product #2"
+                                               If reached Then isCancelled = True
+                                           End Sub
+                   Dim prods(10) As Product101XLUSB, switches(2) As Switch101XL
+                   ReDim switches(1).kval(17), switches(2).kval(17)
+                   For p = 1 To 10
+                       ReDim prods(p).currents(16, 2), prods(p).con(4), prods(p).curve_order(3)
+                       For c = 1 To 4
+                           ReDim prods(p).con(c).kval(17)
+                       Next
+                   Next
+                   cancel.Start()
+                   Dim downloaded = Get101XLProduct(prods, switches)
+                   cancel.Stop()
+                   MyProject.Forms.FormMessage.Close()
+                   Assert.False(downloaded)
                    sent.Close()
                    got.Close()
+                   Assert.Equal(0, unexpected)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Backup44KeepsCurrentEditsBlanksAndSavesOverALongerFile()
+        UI.Run(Sub()
+                   Dim main = Start()
+                   ' A 44 instrument has 16 wavelengths: 19 Ks, as its records hold them.
+                   Dim ks = numKs
+                   numKs = 19
+                   Try
+                       Dim doc As New FormBackup44 With {.MdiParent = main, .FileIndex = FileManagerOpen("", "zbk")}
+                       doc.Show()
+                       Dim fileName = Path.Combine(folder, "b44.zbk"), closedName = Path.Combine(folder, "b44-closed.zbk")
+                       Answer(Function(f)
+                                  If Not TypeOf f Is FormCurrentSettings Then Return False
+                                  DirectCast(f, FormCurrentSettings).Done_Button.PerformClick()
+                                  Return True
+                              End Function, Reply("Set all products", "No"), Reply("The document has been changed.", "Yes"), SaveAs(closedName))
+                       ' The Currents cell of product P0.
+                       ClickCell(doc.Spread, 11, 0)
+                       Assert.True(FileManager(doc.FileIndex).Dirty)
+                       doc.BlankSettingsToolStripMenuItem.PerformClick()
+                       ' Saved over a longer file, the backup keeps its own size.
+                       File.WriteAllBytes(fileName, New Byte(5999) {})
+                       Edit(doc.Spread, 0, 0, "WHEAT")
+                       doc.SaveTheFile(fileName)
+                       Assert.Equal(4921, New FileInfo(fileName).Length)
+                       ' A name typed, then Close with Yes saves it.
+                       Edit(doc.Spread, 0, 0, "OATS")
+                       doc.Close()
+                       doc = New FormBackup44 With {.MdiParent = main, .FileIndex = FileManagerOpen(closedName, "zbk")}
+                       doc.Show()
+                       doc.Open(closedName)
+                       Assert.Equal("OATS", doc.Spread(0, 0).Value)
+                       doc.Close()
+                       Assert.Equal(0, unexpected)
+                   Finally
+                       numKs = ks
+                   End Try
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Backup50IQEditsCurrentsFromItsColumnAndPrintsEachConstituentsEnableFlag()
+        UI.Run(Sub()
+                   Dim main = Start()
+                   ' Product P0, "WHT", with constituent 2 enabled (bit 2) of constituents AA and BB.
+                   Dim fileName = Path.Combine(folder, "b50.zbk")
+                   Dim record(4450) As Byte
+                   System.Text.Encoding.ASCII.GetBytes("WHT", 0, 3, record, 0)
+                   record(4) = 2
+                   System.Text.Encoding.ASCII.GetBytes("AA", 0, 2, record, 61)
+                   System.Text.Encoding.ASCII.GetBytes("BB", 0, 2, record, 61 + 96)
+                   File.WriteAllBytes(fileName, record)
+                   Dim doc As New FormBackup50IQ With {.MdiParent = main, .FileIndex = FileManagerOpen(fileName, "zbk")}
+                   doc.Show()
+                   doc.Open(fileName)
+                   Answer(Function(f)
+                              If Not TypeOf f Is FormCurrentSettings Then Return False
+                              DirectCast(f, FormCurrentSettings).Done_Button.PerformClick()
+                              Return True
+                          End Function, Reply("Set all products", "No"), Reply("The document has been changed.", "No"),
+                          Function(f)
+                              ' The print dialog: cancelled, the report already made.
+                              If Text(f) IsNot Nothing Then Return False
+                              Press(f, "Cancel")
+                              Return True
+                          End Function)
+                   ClickCell(doc.Spread, doc.Spread.Columns("Currents").Index, 0)
+                   Assert.True(FileManager(doc.FileIndex).Dirty)
+                   ' A name typed in the grid prints without saving first.
+                   Edit(doc.Spread, 0, 0, "OATS")
+                   doc.Print()
+                   Dim printOut = GetType(FormBackup50IQ).GetField("printOut", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                   Dim printed = CStr(printOut.GetValue(doc))
+                   Assert.Contains("OATS<B>", printed)
+                   Assert.Contains("Constituent # 1 AA<b>", printed)
+                   Assert.Contains("Constituent # 2 BB (enabled)<b>", printed)
+                   doc.Close()
+                   ' A new document, its names never set, prints nothing.
+                   doc = New FormBackup50IQ With {.MdiParent = main, .FileIndex = FileManagerOpen("", "zbk")}
+                   doc.Show()
+                   doc.Print()
+                   Assert.Equal("", printOut.GetValue(doc))
+                   doc.Close()
                    Assert.Equal(0, unexpected)
                End Sub)
     End Sub
@@ -379,13 +485,17 @@ Public Class InstrumentTests
     <Fact>
     Public Sub ConnectFindsTheInstrumentOnAnotherPortAndRemembersItWhereTheProgramReadsIt()
         UI.Run(Sub()
-                   Start()
+                   Dim main = Start()
                    ComPort = "COM1"
                    Answer()
                    Assert.True(Connect())
                    ' The first listed port that answers: the stand-in's (or another test run's).
                    Assert.StartsWith("/dev/ttyUSB", ComPort)
                    Assert.Equal(ComPort, Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Veldevex\ZX-101RZRZ", "Port", Nothing))
+                   ' Connect leaves the port closed; a command sent then connects, opens it and goes out.
+                   SendCommand(cmdDisp, "Hello")
+                   Assert.True(GetResponse(":C", 2, False))
+                   main.SerialPort.Close()
                    Assert.Equal(0, unexpected)
                End Sub)
     End Sub
