@@ -102,6 +102,17 @@ Public Class InstrumentTests
         Assert.Equal(values(first + 15), s.Temp(2), 4)
     End Sub
 
+    ''' <summary>Sizes the arrays of ten products and two switches, as a download fills them.</summary>
+    Private Shared Sub SizeForDownload(prods() As Product101XLUSB, switches() As Switch101XL)
+        For p = 1 To 10
+            ReDim prods(p).currents(16, 2), prods(p).con(4), prods(p).curve_order(3)
+            For c = 1 To 4
+                ReDim prods(p).con(c).kval(17)
+            Next
+        Next
+        ReDim switches(1).kval(17), switches(2).kval(17)
+    End Sub
+
     ''' <summary>A new OD document, shown in a grid view only.</summary>
     Private Shared Function NewODGrid(main As FormMain) As FormODGrid
         main.GridView(FileManagerOpen("", "zod"))
@@ -181,13 +192,7 @@ Public Class InstrumentTests
                    ' the sample temperature; constituent 2 the ambient temperature; bit 64 averages them
                    ' into constituent 3.
                    Dim prods(10) As Product101XLUSB, switches(2) As Switch101XL
-                   For p = 1 To 10
-                       ReDim prods(p).currents(16, 2), prods(p).con(4), prods(p).curve_order(3)
-                       For c = 1 To 4
-                           ReDim prods(p).con(c).kval(17)
-                       Next
-                   Next
-                   ReDim switches(1).kval(17), switches(2).kval(17)
+                   SizeForDownload(prods, switches)
                    prods(4).pname = "WHEAT"
                    prods(4).enable_flags = 128 Or 64 Or 3
                    prods(4).con(1).cname = "PROTEIN"
@@ -321,13 +326,7 @@ Public Class InstrumentTests
                                                If reached Then isCancelled = True
                                            End Sub
                    Dim prods(10) As Product101XLUSB, switches(2) As Switch101XL
-                   ReDim switches(1).kval(17), switches(2).kval(17)
-                   For p = 1 To 10
-                       ReDim prods(p).currents(16, 2), prods(p).con(4), prods(p).curve_order(3)
-                       For c = 1 To 4
-                           ReDim prods(p).con(c).kval(17)
-                       Next
-                   Next
+                   SizeForDownload(prods, switches)
                    cancel.Start()
                    Dim downloaded = Get101XLProduct(prods, switches)
                    cancel.Stop()

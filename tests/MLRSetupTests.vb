@@ -44,18 +44,21 @@ Public Class MLRSetupTests
                    Dim grid = OpenODDocument(folder)
                    ' A setup form opened for the first time, as after the program starts.
                    MyProject.Forms.FormMLRSetup = Nothing
+                   ' Constituent 1, the first two filters and the tumbles, then OK.
+                   Dim fillIn = Sub(d As FormMLRSetup, tumbles As String)
+                                    d.lstCons.SetItemChecked(0, True)
+                                    For i = 0 To d.lstFilters.Items.Count - 1
+                                        d.lstFilters.SetItemChecked(i, i < 2)
+                                    Next
+                                    ' Typed into the box, not set with its arrows.
+                                    d.numTumble.Controls.OfType(Of TextBox).Single().Text = tumbles
+                                    d.OK_Button.PerformClick()
+                                End Sub
                    Dim answered As Boolean = False
                    UI.OnDialog(Sub(f)
                                    If TypeOf f Is FormMLRSetup AndAlso Not answered Then
                                        answered = True
-                                       Dim d = DirectCast(f, FormMLRSetup)
-                                       d.lstCons.SetItemChecked(0, True)
-                                       For i = 0 To d.lstFilters.Items.Count - 1
-                                           d.lstFilters.SetItemChecked(i, i < 2)
-                                       Next
-                                       ' Typed into the box, not set with its arrows.
-                                       d.numTumble.Controls.OfType(Of TextBox).Single().Text = "2"
-                                       d.OK_Button.PerformClick()
+                                       fillIn(DirectCast(f, FormMLRSetup), "2")
                                    ElseIf f.GetType().Name.Contains("MessageBox") Then
                                        ' "File must be saved before reduction. ... save it now?"
                                        Answer(f, "Yes")
@@ -80,13 +83,7 @@ Public Class MLRSetupTests
                        UI.OnDialog(Sub(f)
                                        If TypeOf f Is FormMLRSetup AndAlso Not setUp Then
                                            setUp = True
-                                           Dim d = DirectCast(f, FormMLRSetup)
-                                           d.lstCons.SetItemChecked(0, True)
-                                           For i = 0 To d.lstFilters.Items.Count - 1
-                                               d.lstFilters.SetItemChecked(i, i < 2)
-                                           Next
-                                           d.numTumble.Controls.OfType(Of TextBox).Single().Text = "1"
-                                           d.OK_Button.PerformClick()
+                                           fillIn(DirectCast(f, FormMLRSetup), "1")
                                        ElseIf TypeOf f Is FormMLRProgress AndAlso told Then
                                            stuck = True
                                            f.Close()
