@@ -689,8 +689,8 @@ trt:
 
             ' Val returns 0 for text with no leading number, so a bad entry becomes 0.0 instead of
             ' raising an error.
-            Prods(productIndex).hi_atemp = CDbl(Val(Spread.Rows(productIndex).Cells(9).Value))
-            Prods(productIndex).lo_atemp = CDbl(Val(Spread.Rows(productIndex).Cells(10).Value))
+            Prods(productIndex).hi_atemp = Val(Spread.Rows(productIndex).Cells(9).Value)
+            Prods(productIndex).lo_atemp = Val(Spread.Rows(productIndex).Cells(10).Value)
 
         Next
 
