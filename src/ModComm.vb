@@ -1805,7 +1805,7 @@ Done2:
         Dim i As Integer, j As Integer
         Dim b() As Byte ' this array holds our bytes
 
-        Dim negative As Boolean
+        Dim exponentBit As Boolean
 
         Try
             ' start at 0 
@@ -1829,16 +1829,16 @@ Done2:
             Loop
 
             ' The instrument layout and IEEE 754 put the sign and the lowest exponent bit in
-            ' different places in the top two bytes. Despite its name, negative holds bit 0 of the
+            ' different places in the top two bytes. exponentBit holds bit 0 of the
             ' first input byte, and that bit is written to bit 7 of the second byte. Bit 7 of the
             ' second input byte becomes bit 7 of the first byte, which is the IEEE sign after the
             ' reversal.
-            negative = False
+            exponentBit = False
 
 
             ' Sign
             If (b(0) And &H1) = &H1 Then
-                negative = True
+                exponentBit = True
             End If
             b(0) = CType(shiftRight(b(0), 1, 1), Byte)
             ' Exponent
@@ -1849,7 +1849,7 @@ Done2:
             End If
 
             ' Mantissa
-            If negative Then
+            If exponentBit Then
                 b(1) = b(1) Or &H80
             Else
                 b(1) = b(1) And &H7F
