@@ -1579,7 +1579,7 @@ Done:
         Dim tot As Integer
         Dim i As Integer
         Dim BuffSize As Integer
-        Dim skipCount As Integer
+        Dim savedCount As Integer
         Dim index2 As String
         Dim SavedData As String
         Dim SavedIndex As String
@@ -1595,7 +1595,7 @@ Done:
         linesz = 149
         CharStart = 3725
         BuffSize = 8
-        skipCount = 0
+        savedCount = 0
 
         For tot = 1 To 0
             extra(tot) = 0
@@ -1677,7 +1677,7 @@ Done:
                                 extra(9) = Val(OD5)
                                 extra(10) = Val(OD6)
 
-                                skipCount += 1
+                                savedCount += 1
                                 AddSample(index, samps, index2, extra, "N/A", "N/A")
                                 FormMain.UpdateODFiles(index)
                             End If
@@ -1715,7 +1715,7 @@ Done:
                                         NS = "N/A" : EW = "N/A"
                                 End Select
 
-                                skipCount += 1
+                                savedCount += 1
                                 AddSample(index, samps, index2, extra, NS, EW)
                                 FormMain.UpdateODFiles(index)
                             End If
@@ -1736,7 +1736,7 @@ Done:
                                         samps(tot) = samps(tot) / 100.0
                                     End If
                                 Next
-                                skipCount += 1
+                                savedCount += 1
                                 AddSample(index, samps, index2, extra, "N/A", "N/A")
                                 FormMain.UpdateODFiles(index)
                             End If
@@ -1767,7 +1767,7 @@ Done:
                                     samps(tot) = samps(tot) / 100.0
                                 End If
                             Next
-                            skipCount += 1
+                            savedCount += 1
                             AddSample(index, samps, index2, extra, "N/A", "N/A")
                             FormMain.UpdateODFiles(index)
                         End If
@@ -1777,11 +1777,11 @@ Done:
                 DownloadSavedSamples = True
                 FormMessage.Close()
 
-                ' skipCount counts the samples actually added.
-                If skipCount = 1 Then
+                ' savedCount counts the samples actually added.
+                If savedCount = 1 Then
                     MsgBox("Download complete.  1 sample saved.", MsgBoxStyle.OkOnly, "Complete")
                 Else
-                    MsgBox("Download complete.  " & skipCount & " samples saved.", MsgBoxStyle.OkOnly, "Complete")
+                    MsgBox("Download complete.  " & savedCount & " samples saved.", MsgBoxStyle.OkOnly, "Complete")
                 End If
 
                 SendCommand(cmdEraseSavedSamples)
