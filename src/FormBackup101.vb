@@ -397,10 +397,8 @@ trt2:
 
     ' Asked while the grid still holds its values: at FormClosed its controls may be gone.
     Private Sub AskToSave(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        Dim charge As Boolean
         If FileManager(FileIndex).Dirty Then
-            charge = MsgBox("The document has been changed." & vbCrLf & vbCrLf & "Do you want to save the changes?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, Text) = MsgBoxResult.Yes
-            If charge Then Me.SaveFile()
+            If MsgBox("The document has been changed." & vbCrLf & vbCrLf & "Do you want to save the changes?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, Text) = MsgBoxResult.Yes Then Me.SaveFile()
         End If
     End Sub
 
