@@ -31,7 +31,7 @@ Public NotInheritable Class FormSplashScreen
         lblInstrumentName.Width = PictureBox1.Width
 
 
-        lblVersion.Text = "Version " & CStr(6) & "." & CStr(6) & "." & CStr(0) & "." & CStr(1) & " "
+        lblVersion.Text = "Version " & CStr(VersionMajor) & "." & CStr(VersionMinor) & "." & CStr(InstrumentMajor) & "." & CStr(InstrumentMinor) & " "
 
         lblAddress.Text = "Copyright " & Convert.ToChar(169).ToString() & " 2018 Veldevex, Inc." & vbNewLine & _
                           "100 Example Avenue" & vbNewLine & _
