@@ -409,7 +409,7 @@ SkipQuestions:
 
         ' Bit 64 replaces reaction 3's own prediction with the mean of reactions 1 and 2. For
         ' example, 10.0 and 12.0 give 11.0.
-        If (cProds101(cPredicting).enable_flags And 64) <> 0 Then
+        If (cProds101(cPredicting).enable_flags And AVERAGE_ENABLED) <> 0 Then
           'Average 1 and 2
           cpResults(3) = (cpResults(1) + cpResults(2)) / 2.0
         End If
