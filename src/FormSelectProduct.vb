@@ -34,7 +34,7 @@ Public Class FormSelectProduct
         Dim i As Integer = 1
         While i < 11
             Dim strTemp As String = ""
-            Select Case "101"
+            Select Case InstrumentType
                 Case "101"
                     strTemp = cProds101(i).pname.Trim(Chr(0))
                 Case "50"
