@@ -598,7 +598,7 @@ Module ModKS
             If (I - 1) < 10 Then
                 result = result & " "
             End If
-            result = result & CInt(I - 1) & " "
+            result = result & (I - 1) & " "
             If I = 1 Then
                 result = result & "       : "
             Else
@@ -613,10 +613,10 @@ Module ModKS
             result = result & FormatNumber(ks(I - 1), 2, TriState.UseDefault, TriState.UseDefault, TriState.False).ToString.PadLeft(9) & CrLf
         Next I
         If (numTemps = 1) Then
-            result = result & str & "K " & CInt(I - 1) & " (AmbT) : " & FormatNumber(ks(I - 1), 2, TriState.UseDefault, TriState.UseDefault, TriState.False).ToString.PadLeft(9) & CrLf
+            result = result & str & "K " & (I - 1) & " (AmbT) : " & FormatNumber(ks(I - 1), 2, TriState.UseDefault, TriState.UseDefault, TriState.False).ToString.PadLeft(9) & CrLf
         ElseIf (numTemps = 2) Then
-            result = result & str & "K " & CInt(I - 1) & " (SmpT) : " & FormatNumber(ks(I - 1), 2, TriState.UseDefault, TriState.UseDefault, TriState.False).ToString.PadLeft(9) & CrLf
-            result = result & str & "K " & CInt(I) & " (AmbT) : " & FormatNumber(ks(I), 2, TriState.UseDefault, TriState.UseDefault, TriState.False).ToString.PadLeft(9) & CrLf
+            result = result & str & "K " & (I - 1) & " (SmpT) : " & FormatNumber(ks(I - 1), 2, TriState.UseDefault, TriState.UseDefault, TriState.False).ToString.PadLeft(9) & CrLf
+            result = result & str & "K " & I & " (AmbT) : " & FormatNumber(ks(I), 2, TriState.UseDefault, TriState.UseDefault, TriState.False).ToString.PadLeft(9) & CrLf
         End If
         KsToString = result
     End Function
