@@ -867,7 +867,6 @@ Module ModMLR
         Dim I As Integer
         Dim j As Integer
         Dim filter As Boolean = True
-        Dim result As Integer = 0
 
         For I = 1 To numWavelengths + 2
             If ((filters(I) = False) And (filter = False)) Then
@@ -886,8 +885,7 @@ Module ModMLR
                 filter = True
             End If
         Next I
-        result = j
-        Return result
+        Return j
     End Function
 #Enable Warning BC42105 ' Function doesn't return a value on all code paths
 End Module
