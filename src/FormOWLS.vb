@@ -159,7 +159,7 @@ Public Class FormOWLS
             ' Only the chosen constituent is flagged, so DoOwlsMLR fits just that one. The
             ' constituent number is SelectedIndex + 1.
             ConOptions(cmbCons.SelectedIndex + 1) = True
-            filterCount = GetCOunt(FilterOptions)
+            filterCount = GetCount(FilterOptions)
             ' Both filter count limits come from the spin boxes and are inclusive.
             If FilterMatch(Selected, FilterOptions) And filterCount >= minFilters.Value And _
                 filterCount <= maxFilters.Value Then
@@ -443,11 +443,11 @@ Public Class FormOWLS
         Next
         FilterMatch = True
     End Function
-    Function GetCOunt(a) As Object
-        GetCOunt = 0
+    Function GetCount(a) As Object
+        GetCount = 0
         ' Counts the selections over the wavelengths plus the two temperature slots.
         For i = 1 To numWavelengths + 2
-            If a(i) = True Then GetCOunt = GetCOunt + 1
+            If a(i) = True Then GetCount = GetCount + 1
         Next
     End Function
     Private Sub btnPred_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPred.Click
