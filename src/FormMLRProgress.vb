@@ -203,7 +203,7 @@ CloseDialog:
         '==========================================================================================
         Dim sampleNumber As Integer
         Dim FilterCount As Integer
-        Dim randomNumber As Integer
+        Dim i As Integer
         Dim noCon As Boolean
         Dim result As MsgBoxResult
         LoadData = False
@@ -217,8 +217,8 @@ CloseDialog:
             ' noCon ends True for a sample that goes into the regression; sample numbers in IDList
             ' from index 1 up are kept out.
             noCon = True
-            For randomNumber = 1 To UBound(IDList)
-                If IDList(randomNumber) = sampleNumber Then
+            For i = 1 To UBound(IDList)
+                If IDList(i) = sampleNumber Then
                     noCon = False
                 End If
             Next
@@ -250,14 +250,14 @@ CloseDialog:
                 ' Observation k starts at k * mNumFilters, the layout RemoveSample and
                 ' ComputeResults assume.
                 FilterCount = numObserves * mNumFilters
-                For randomNumber = 1 To (numWavelengths + numTemps)
-                    If FilterOptions(randomNumber) = True Then
+                For i = 1 To (numWavelengths + numTemps)
+                    If FilterOptions(i) = True Then
                         ' Indexes past numWavelengths are temperatures: numWavelengths + 2 reads
                         ' Temp(2).
-                        If (randomNumber > numWavelengths) Then
-                            m_indeps(FilterCount) = SampleFiles(sIndex).SampleArray(sampleNumber).Temp(randomNumber - numWavelengths)
+                        If (i > numWavelengths) Then
+                            m_indeps(FilterCount) = SampleFiles(sIndex).SampleArray(sampleNumber).Temp(i - numWavelengths)
                         Else
-                            m_indeps(FilterCount) = SampleFiles(sIndex).SampleArray(sampleNumber).OD(randomNumber)
+                            m_indeps(FilterCount) = SampleFiles(sIndex).SampleArray(sampleNumber).OD(i)
                         End If
                         FilterCount += 1
                     End If
