@@ -202,7 +202,7 @@ CloseDialog:
         ' This subroutine loads the data into the Linear Regression Method's arrays.
         '==========================================================================================
         Dim sampleNumber As Integer
-        Dim FilterCount As Integer
+        Dim indepIndex As Integer
         Dim i As Integer
         Dim noCon As Boolean
         Dim result As MsgBoxResult
@@ -249,17 +249,17 @@ CloseDialog:
             If noCon = True Then
                 ' Observation k starts at k * mNumFilters, the layout RemoveSample and
                 ' ComputeResults assume.
-                FilterCount = numObserves * mNumFilters
+                indepIndex = numObserves * mNumFilters
                 For i = 1 To (numWavelengths + numTemps)
                     If FilterOptions(i) = True Then
                         ' Indexes past numWavelengths are temperatures: numWavelengths + 2 reads
                         ' Temp(2).
                         If (i > numWavelengths) Then
-                            m_indeps(FilterCount) = SampleFiles(sIndex).SampleArray(sampleNumber).Temp(i - numWavelengths)
+                            m_indeps(indepIndex) = SampleFiles(sIndex).SampleArray(sampleNumber).Temp(i - numWavelengths)
                         Else
-                            m_indeps(FilterCount) = SampleFiles(sIndex).SampleArray(sampleNumber).OD(i)
+                            m_indeps(indepIndex) = SampleFiles(sIndex).SampleArray(sampleNumber).OD(i)
                         End If
-                        FilterCount += 1
+                        indepIndex += 1
                     End If
                 Next
                 m_ids(numObserves) = CDbl(sampleNumber)
