@@ -102,13 +102,13 @@ Public Class FormMLRResults
     End Sub
 
     Private Sub WriteStats()
-        Dim numTumbles1 As Double
+        Dim maxSigCount As Double
         Dim sigmaMax As Double
         Dim sigmaLimit As Double
 
         ' This is how many samples may lie beyond 2 sigma, at 3 per 1000 rounded down: 400 samples
         ' give 1 and 300 give 0.
-        numTumbles1 = Math.Floor(3 * SampleFiles(sIndex).numSamples / 1000)
+        maxSigCount = Math.Floor(3 * SampleFiles(sIndex).numSamples / 1000)
 
         Dim i As Integer
         Dim j As Integer
@@ -238,10 +238,10 @@ Public Class FormMLRResults
                         Next j
 
                         ' A step is eligible when no sample is beyond 3 sigma and no more than
-                        ' numTumbles1 samples are beyond 2 sigma. The last step is always
+                        ' maxSigCount samples are beyond 2 sigma. The last step is always
                         ' eligible, so some step is always recommended once the loop reaches
                         ' numTumbles.
-                        If (SigmaStop = False And sigCount <= numTumbles1) Or (k = numTumbles) Then
+                        If (SigmaStop = False And sigCount <= maxSigCount) Or (k = numTumbles) Then
 
                             If Not (LastStop) Then
                                 If k < numTumbles Then
