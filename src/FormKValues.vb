@@ -369,7 +369,7 @@ FalseFile:
         loop1 = 0
 ' Retries the clipboard up to five times before giving up; an empty selection clears the clipboard
 ' and still returns True.
-FinishedCopy:
+RetryCopy:
         Try
             Clipboard.Clear()
             If PrintOut.Length > 0 Then
@@ -381,7 +381,7 @@ FinishedCopy:
                 MsgBox("Unable to perform clipboard function", MsgBoxStyle.Exclamation, "Error")
                 Return False
             End If
-            GoTo FinishedCopy
+            GoTo RetryCopy
         End Try
 
         FormMain.EnableMenus("ks1", FileManager(FileIndex).Dirty, highlight)
