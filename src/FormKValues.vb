@@ -439,7 +439,7 @@ FinishedPasting:
 
     Private Sub PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument.PrintPage
         Dim printFont As Font, titleFont As Font
-        Dim numLines As Integer, textHeight As Integer, marginX As Integer, marginY As Integer
+        Dim numLines As Integer, linesPerPage As Integer, marginX As Integer, marginY As Integer
         Dim title As String, textArea As Integer, textWidth As Integer, numChars As Integer, swap As Integer
         Dim page As PageSettings, printFormat As StringFormat, r As RectangleF
 
@@ -466,7 +466,7 @@ FinishedPasting:
             textWidth = swap
         End If
 
-        textHeight = textArea / printFont.Height
+        linesPerPage = textArea / printFont.Height
         r = New RectangleF(marginX, marginY, textWidth, textArea)
         printFormat = New StringFormat(StringFormatFlags.LineLimit)
 
