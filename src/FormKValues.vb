@@ -369,7 +369,7 @@ FalseFile:
         loop1 = 0
 ' Retries the clipboard up to five times before giving up; an empty selection clears the clipboard
 ' and still returns True.
-FinishedCopy:
+RetryCopy:
         Try
             Clipboard.Clear()
             If PrintOut.Length > 0 Then
@@ -381,7 +381,7 @@ FinishedCopy:
                 MsgBox("Unable to perform clipboard function", MsgBoxStyle.Exclamation, "Error")
                 Return False
             End If
-            GoTo FinishedCopy
+            GoTo RetryCopy
         End Try
 
         FormMain.EnableMenus("ks1", FileManager(FileIndex).Dirty, highlight)
@@ -439,7 +439,7 @@ FinishedPasting:
 
     Private Sub PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument.PrintPage
         Dim printFont As Font, titleFont As Font
-        Dim numLines As Integer, textHeight As Integer, marginX As Integer, marginY As Integer
+        Dim numLines As Integer, linesPerPage As Integer, marginX As Integer, marginY As Integer
         Dim title As String, textArea As Integer, textWidth As Integer, numChars As Integer, swap As Integer
         Dim page As PageSettings, printFormat As StringFormat, r As RectangleF
 
@@ -466,7 +466,7 @@ FinishedPasting:
             textWidth = swap
         End If
 
-        textHeight = textArea / printFont.Height
+        linesPerPage = textArea / printFont.Height
         r = New RectangleF(marginX, marginY, textWidth, textArea)
         printFormat = New StringFormat(StringFormatFlags.LineLimit)
 
