@@ -735,7 +735,7 @@ trt2:
             PrintProduct &= "Product # " & index - 1 & " " & name
             ' Bit 128 enables the product. Bits 1, 2, 4 and 8 enable constituents 1 to 4, and bit
             ' 64 is the AVG column.
-            If (.enable_flags And 128) Then PrintProduct &= " (enabled)"
+            If (.enable_flags And PRODUCT_ENABLED) Then PrintProduct &= " (enabled)"
             PrintProduct &= "<B><crlf>"
             PrintProduct &= "Point A : " & Wavelength(CInt(.curve_order(1))) & "<crlf>"
             PrintProduct &= "Point B : " & Wavelength(CInt(.curve_order(2))) & "<crlf>"
@@ -752,7 +752,7 @@ trt2:
                 ' VB evaluates PT = 3 before And, giving -1 or 0. This test is enable_flags And 64
                 ' for constituent 3 and zero for the others, so only constituent 3 prints "Average
                 ' Enabled" in place of its Ks.
-                If (.enable_flags And 64 And PT = 3) Then
+                If (.enable_flags And AVERAGE_ENABLED And PT = 3) Then
                     PrintProduct &= vbTab & "Average Enabled<crlf>"
                 Else
                     For k = 0 To 16
@@ -799,7 +799,7 @@ trt2:
             Else
                 Spread.Rows.Item(a).Cells(0).Value = ""
             End If
-            If Prods(a).enable_flags And 128 Then
+            If Prods(a).enable_flags And PRODUCT_ENABLED Then
                 Spread.Rows.Item(a).Cells(1).Value = True
             Else
                 Spread.Rows.Item(a).Cells(1).Value = False
@@ -810,7 +810,7 @@ trt2:
             Else
                 Spread.Rows.Item(a).Cells(2).Value = ""
             End If
-            If Prods(a).enable_flags And 1 Then
+            If Prods(a).enable_flags And CON1_ENABLED Then
                 Spread.Rows.Item(a).Cells(3).Value = True
             Else
                 Spread.Rows.Item(a).Cells(3).Value = False
@@ -820,7 +820,7 @@ trt2:
             Else
                 Spread.Rows.Item(a).Cells(4).Value = ""
             End If
-            If Prods(a).enable_flags And 2 Then
+            If Prods(a).enable_flags And CON2_ENABLED Then
                 Spread.Rows.Item(a).Cells(5).Value = True
             Else
                 Spread.Rows.Item(a).Cells(5).Value = False
@@ -830,12 +830,12 @@ trt2:
             Else
                 Spread.Rows.Item(a).Cells(6).Value = ""
             End If
-            If Prods(a).enable_flags And 4 Then
+            If Prods(a).enable_flags And CON3_ENABLED Then
                 Spread.Rows.Item(a).Cells(7).Value = True
             Else
                 Spread.Rows.Item(a).Cells(7).Value = False
             End If
-            If Prods(a).enable_flags And 64 Then
+            If Prods(a).enable_flags And AVERAGE_ENABLED Then
                 Spread.Rows.Item(a).Cells(8).Value = True
             Else
                 Spread.Rows.Item(a).Cells(8).Value = False
@@ -845,7 +845,7 @@ trt2:
             Else
                 Spread.Rows.Item(a).Cells(9).Value = ""
             End If
-            If Prods(a).enable_flags And 8 Then
+            If Prods(a).enable_flags And CON4_ENABLED Then
                 Spread.Rows.Item(a).Cells(10).Value = True
             Else
                 Spread.Rows.Item(a).Cells(10).Value = False
@@ -876,38 +876,38 @@ trt2:
         For trt = c1 To c2
             Prods(trt).pname = Spread.Rows.Item(trt).Cells(0).Value
             If Spread.Rows.Item(trt).Cells(1).Value = True Then
-                Prods(trt).enable_flags = Prods(trt).enable_flags Or 128
+                Prods(trt).enable_flags = Prods(trt).enable_flags Or PRODUCT_ENABLED
             Else
-                Prods(trt).enable_flags = Prods(trt).enable_flags And Not 128
+                Prods(trt).enable_flags = Prods(trt).enable_flags And Not PRODUCT_ENABLED
             End If
             If Spread.Rows.Item(trt).Cells(3).Value = True Then
-                Prods(trt).enable_flags = Prods(trt).enable_flags Or 1
+                Prods(trt).enable_flags = Prods(trt).enable_flags Or CON1_ENABLED
             Else
-                Prods(trt).enable_flags = Prods(trt).enable_flags And Not 1
+                Prods(trt).enable_flags = Prods(trt).enable_flags And Not CON1_ENABLED
             End If
 
             If Spread.Rows.Item(trt).Cells(5).Value = True Then
-                Prods(trt).enable_flags = Prods(trt).enable_flags Or 2
+                Prods(trt).enable_flags = Prods(trt).enable_flags Or CON2_ENABLED
             Else
-                Prods(trt).enable_flags = Prods(trt).enable_flags And Not 2
+                Prods(trt).enable_flags = Prods(trt).enable_flags And Not CON2_ENABLED
             End If
 
             If Spread.Rows.Item(trt).Cells(7).Value = True Then
-                Prods(trt).enable_flags = Prods(trt).enable_flags Or 4
+                Prods(trt).enable_flags = Prods(trt).enable_flags Or CON3_ENABLED
             Else
-                Prods(trt).enable_flags = Prods(trt).enable_flags And Not 4
+                Prods(trt).enable_flags = Prods(trt).enable_flags And Not CON3_ENABLED
             End If
 
             If Spread.Rows.Item(trt).Cells(8).Value = True Then
-                Prods(trt).enable_flags = Prods(trt).enable_flags Or 64
+                Prods(trt).enable_flags = Prods(trt).enable_flags Or AVERAGE_ENABLED
             Else
-                Prods(trt).enable_flags = Prods(trt).enable_flags And Not 64
+                Prods(trt).enable_flags = Prods(trt).enable_flags And Not AVERAGE_ENABLED
             End If
 
             If Spread.Rows.Item(trt).Cells(10).Value = True Then
-                Prods(trt).enable_flags = Prods(trt).enable_flags Or 8
+                Prods(trt).enable_flags = Prods(trt).enable_flags Or CON4_ENABLED
             Else
-                Prods(trt).enable_flags = Prods(trt).enable_flags And Not 8
+                Prods(trt).enable_flags = Prods(trt).enable_flags And Not CON4_ENABLED
             End If
             ' Point cells hold wavelength text. curve_order stores the result of WaveNumber, and
             ' LoadProduct shows it again through Wavelength.

@@ -627,7 +627,7 @@ trt:
                 End If
             Next
             ' Bit 64 of enable_flags is the Avg column.
-            If ((Prods(productIndex).enable_flags And 64) <> 0) Then
+            If ((Prods(productIndex).enable_flags And AVERAGE_ENABLED) <> 0) Then
                 Spread.Rows(productIndex).Cells(4).Value = True
             Else
                 Spread.Rows(productIndex).Cells(4).Value = False
@@ -678,9 +678,9 @@ trt:
             ' Only bit 64 is set or cleared. The other flag bits keep the values read from file or
             ' instrument.
             If Spread.Rows(productIndex).Cells(4).Value = True Then
-                Prods(productIndex).enable_flags = Prods(productIndex).enable_flags Or 64
+                Prods(productIndex).enable_flags = Prods(productIndex).enable_flags Or AVERAGE_ENABLED
             Else
-                Prods(productIndex).enable_flags = Prods(productIndex).enable_flags And (Not 64)
+                Prods(productIndex).enable_flags = Prods(productIndex).enable_flags And (Not AVERAGE_ENABLED)
             End If
 
             Prods(productIndex).curve_order(1) = WaveNumber(Spread.Rows(productIndex).Cells(6).Value)
