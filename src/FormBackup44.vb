@@ -107,7 +107,7 @@ Public Class FormBackup44
     Private Sub Dgv_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles Spread.DataError
     End Sub
 
-    Private Sub FormBackup101_GotFocus(sender As Object, e As System.EventArgs) Handles MyBase.GotFocus
+    Private Sub FormBackup44_GotFocus(sender As Object, e As System.EventArgs) Handles MyBase.GotFocus
         FormMain.EnableMenus("zbk", False, highlight)
     End Sub
     Private Sub FormActivated(sender As Object, e As System.EventArgs) Handles MyBase.Activated

@@ -14,7 +14,7 @@ Public Class FormEnterID
         Me.Close()
     End Sub
 
-    Private Sub FromEnterID_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub FormEnterID_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ModOD.IDSearch = ""
         textID.Text = ""
         textID.Select()
