@@ -320,10 +320,12 @@ Public Class InstrumentTests
                    ' Switch 1 (after ten 456-byte products) came back with its edited K 0.
                    Assert.Equal(1.5F, BitConverter.ToSingle(backup, 4561))
                    ' A download cancelled from product #2 on, as the message box's Cancel does, is no success.
+                   ' Product #2's reply is held back, as a slow instrument's would be, so the cancel lands
+                   ' while the program waits for it.
                    Dim cancel As New System.Windows.Forms.Timer With {.Interval = 10}, reached As Boolean
                    AddHandler cancel.Tick, Sub()
                                                reached = reached OrElse MyProject.Forms.FormMessage.Message.Text = "Downloading product #2"
-                                               If reached Then isCancelled = True
+                                               If reached Then main.SerialPort.DiscardInBuffer() : isCancelled = True
                                            End Sub
                    Dim prods(10) As Product101XLUSB, switches(2) As Switch101XL
                    SizeForDownload(prods, switches)
